@@ -11,10 +11,6 @@ Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
 Partial Public Class MDIParent
     Inherits System.Windows.Forms.Form
     Implements L5A_MNG.IL5A_Host
-    Public Enum ProgressMode
-        FileOpen
-        FileSave
-    End Enum
 
     ' データオープン用OpenFileDialogのフィルタインデックス設定用
     Dim _filedialog_filterIndex As Integer = 1

@@ -17,8 +17,6 @@ Partial Public Class MDIParent
 #Region "Variable"
     '   my work data
 
-    Private _l5aPropertyValue As L5AProperty
-    Public Property L5AProperty() As L5AProperty
 
 
 #End Region
@@ -768,7 +766,7 @@ Partial Public Class MDIParent
             Dim sStr As String = String.Empty
 
             ' Only the low byte of the Language setting is passed as the language ID.
-            localLangID = _l5aPropertyValue.Language And &HFF
+            localLangID = _l5aProperty.Language And &HFF
             Call pluginLLP.PAR_SetLanguageID(localLangID, VerLocal, dllTypeLocal)
             nIndex = 0
 

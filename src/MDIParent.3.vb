@@ -19,7 +19,6 @@ Partial Public Class MDIParent
 #End Region
 
 #Region " Win32 "
-    Public Declare Ansi Function IsWindowEnabled Lib "USER32" (ByVal hWnd As Integer) As Integer
 #End Region
 
 #Region " プロパティ "
