@@ -274,6 +274,11 @@ Public Class CommUtil
                 End If
             End If
         Next
+        ' A run that ends the list is decoded here.
+        If Ret.Length = 0 AndAlso StaticIndex > 0 Then
+            ReDim Preserve bytedata(StaticIndex - 1)
+            Ret = System.Text.Encoding.GetEncoding(932).GetString(bytedata)
+        End If
 
         ' InStr is 1-based, hence Index - 1 below.
         Index = InStr(Ret, vbNullChar)

@@ -6,7 +6,7 @@ Imports System.ComponentModel
 Imports System.Timers
 Imports System.Net
 Imports System.Net.Sockets
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports CommFuncCode = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.CommFuncCode, MODBUS65_KEY = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.MODBUS65_KEY, RSSEQ_ERR = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.RSSEQ_ERR, uCommRequest = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.uCommRequest, uCommReceive = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.uCommReceive
 
 ''' <summary>
 ''' Drives one instrument link. Requests wait in a 100-slot ring table. A Windows Forms timer polls
@@ -69,6 +69,10 @@ Public Class Communication
     ''' RSREQUEST_MAX must change together.
     ''' </summary>
     Const RSSEQ_TIMEOUT As Integer = 99
+
+    ''要求制御コード定義（FuncCode に入れて setRSCommand に渡す。テーブルのスロットは使わない）
+    Friend Const RSSEQ_REQ_REMOVE As CommFuncCode = CType(-2, CommFuncCode) '' 同じSourceIdの待ち要求を取消
+    Friend Const STOP_REQUEST As CommFuncCode = CommFuncCode.DISCONNECT '' 同じSourceIdの要求を停止（切断）
 
     ''リトライ回数最大定数定義
     Const RSSEQ_RETRYMAX As Integer = 3
@@ -182,6 +186,8 @@ Public Class Communication
     ''EtherHeaderByteCount 6
 
     Const Ether_MBPA_Byte_Count As Integer = 6
+    ''トランザクションID（送信フレーム毎に加算）
+    Private EtherTransactionID As Integer = 0
 
     Private CommSeq As uCommSeq
 
@@ -1941,6 +1947,56 @@ ErrorHandle:
 #End Region
 
 #Region "Get/Set RAndom Modbus51 Command"
+    ''' ----------------------------------------------------------------------
+    ''' <summary>
+    ''' 通信ヘッダーの作成（ファンクションコードまで）
+    ''' </summary>
+    ''' <param name="byteData">送信データー配列</param>
+    ''' <param name="byteDataCnt">送信データー数（返送）ファンクションコードの次を指す</param>
+    ''' <param name="lSendCount">ユニット(1)＋ファンクションコード以降のバイト数</param>
+    ''' <remarks>
+    ''' Ethernet : TID(2) PID(2)=0 LEN(2)=lSendCount UNIT(1) FC(1)
+    ''' RS232C/RS485 : ADDR(1) FC(1)  CRCは msub_SetRSCommand で付加する
+    ''' </remarks>
+    ''' ----------------------------------------------------------------------
+    Private Sub Make_Header(ByRef byteData() As Byte, ByRef byteDataCnt As Integer, ByVal lSendCount As Integer)
+
+        byteDataCnt = 0
+        Select Case _commCondition.Protcol
+            Case CommCondition.Protcols.Ethernet
+                ' The transaction id counts frames and wraps at 16 bits. The reply's id is not
+                ' checked.
+                EtherTransactionID = (EtherTransactionID + 1) And &HFFFF
+                ''トランザクションID
+                byteData(0) = mfnc_byteExchangeInt16ToByte(EtherTransactionID, True)
+                byteData(1) = mfnc_byteExchangeInt16ToByte(EtherTransactionID, False)
+                ''プロトコルID（0固定）
+                byteData(2) = 0
+                byteData(3) = 0
+                ''以降のバイト数
+                byteData(4) = mfnc_byteExchangeInt16ToByte(lSendCount, True)
+                byteData(5) = mfnc_byteExchangeInt16ToByte(lSendCount, False)
+                ''ユニットID
+                byteData(6) = mfnc_byteExchangeInt16ToByte(_commCondition.Ethernet.SerialAddress, False)
+                byteDataCnt = Ether_MBPA_Byte_Count + 1
+            Case CommCondition.Protcols.RS485
+                ''アドレス
+                byteData(0) = mfnc_byteExchangeInt16ToByte(_commCondition.RS485.Address, False)
+                byteDataCnt = 1
+            Case Else
+                ''アドレス（前面ポート）
+                byteData(0) = mfnc_byteExchangeInt16ToByte(_commCondition.Programa.Address, False)
+                byteDataCnt = 1
+        End Select
+
+        ' The function code comes from CommSeq.CommRequest, which MODBUS_65 has already switched
+        ' to SSET_MODBUS65.
+        ''ファンクションコード
+        byteData(byteDataCnt) = mfnc_byteExchangeInt16ToByte(CommSeq.CommRequest.FuncCode, False)
+        byteDataCnt += 1
+
+    End Sub
+
     ''' ----------------------------------------------------------------------
     ''' <summary>
     ''' ランダムリード

@@ -1,7 +1,7 @@
 Imports System.IO
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports DLLType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.DLLType, ModelDLLReference = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.ModelDLLReference
 
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_LAD
+Imports L5A_DataLadder = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_LAD.L5A_DataLadder
 
 Partial Public Class CommunicationDialog
     Inherits System.Windows.Forms.Form
@@ -411,7 +411,7 @@ Partial Public Class CommunicationDialog
                     If _L5ATempData.ParameterData.paramInfo(j).paraKeyName.Equals(._CommMode(waitResponceIndex).AdrList(Index).KeyName) Then
                         ' Variable-length parameters keep the text as received. Others are stored
                         ' as number text, and IsFloat is recorded.
-                        If _L5ATempData.ParameterData.paramInfo(j).ParaType = L5A_MNG.IL5A_PRM.L5A_DataParameter.ParameterType.ParaTypeVariableLength Then
+                        If _L5ATempData.ParameterData.paramInfo(j).ParaType = L5A_MNG.IL5A_PAR.L5A_DataParameter.ParameterType.ParaTypeVariableLength Then
                             _L5ATempData.ParameterData.paramInfo(j).ParaData = ._CommMode(waitResponceIndex).AdrList(Index).Data
                         Else
                             ' Numbers become text through ToString with the current culture, so a

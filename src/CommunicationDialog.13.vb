@@ -1,11 +1,51 @@
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP
+Imports CommunicationTypes = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.CommunicationTypes
 
 Partial Public Class CommunicationDialog
     Inherits System.Windows.Forms.Form
 
 #Region "通信モード定義"
+    ''' -----------------------------------------------
+    '''  モニタ・状態表示で扱うパラメータのキー名
+    '''  （CommList.KeyName と比較し、ListView の行キーにも使う）
+    ''' -----------------------------------------------
+    Private Const KEYNAME_PNO_CTLMD As String = "PNO_CTLMD"
+    Private Const KEYNAME_PNO_LOAD As String = "PNO_LOAD"
+    Private Const KEYNAME_PNO_LOAD_MAX As String = "PNO_LOAD_MAX"
+    Private Const KEYNAME_PNO_ADERROR_STS1 As String = "PNO_ADERROR_STS1"
+    Private Const KEYNAME_PNO_PARAERR_STS As String = "PNO_PARAERR_STS"
+    Private Const KEYNAME_PNO_OPTERR_STS As String = "PNO_OPTERR_STS"
+    Private Const KEYNAME_PNO_LADDERERR_STS As String = "PNO_LADDERERR_STS"
+    Private Const KEYNAME_PNO_SMP As String = "PNO_SMP"
+    Private Const KEYNAME_PNO_COMWR As String = "PNO_COMWR"
+    Private Const KEYNAME_PNO_PROG_SEGT As String = "PNO_PROG_SEGT"
+    Private Const KEYNAME_PNO_PRG_PTN_MAX As String = "PNO_PRG_PTN_MAX"
+    Private Const KEYNAME_PNO_PTN_USE1 As String = "PNO_PTN_USE1"
+    Private Const KEYNAME_PNO_PTN_USE2 As String = "PNO_PTN_USE2"
+    Private Const KEYNAME_PNO_RST_PRG_LOC_REM As String = "PNO_RST_PRG_LOC_REM"
+    Private Const KEYNAME_PNO_NOKORI_SEG As String = "PNO_NOKORI_SEG"
+    Private Const KEYNAME_PNO_PRG_1PTN_SEG_MAX As String = "PNO_PRG_1PTN_SEG_MAX"
+    Private Const KEYNAME_PNO_PRG_SEG_MAX As String = "PNO_PRG_SEG_MAX"
+    Private Const KEYNAME_PNO_PTN_USE3 As String = "PNO_PTN_USE3"
+    Private Const KEYNAME_PNO_PTN_USE4 As String = "PNO_PTN_USE4"
+    Private Const KEYNAME_PNO_PTN_USE5 As String = "PNO_PTN_USE5"
+    Private Const KEYNAME_PNO_PTN_USE6 As String = "PNO_PTN_USE6"
+    Private Const KEYNAME_PNO_PTN_USE7 As String = "PNO_PTN_USE7"
+    Private Const KEYNAME_PNO_PARA_VER As String = "PNO_PARA_VER"
+    Private Const KEYNAME_PNO_SYS_MSTYPE As String = "PNO_SYS_MSTYPE"
+    Private Const KEYNAME_PNO_SYS_MODEL As String = "PNO_SYS_MODEL"
+    Private Const KEYNAME_PNO_MCU_VER As String = "PNO_MCU_VER"
+    Private Const KEYNAME_PNO_DCU_VER As String = "PNO_DCU_VER"
+    Private Const KEYNAME_PNO_ECU_VER_E1 As String = "PNO_ECU_VER_E1"
+    Private Const KEYNAME_PNO_ECU_VER_E2 As String = "PNO_ECU_VER_E2"
+    Private Const KEYNAME_PNO_ECU_VER_E3 As String = "PNO_ECU_VER_E3"
+    Private Const KEYNAME_PNO_ECU_VER_E4 As String = "PNO_ECU_VER_E4"
+    Private Const KEYNAME_PNO_SYS_HVER As String = "PNO_SYS_HVER"
+    Private Const KEYNAME_PNO_SERIAL_NO1 As String = "PNO_SERIAL_NO1"
+    Private Const KEYNAME_PNO_SERIAL_NO2 As String = "PNO_SERIAL_NO2"
+    Private Const KEYNAME_PNO_LADDER_SELECT As String = "PNO_LADDER_SELECT"
+    Private Const KEYNAME_PNO_LADDER_NAME As String = "PNO_LADDER_NAME"
 #End Region
 
 #Region "コマンドセット"

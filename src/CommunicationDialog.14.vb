@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports SegCheckType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP.SegCheckType
+'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
 
 Partial Public Class CommunicationDialog
     Inherits System.Windows.Forms.Form

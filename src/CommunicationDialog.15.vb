@@ -1,6 +1,6 @@
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP
+Imports ErrListDataType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.ErrListDataType
+'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP
 
 Partial Public Class CommunicationDialog
     Inherits Form

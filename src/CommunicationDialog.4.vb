@@ -2,7 +2,7 @@ Imports L5A_MNG.L5A_Common
 Imports L5A_MNG.L5A_DB
 Imports jp.co.welbetor.[is].LL50A.LadderParse.L5ALadderParse
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports CommunicationTypes = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.CommunicationTypes
 
 Partial Public Class CommunicationDialog
     Inherits System.Windows.Forms.Form

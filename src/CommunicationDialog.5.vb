@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports CommList = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.CommList, CommType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.CommType, TS_PARAMETER_TABLE = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.TS_PARAMETER_TABLE
 
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.Utility
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG.L5A_RAMData

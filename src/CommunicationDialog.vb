@@ -63,7 +63,7 @@ Partial Public Class CommunicationDialog
     ''' <param name="checkFlag">チェックフラグ（Trueを返却でチェック有り、Falseを返却でチェック無し）</param>
     Public Event CommunicationDialog_GetTempPatternParaInfo As CommunicationDialog_GetTempPatternParaInfoEventHandler
 
-    Private CommRequest As L5A_MNG.IL5A_Host.CommRequest
+    Private CommRequest As L5A_MNG.IL5A_Host.uCommRequest
 
 #Region "内部処理用変数"
 
@@ -427,7 +427,7 @@ Partial Public Class CommunicationDialog
     ''' Each radio button's Tag must hold its GroupBox. If the Tag is Nothing, the cast gives
     ''' Nothing and setting Enabled throws.
     ''' </summary>
-    Private Sub RadioButton_Protocol_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButtonRS485.CheckedChanged, RadioButtonEthernet.CheckedChanged
+    Private Sub RadioButton_Protocol_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButtonFront.CheckedChanged, RadioButtonRS485.CheckedChanged, RadioButtonEthernet.CheckedChanged
         Dim targetGroup As GroupBox
         Dim protocolButton As RadioButton = CType(sender, RadioButton)
         targetGroup = CType(protocolButton.Tag, GroupBox)
@@ -441,7 +441,7 @@ Partial Public Class CommunicationDialog
     ''' <summary>
     ''' A group is enabled only while its button is both enabled and checked.
     ''' </summary>
-    Private Sub RadioButton_Protcol_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButtonRS485.EnabledChanged, RadioButtonEthernet.EnabledChanged
+    Private Sub RadioButton_Protcol_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButtonFront.EnabledChanged, RadioButtonRS485.EnabledChanged, RadioButtonEthernet.EnabledChanged
         Dim targetGroup As GroupBox
         Dim protocolButton As RadioButton = CType(sender, RadioButton)
         targetGroup = CType(protocolButton.Tag, GroupBox)

@@ -1,5 +1,5 @@
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports ErrListDataType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.ErrListDataType, ErrorList = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.ErrorList, L5AStatus = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5AStatus
 Imports System.Math
 Imports System.Drawing.Text
 Imports System.IO

@@ -1,8 +1,8 @@
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports ModelDLLReference = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.ModelDLLReference, L5A_DataSystem = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5A_DataSystem
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_LAD
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_MNT
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP
+'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_LAD
+'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_MNT
+'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP
 Imports System.Drawing
 Imports System.Xml
 Imports System.IO
@@ -88,13 +88,30 @@ Public Class L5AProperty
     ''' Once any member has an Order, XmlSerializer requires an Order on every serialized member. A
     ''' new property needs the next free number.
     ''' </summary>
-    <System.Xml.Serialization.XmlElement(Order:=1)>
+    <System.Xml.Serialization.XmlIgnore()>
     Public Property FolderInfo() As L5A_MNG.IL5A_Host.FolderInfo
         Get
             Return Me._folderInfo
         End Get
         Set
             Me._folderInfo = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' FolderInfo as it is written to the file. XmlSerializer refuses a type nested in an interface,
+    ''' so the folders are written as one element per public property of FolderInfo.
+    ''' </summary>
+    <System.Xml.Serialization.XmlElement("FolderInfo", Order:=1)>
+    Public Property FolderInfoElement() As XElement
+        Get
+            Return New XElement("FolderInfo", From p In GetType(L5A_MNG.IL5A_Host.FolderInfo).GetProperties() Select New XElement(p.Name, p.GetValue(Me._folderInfo, Nothing)))
+        End Get
+        Set
+            For Each e As XElement In value.Elements()
+                Dim p As Reflection.PropertyInfo = GetType(L5A_MNG.IL5A_Host.FolderInfo).GetProperty(e.Name.LocalName)
+                If p IsNot Nothing Then p.SetValue(Me._folderInfo, e.Value, Nothing)
+            Next
         End Set
     End Property
 
@@ -246,7 +263,7 @@ Public Class L5AProperty
         End Set
     End Property
 
-    <XmlElement(Order:=14)>
+    <XmlIgnore()>
     Public Property DLLSeries() As ModelDLLReference
         Get
             Return Me._dllSeries

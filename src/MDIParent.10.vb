@@ -6,7 +6,7 @@ Imports System.Threading
 Imports System.IO
 
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports TypeSubWindow = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.TypeSubWindow, L5AStatus = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5AStatus, FolderInfo = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.FolderInfo
 
 Partial Public Class MDIParent
     Inherits System.Windows.Forms.Form

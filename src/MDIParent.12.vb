@@ -248,6 +248,26 @@ Partial Public Class MDIParent
         Return pluginLLP.NPTPAR_LIST(useDLLType, Me.L5AProperty.EnabledCustomParameter)
     End Function
 
+    ''' <summary>
+    ''' パラメータDLLに言語IDを設定する
+    ''' </summary>
+    ''' <param name="dllType">DLLタイプ（-1：既定または一時のタイプ）</param>
+    ''' <param name="DLLVersion">DLLバージョン（空：最新）</param>
+    ''' <returns>設定できた場合True。プラグインがない場合や設定で例外が出た場合はFalse</returns>
+    ''' <remarks>言語IDは設定言語(LCID)の下位8ビット。例えば&amp;H0411は&amp;H11。</remarks>
+    Public Function SetPARDLL_LangguageID(ByVal dllType As IL5A_Host.DLLType, ByVal DLLVersion As String) As Boolean
+        If IsNothing(pluginLLP) Then
+            Return False
+        End If
+        Try
+            Dim langID As Integer = Me._l5aProperty.Language And &HFF
+            pluginLLP.PAR_SetLanguageID(langID, DLLVersion, dllType)
+        Catch ex As Exception
+            Return False
+        End Try
+        Return True
+    End Function
+
 
 #End Region
 
@@ -794,6 +814,29 @@ Partial Public Class MDIParent
         End If
 
         Return AllNeptuneRes
+    End Function
+
+    ''' <summary>
+    ''' Dレジスタマップ情報の取得
+    ''' </summary>
+    ''' <param name="dllType">DLLタイプ（-1：既定または一時のタイプ）</param>
+    ''' <param name="DLLVersion">DLLバージョン（存在しない場合は最新）</param>
+    ''' <returns>GetALLRegisterで保持したマップ情報の複製。取得できなければNothing</returns>
+    Private Function PAR_GetAllDRegisterMapInfo(ByVal dllType As IL5A_Host.DLLType, Optional ByVal DLLVersion As String = "") As IL5A_Host.DRegisterMapInfo()
+        Dim dllTypeLocal As IL5A_Host.DLLType = dllType
+        Dim VerLocal As String = DLLVersion
+
+        ' Same version replacement as GetALLRegister, so the entry it stores is the one found here.
+        If pluginLLP.NPTPAR_LIST(dllTypeLocal, Me.L5AProperty.EnabledCustomParameter).Contains(VerLocal) = False Then
+            VerLocal = pluginLLP.GetLatestPARA_VER(dllTypeLocal, True)
+        End If
+        GetALLRegister(VerLocal, dllTypeLocal)
+
+        Dim existIndex As Integer = Me.indexOfNeptData(dllTypeLocal, VerLocal)
+        If existIndex = -1 OrElse IsNothing(AllNeptData.Item(existIndex).DRegiMapInfo) Then
+            Return Nothing
+        End If
+        Return CType(AllNeptData.Item(existIndex).DRegiMapInfo.Clone(), IL5A_Host.DRegisterMapInfo())
     End Function
 
     ''' <summary>

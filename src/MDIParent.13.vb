@@ -144,6 +144,229 @@ Partial Public Class MDIParent
 #Region "パラメタ、パターンデータ指定の関数"
 
     ''' <summary>
+    ''' パラメータDLLの内容からパラメータデータを生成する
+    ''' </summary>
+    ''' <param name="DLLVersion">DLLバージョン</param>
+    ''' <param name="IsDisplayData">Trueなら表示用に整えたデータ(PAR_GetParameter)、Falseなら DLLの値のまま</param>
+    ''' <param name="IsIncludeLadder">Trueならラダー(LD/ST)のツリーに表示するパラメータも含める</param>
+    ''' <param name="IsSkipCheck">Trueならスキップ対象をIsSkipに設定する</param>
+    ''' <returns>パラメータデータ（リソース順）</returns>
+    ''' <remarks>
+    ''' 対象はレジスタリソース(GetALLRegister)にあるキーのうち、パラメータのツリーに表示する
+    ''' もの(Flg_Para≠0)。属性(pAttr)のbit0は通信設定パラメータ。小数点位置はDPテーブルから求め、
+    ''' カスタム表示のパラメータには印を付ける。
+    ''' </remarks>
+    Public Function GetParaDataDLL(ByVal DLLVersion As String, ByVal IsDisplayData As Boolean, ByVal IsIncludeLadder As Boolean, ByVal IsSkipCheck As Boolean) As L5A_MNG.IL5A_PAR.L5A_DataParameter Implements L5A_MNG.IL5A_Host.GetParaDataDLL
+        Dim result As New L5A_MNG.IL5A_PAR.L5A_DataParameter()
+        Dim list As New List(Of L5A_MNG.IL5A_PAR.ParameterInfomation)
+        Dim keyNames As New List(Of String)
+
+        Dim nept As L5A_MNG.IL5A_Host.NeptuneResource = GetALLRegister(DLLVersion)
+        If IsNothing(nept) OrElse IsNothing(nept.Items) Then
+            Return result
+        End If
+
+        For Each item As L5A_MNG.IL5A_Host.NeptuneResource In nept.Items
+            ' A key can appear once per register range, so only its first entry is taken.
+            If String.IsNullOrEmpty(item.KeyName) OrElse keyNames.Contains(item.KeyName) Then
+                Continue For
+            End If
+            keyNames.Add(item.KeyName)
+
+            Dim pno As Integer = 0
+            If Not PAR_GetParameterNoByName(item.KeyName, pno, DLLVersion) Then
+                Continue For
+            End If
+
+            Dim sign As String = String.Empty, name As String = String.Empty, data As String = String.Empty
+            Dim unit As String = String.Empty, keyName As String = String.Empty, dcuName As String = String.Empty
+            Dim upper As Double = 0, lower As Double = 0
+            Dim flgUpDate, flgPara, flgLadLD, flgLadST, flgDbf, flgMnt, flgProfile, canWriteDreg, attr As Integer
+            If Not PAR_GetParameterDetails(pno, sign, name, data, unit, keyName, dcuName, upper, lower, flgUpDate, flgPara, flgLadLD, flgLadST, flgDbf, flgMnt, flgProfile, canWriteDreg, attr, DLLVersion) Then
+                Continue For
+            End If
+
+            ' パラメータ／ラダーの対象
+            If Not (flgPara <> 0 Or (IsIncludeLadder And (flgLadLD <> 0 Or flgLadST <> 0))) Then
+                Continue For
+            End If
+
+            Dim paraType As Integer = 0
+            PAR_GetType(pno, paraType, DLLVersion)
+            Dim paraSize As Integer = 0
+            PAR_GetSize(pno, paraSize, DLLVersion)
+
+            ' データ
+            data = String.Empty
+            If IsDisplayData Then
+                PAR_GetParameter(pno, data, DLLVersion)
+            Else
+                pluginLLP.PAR_GetParameter(pno, data, DLLVersion, L5A_MNG.IL5A_Host.DLLType.None)
+            End If
+            If IsNothing(data) Then data = String.Empty
+            ' Text (type 8) keeps its blanks; every other type is trimmed.
+            If paraType <> L5A_MNG.IL5A_PAR.L5A_DataParameter.ParameterType.ParaTypeVariableLength Then
+                data = data.Trim()
+            End If
+
+            Dim info As New L5A_MNG.IL5A_PAR.ParameterInfomation
+            info.paraKeyName = item.KeyName
+            info.paramNo = pno
+            info.ParaID = pno.ToString()
+            info.ParaData = data
+            info.ParaType = CType(paraType, L5A_MNG.IL5A_Host.TE_PARA_TYPE)
+            info.ParaDecimalPoint = 0
+            info.ParaAttr = attr
+            ' The byte length counts the terminator, so text is padded to ParaMaxByteLength - 1.
+            info.ParaMaxByteLength = paraSize + 1
+            info.ParaMark = Trim(sign)
+            info.ParaDispName = Trim(name)
+            info.IsFloat = (info.ParaType = L5A_MNG.IL5A_Host.TE_PARA_TYPE.PARAM_FORMAT_F32)
+            info.IsSkip = False
+            If IsSkipCheck Then
+                info.IsSkip = Not PAR_IsNotSkipPara(pno, attr, L5A_MNG.IL5A_Host.LEVL_PARAMETER.ADVANCED, DLLVersion)
+            End If
+            info.IsCommunicationSettingParameter = ((attr And &H1) <> 0)
+            info.IsCustomDispParameter = False
+            info.Flg_UpDate = (flgUpDate <> 0)
+            list.Add(info)
+        Next
+
+        result.paramInfo = list.ToArray()
+
+        ' 小数点位置(DPテーブル)とカスタム表示の印
+        Commit_ParameterDP(result, DLLVersion)
+        setCustomDispParameterFlag(result, DLLVersion)
+
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' パラメータDLLの内容からパターン(ステップ)データを生成する
+    ''' </summary>
+    ''' <param name="IsAllPattern">Trueなら最大パターン数まで全パターン、Falseなら指定／使用中のパターン</param>
+    ''' <param name="DLLVersion">DLLバージョン</param>
+    ''' <param name="cancel_skipcheck">Falseならスキップ対象のパラメータを除く</param>
+    ''' <param name="PatternNum">パターン番号の一覧(1～)。NothingならDLLの使用中パターン(PNO_PTN_USE)</param>
+    ''' <returns>パターンデータ</returns>
+    ''' <remarks>
+    ''' 運転情報・セグメントのキー名は一時データ、なければ編集中データの最初のパターンにあるものを
+    ''' 使い、値はDLLから(パターン番号、セグメント番号で)読む。セグメント数はDLLの使用セグメント数。
+    ''' </remarks>
+    Public Function GetParaDataDLLByStep(ByVal IsAllPattern As Boolean, ByVal DLLVersion As String, ByVal cancel_skipcheck As Boolean, ByVal PatternNum As List(Of Integer)) As L5A_MNG.IL5A_STP.L5A_DataStep
+        Dim result As New L5A_MNG.IL5A_STP.L5A_DataStep()
+
+        ' パターン番号
+        Dim maxPattern As Integer = 0
+        Dim usedCount As Integer = 0
+        Dim ptnUse() As Boolean = GetPTN_USE(DLLVersion, maxPattern, usedCount)
+        Dim ptnNoList As New List(Of Integer)
+        If IsAllPattern Then
+            For i As Integer = 1 To maxPattern
+                ptnNoList.Add(i)
+            Next
+        ElseIf Not IsNothing(PatternNum) Then
+            ptnNoList.AddRange(PatternNum)
+        Else
+            For i As Integer = 0 To ptnUse.Length - 1
+                If ptnUse(i) Then ptnNoList.Add(i + 1)
+            Next
+        End If
+
+        ' キー名のひな形
+        Dim template As L5A_MNG.IL5A_STP.PatternData = Nothing
+        For Each source As L5AData In New L5AData() {_L5ATempData, _L5AWorkData}
+            If IsNothing(source) OrElse IsNothing(source.StepData) OrElse IsNothing(source.StepData.PatternDatas) Then Continue For
+            For Each ptn As L5A_MNG.IL5A_STP.PatternData In source.StepData.PatternDatas
+                If Not IsNothing(ptn) Then
+                    template = ptn
+                    Exit For
+                End If
+            Next
+            If Not IsNothing(template) Then Exit For
+        Next
+
+        Dim statKeys() As L5A_MNG.IL5A_PAR.ParameterInfomation = Nothing
+        Dim segKeys() As L5A_MNG.IL5A_PAR.ParameterInfomation = Nothing
+        If Not IsNothing(template) Then
+            If Not IsNothing(template.PROG_STAT) Then statKeys = template.PROG_STAT.paramInfo
+            If Not IsNothing(template.PROG_SEG) AndAlso template.PROG_SEG.Length > 0 AndAlso Not IsNothing(template.PROG_SEG(0)) Then
+                segKeys = template.PROG_SEG(0).paramInfo
+            End If
+        End If
+
+        Dim pnameNo As Integer = 0
+        PAR_GetParameterNoByName("PNO_PTN_PNAME", pnameNo, DLLVersion)
+        Dim baseParameter As L5A_MNG.IL5A_STP.BaseParameter = pluginSTP.GetPTNBaseParameter(DLLVersion, L5A_MNG.IL5A_Host.DLLType.None)
+
+        Dim patterns As New List(Of L5A_MNG.IL5A_STP.PatternData)
+        For Each ptnNo As Integer In ptnNoList
+            Dim ptn As New L5A_MNG.IL5A_STP.PatternData
+            ptn.PTN_No = ptnNo
+            Dim pname As String = String.Empty
+            PTN_GetParameter(pnameNo, pname, DLLVersion, , ptnNo, 1)
+            ptn.PTN_PNAME = pname
+            If Not IsNothing(baseParameter) Then
+                ptn.BaseParameter = CType(baseParameter.Clone(), L5A_MNG.IL5A_STP.BaseParameter)
+            End If
+
+            ' 運転情報（セグメント番号1）
+            ptn.PROG_STAT = New L5A_MNG.IL5A_STP.DataSTAT
+            ptn.PROG_STAT.paramInfo = readPtnParamInfo(statKeys, DLLVersion, ptnNo, 1, cancel_skipcheck)
+
+            ' セグメント
+            Dim segCount As Integer = GetPTN_USE_SEG(DLLVersion, ptnNo)
+            If segCount < 0 Then segCount = 0
+            ReDim ptn.PROG_SEG(segCount - 1)
+            For segNo As Integer = 1 To segCount
+                ptn.PROG_SEG(segNo - 1) = New L5A_MNG.IL5A_STP.DataSEG
+                ptn.PROG_SEG(segNo - 1).paramInfo = readPtnParamInfo(segKeys, DLLVersion, ptnNo, segNo, cancel_skipcheck)
+            Next
+            patterns.Add(ptn)
+        Next
+
+        result.PatternDatas = patterns.ToArray()
+        result.PatternNum = New List(Of Integer)(ptnNoList)
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' キー名の一覧の各パラメータをパターン番号・セグメント番号でDLLから読む
+    ''' </summary>
+    ''' <returns>読めたパラメータ（keysがNothingならNothing）</returns>
+    Private Function readPtnParamInfo(ByVal keys() As L5A_MNG.IL5A_PAR.ParameterInfomation, ByVal DLLVersion As String, ByVal ptnNo As Integer, ByVal segNo As Integer, ByVal cancel_skipcheck As Boolean) As L5A_MNG.IL5A_PAR.ParameterInfomation()
+        If IsNothing(keys) Then
+            Return Nothing
+        End If
+        Dim list As New List(Of L5A_MNG.IL5A_PAR.ParameterInfomation)
+        For Each key As L5A_MNG.IL5A_PAR.ParameterInfomation In keys
+            If IsNothing(key) OrElse String.IsNullOrEmpty(key.paraKeyName) Then Continue For
+            Dim pno As Integer = 0
+            If Not PAR_GetParameterNoByName(key.paraKeyName, pno, DLLVersion) Then Continue For
+
+            Dim info As L5A_MNG.IL5A_PAR.ParameterInfomation = CType(key.Clone(), L5A_MNG.IL5A_PAR.ParameterInfomation)
+            info.paramNo = pno
+            If Not cancel_skipcheck AndAlso Not PAR_IsNotSkipPara(pno, info.ParaAttr, L5A_MNG.IL5A_Host.LEVL_PARAMETER.ADVANCED, DLLVersion) Then
+                Continue For
+            End If
+            Dim data As String = String.Empty
+            If PTN_GetParameter(pno, data, DLLVersion, , ptnNo, segNo) Then
+                info.ParaData = Trim(data)
+            End If
+            Dim paraType As Integer = 0
+            If PAR_GetType(pno, paraType, DLLVersion) Then
+                info.ParaType = CType(paraType, L5A_MNG.IL5A_Host.TE_PARA_TYPE)
+            End If
+            Dim dp As Integer = 0
+            If PTN_GetDPReal(pno, dp, DLLVersion, , ptnNo, segNo) Then
+                info.ParaDecimalPoint = dp
+            End If
+            list.Add(info)
+        Next
+        Return list.ToArray()
+    End Function
+
+    ''' <summary>
     ''' paramInfo内に指定されているパラメータ情報にてパラメータオブジェクトを取得する
     ''' </summary>
     ''' <param name="readParaInfo"></param>

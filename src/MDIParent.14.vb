@@ -383,6 +383,37 @@ Partial Public Class MDIParent
 		Return pluginLLP.PAR_GetDp(pno, dpType, DLLVersion, dllType)
 	End Function
 
+	''' <summary>
+	''' Dレジスタ範囲の取得. A parameter held in one register gives DRegFrom = DRegTo.
+	''' </summary>
+	Public Function PAR_DRegNo(ByVal pno As Integer, ByRef DRegFrom As Integer, ByRef DRegTo As Integer, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As IL5A_Host.DLLType = IL5A_Host.DLLType.None) As Boolean
+		setDebugDllVer(DLLVersion, dllType)
+		Return pluginLLP.PAR_DRegNo(pno, DRegFrom, DRegTo, DLLVersion, dllType)
+	End Function
+
+	Public Function PAR_GetArea(ByVal pno As Integer, ByRef area As IL5A_Host.TE_PARA_AREA, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As IL5A_Host.DLLType = IL5A_Host.DLLType.None) As Boolean
+		setDebugDllVer(DLLVersion, dllType)
+		Return pluginLLP.PAR_GetArea(pno, area, DLLVersion, dllType)
+	End Function
+
+	Public Function PAR_GetDPReal(ByVal pno As Integer, ByRef pDP As Integer, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As IL5A_Host.DLLType = IL5A_Host.DLLType.None) As Boolean
+		setDebugDllVer(DLLVersion, dllType)
+		Return pluginLLP.PAR_GetDPReal(pno, pDP, DLLVersion, dllType)
+	End Function
+
+	Public Function PAR_GetLimitValue(ByVal pno As Integer, ByRef pUpper As Double, ByRef pLower As Double, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As IL5A_Host.DLLType = IL5A_Host.DLLType.None) As Boolean Implements IL5A_Host.PAR_GetLimitValue
+		setDebugDllVer(DLLVersion, dllType)
+		Return pluginLLP.PAR_GetLimitValue(pno, pUpper, pLower, DLLVersion, dllType)
+	End Function
+
+	''' <summary>
+	''' 初期値の取得. initValue and length are left as they were when the plugin does not know pno.
+	''' </summary>
+	Public Sub PAR_GetInitValue(ByVal pno As Integer, ByRef initValue As String, ByRef length As Integer, Optional ByVal DLLVersion As String = "") Implements IL5A_Host.PAR_GetInitValue
+		setDebugDllVer(DLLVersion, IL5A_Host.DLLType.None)
+		pluginLLP.PAR_GetInitValue(pno, initValue, length, DLLVersion)
+	End Sub
+
 	Public Function PAR_GetDpSourceInfo(ByVal dpIndex As Integer, ByRef pno As Integer, ByRef DRegNo As Integer, ByRef dpType As IL5A_Host.TE_PARA_DP, ByRef src As Integer(), Optional ByVal DLLVersion As String = "") As Boolean Implements IL5A_Host.PAR_GetDpSourceInfo
 		setDebugDllVer(DLLVersion, IL5A_Host.DLLType.None)
 		Return pluginLLP.PAR_GetDpSourceInfo(dpIndex, pno, DRegNo, dpType, src, DLLVersion)

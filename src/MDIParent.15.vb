@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.String
 Imports System.IO
 Imports System.Xml.Serialization
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports PARA_VER_CheckType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.PARA_VER_CheckType, L5AStatus = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5AStatus, L5A_DataSystem = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5A_DataSystem
 
 Partial Public Class MDIParent
     Inherits System.Windows.Forms.Form
@@ -538,7 +538,7 @@ Partial Public Class MDIParent
             Return -1
         End If
 
-        result = LangList.FindIndex(Function(l) l.IsExsit)
+        result = LangList.FindIndex(Function(l) l.CultureInfo.LCID = Globalization.CultureInfo.InstalledUICulture.LCID)
         Return result
 
     End Function

@@ -157,6 +157,58 @@ Partial Public Class MDIParent
         End If
     End Sub
 
+    ''' <summary>
+    ''' 画面(メニュー)に表示するパラメータの一覧
+    ''' </summary>
+    ''' <param name="menuName">メニューのキー名</param>
+    ''' <param name="DisplayLevel">表示レベル</param>
+    ''' <param name="DLLVersion">DLLバージョン</param>
+    ''' <param name="cancel_skipcheck">Trueならスキップ対象も含める</param>
+    ''' <returns>キー名と属性。1つもなければNothing</returns>
+    Public Function GetAllParaInfoByScreen(ByVal menuName As String, ByVal DisplayLevel As IL5A_Host.LEVL_PARAMETER, Optional ByVal DLLVersion As String = "", Optional ByVal cancel_skipcheck As Boolean = False) As IL5A_PAR.ParameterInfomation()
+
+        Dim pInfo(0) As IL5A_PAR.ParameterInfomation
+        Dim sheetNo As Integer, menuIndex As Integer, paramNum As Integer, groupNum As Integer
+        Dim paramNo As Integer, dispAtr As Integer
+
+        If Not PAR_GetMenuInfoByName(menuName, sheetNo, menuIndex, paramNum, groupNum, paramNo, dispAtr, DLLVersion) Then
+            Return Nothing
+        End If
+
+        Dim i As Integer, j As Integer = 0
+        Dim ParaName As String = ""
+        Dim PNoOnScreen As Integer, PAttr As Integer
+
+        'グループごとに画面上の順でパラメータを取得する
+        Dim cnt As Integer = 1
+        For i = 1 To groupNum
+            While (PAR_GetParaInfoByScreen(sheetNo, menuIndex, i, DisplayLevel, cnt, PNoOnScreen, ParaName, PAttr, DLLVersion, cancel_skipcheck))
+                ReDim Preserve pInfo(j)
+                pInfo(j) = New L5A_MNG.IL5A_PAR.ParameterInfomation
+                pInfo(j).paraKeyName = ParaName
+                pInfo(j).ParaAttr = PAttr
+                cnt = cnt + 1
+                j = j + 1
+            End While
+            cnt = 1
+        Next
+
+        If IsNothing(pInfo(0)) Then
+            Return Nothing
+        End If
+        Return pInfo
+
+    End Function
+
+    ''' <summary>
+    ''' ツールに表示するパラメータか
+    ''' </summary>
+    ''' <param name="PAttr">パラメータの属性</param>
+    ''' <returns>属性のbit1(ツール非表示)が立っていなければTrue</returns>
+    Private Function IsDisplayToolParameter(ByVal PAttr As Integer) As Boolean
+        Return (PAttr And &H2) = 0
+    End Function
+
     Public Function GetAllParaInfoByScreenByPTN(ByVal menuName As String, ByVal DisplayLevel As IL5A_Host.LEVL_PARAMETER, Optional ByVal DLLVersion As String = "", Optional ByVal cancel_skipcheck As Boolean = False) As IL5A_PAR.ParameterInfomation() Implements IL5A_Host.GetAllParaInfoByScreenByPTN
 
         Dim pInfo(0) As IL5A_PAR.ParameterInfomation
@@ -698,7 +750,7 @@ Partial Public Class MDIParent
 
 #End Region
 
-    Public Function GetPTN_USE(ByVal DLLVersion As String, Optional ByRef maxPattern As Integer = 0, Optional ByRef patternCount As Integer = 0) As Boolean()
+    Public Function GetPTN_USE(ByVal DLLVersion As String, Optional ByRef maxPattern As Integer = 0, Optional ByRef patternCount As Integer = 0) As Boolean() Implements IL5A_Host.GetPTN_USE
 
 
         Dim userno As Integer = 0

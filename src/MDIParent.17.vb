@@ -109,7 +109,7 @@ Partial Public Class MDIParent
         ' If the reload fails, the function ends and returns False.
         If FlgUpdate = True Then
             '********パラメータは既に更新されています。再度データ読込み********
-            If UpdateData() = False Then Exit Function
+            If UpdateData(False, False, String.Empty, False, False, False) = False Then Exit Function
 
         End If
 
@@ -261,7 +261,7 @@ Partial Public Class MDIParent
         toolSeg = pluginSTP.GetSegmentData(tempVer)
 
         '更新して今のDTM内容を確定（表示中のデータを更新）
-        If UpdateData() = False Then Exit Sub
+        If UpdateData(False, False, String.Empty, False, False, False) = False Then Exit Sub
 
         '全すべてのパターンファイルを保存先選択
         Dim path() As String = Nothing
@@ -314,7 +314,7 @@ Partial Public Class MDIParent
             ' case.
             If FileNo <> 0 Then
                 'パラメータ更新
-                If UpdateData() = False Then Exit Sub
+                If UpdateData(False, False, String.Empty, False, False, False) = False Then Exit Sub
                 '詳細設定パラメータの出力制御
                 pluginSTP.PRINT_LEVL_PARA = _l5aProperty.LEVL_PARAMETER
                 'パターンCSV取得
@@ -422,7 +422,7 @@ Partial Public Class MDIParent
         Try
 
             '更新して今のDTM内容を確定（表示中のデータを更新）
-            If UpdateData() = False Then Exit Sub
+            If UpdateData(False, False, String.Empty, False, False, False) = False Then Exit Sub
 
             'PAC通信での下記の処理
             If Me.CheckSaveDataBeforeCommunication(CommunicationDialog.CommunicationDialogType.ReadPtnFile) = False Then
@@ -473,14 +473,14 @@ Partial Public Class MDIParent
 
             '製品ランゲージID指定
             'DLLのタイプをSeriesByModel（モデルから言語DLLを求める）より求める
-            Dim dtype As L5A_MNG.IL5A_Host.DLLType = Me.GetDllType()
+            Dim dtype As L5A_MNG.IL5A_Host.DLLType = Me.GetDllType(L5A_MNG.IL5A_Host.DLLType.None)
             'DLLタイプを指定してその最新バージョンを返す
             Dim version As String = Me.GetLatestPARA_VER(dtype)
             'パラメータDLLの言語ID設定
             Me.SetPARDLL_LangguageID(dtype, version)
 
             'Systemdataチェック
-            If SystemdataCheckPROG(_L5ATempData.StepData.PatternDatas(0).BaseParameter, L5A_MNG.IL5A_Host.L5A_DataSystem.SystemdataCheckType.AllCheckPNO_SYS_CHK_SLOW) = False Then
+            If SystemdataCheckPROG(_L5ATempData.StepData.PatternDatas(0).BaseParameter, L5A_MNG.IL5A_Host.L5A_DataSystem.SystemdataCheckType.AllCheckPNO_SYS_CHK_SLOW, False) = False Then
                 Exit Sub
             End If
 

@@ -116,7 +116,7 @@ Partial Public Class MDIParent
                 SelectFileListName = System.IO.Path.GetDirectoryName(strUsePtnFileList(0))
 
                 '読込み起動
-                ProgressBar_Start(500, MDIParent.ProgressMode.FileOpen, SelectFileListName, CInt(500 / (_L5ATempData.StepData.PatternDatas.Count * 2 + _L5AWorkData.StepData.PatternDatas.Count * 4 + 5)))
+                ProgressBar_Start(500, LL50A.MDIParent.ProgressMode.FileOpen, SelectFileListName, CInt(500 / (_L5ATempData.StepData.PatternDatas.Count * 2 + _L5AWorkData.StepData.PatternDatas.Count * 4 + 5)))
                 'テンポラリデータ内の変更チェックボックスがチェックされていないすべてのパターンデータを削除
                 For j As Integer = 0 To _L5ATempData.StepData.PatternDatas.Count - 1
                     ' ChangePTN_USE is indexed by pattern number minus one, so PTN001 is entry 0.
@@ -129,8 +129,8 @@ Partial Public Class MDIParent
                 Next
 
                 For j As Integer = 0 To _L5AWorkData.StepData.PatternDatas.Count - 1
-                    ' The third argument is True only on the first pass.
-                    DeletePattern(j, False, j = 0)
+                    ' Pattern numbers are 1-based, hence j + 1. The third argument is True only on the first pass.
+                    DeletePattern(j + 1, False, j = 0)
                 Next
 
                 ProgressBar_Reflesh()
@@ -551,6 +551,27 @@ Partial Public Class MDIParent
     End Sub
     Public Function CheckOnePatternSegNum(ByVal type As IL5A_STP.SegCheckType, ByVal setSegNum As Integer, Optional ByVal iPtnNo As Integer = 1, Optional ByVal iInsertSegNum As Integer = 0, Optional ByVal tempMaxPtn As Integer = 0) As Boolean Implements IL5A_Host.CheckOnePatternSegNum
         Return pluginSTP.CheckOnePatternSegNum(type, setSegNum, iPtnNo, iInsertSegNum, tempMaxPtn)
+    End Function
+
+    ''' <summary>
+    ''' セグメント数の最大チェック
+    ''' </summary>
+    ''' <param name="type">チェックする最大数の種類</param>
+    ''' <param name="iPtnNo">パターン番号</param>
+    ''' <param name="maxSegNum">最大セグメント数</param>
+    ''' <param name="setSegNum">設定するセグメント数</param>
+    ''' <param name="iInsertSegNum">追加するセグメント数</param>
+    ''' <returns>最大以内ならTrue。超えた場合はメッセージを表示してFalse</returns>
+    Public Function CheckOneSegNum(ByVal type As MaxSegCheckType, ByVal iPtnNo As Integer, ByVal maxSegNum As Integer, ByVal setSegNum As Integer, ByVal iInsertSegNum As Integer) As Boolean
+        Select Case type
+            Case MaxSegCheckType.PRG_SEG_MAX
+                ' The total with the inserted segments may reach the maximum but not exceed it.
+                If setSegNum + iInsertSegNum > maxSegNum Then
+                    Me.NeptuneMsgBox(My.Resources.MSG_N_SYS_PROG_CHECK_NG, MsgBoxStyle.Exclamation)
+                    Return False
+                End If
+        End Select
+        Return True
     End Function
 
 #End Region

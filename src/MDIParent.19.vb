@@ -609,5 +609,81 @@ Partial Public Class MDIParent
 
         Return dinfo
     End Function
+
+    ''' <summary>
+    ''' 分類名(3階層)が同じグループの位置
+    ''' </summary>
+    ''' <returns>グループの位置。なければ-1</returns>
+    Private Function existGroup(ByVal className1 As String, ByVal className2 As String, ByVal className3 As String, ByVal dinfo() As jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.DRegisterMapInfo) As Integer
+        If IsNothing(dinfo) Then
+            Return -1
+        End If
+        For i As Integer = 0 To dinfo.Length - 1
+            If IsNothing(dinfo(i).ClassName) OrElse dinfo(i).ClassName.Length < 3 Then Continue For
+            ' String.Equals is used so that the unset names of the preallocated entry never match.
+            If String.Equals(dinfo(i).ClassName(0), className1) AndAlso _
+               String.Equals(dinfo(i).ClassName(1), className2) AndAlso _
+               String.Equals(dinfo(i).ClassName(2), className3) Then
+                Return i
+            End If
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>
+    ''' リソース項目の文字列から値の部分を取り出す
+    ''' </summary>
+    ''' <param name="data">項目の文字列</param>
+    ''' <returns>前後の空白・改行・NULを除いた文字列。空なら"0"</returns>
+    Private Function GetStringData(ByVal data As String) As String
+        If IsNothing(data) Then
+            Return "0"
+        End If
+        Dim result As String = data.Trim(New Char() {" "c, ControlChars.Tab, ControlChars.Cr, ControlChars.Lf, ControlChars.NullChar})
+        If String.IsNullOrEmpty(result) Then
+            Return "0"
+        End If
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' Dレジスタマップ情報を分類名の順に並べる
+    ''' </summary>
+    ''' <param name="dinfo">マップ情報</param>
+    ''' <remarks>
+    ''' 同じ分類名の項目が隣り合うように、第1・第2階層の分類名が最初に現れた順で並べる
+    ''' (同じ分類の中ではリソースの順のまま)。ツリーは分類名が変わったところで節を作るため。
+    ''' </remarks>
+    Private Sub sortDRegisterMapInfo(ByRef dinfo() As jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.DRegisterMapInfo)
+        If IsNothing(dinfo) OrElse dinfo.Length <= 1 Then
+            Exit Sub
+        End If
+
+        Dim order1 As New List(Of String)
+        Dim order2 As New List(Of String)
+        For i As Integer = 0 To dinfo.Length - 1
+            Dim name1 As String = String.Empty
+            Dim name2 As String = String.Empty
+            If Not IsNothing(dinfo(i).ClassName) Then
+                name1 = dinfo(i).ClassName(0) & ""
+                name2 = name1 & "|" & dinfo(i).ClassName(1)
+            End If
+            If Not order1.Contains(name1) Then order1.Add(name1)
+            If Not order2.Contains(name2) Then order2.Add(name2)
+        Next
+
+        Dim keys(dinfo.Length - 1) As Long
+        For i As Integer = 0 To dinfo.Length - 1
+            Dim name1 As String = String.Empty
+            Dim name2 As String = String.Empty
+            If Not IsNothing(dinfo(i).ClassName) Then
+                name1 = dinfo(i).ClassName(0) & ""
+                name2 = name1 & "|" & dinfo(i).ClassName(1)
+            End If
+            ' First-level order, then second-level order, then the original position.
+            keys(i) = (CLng(order1.IndexOf(name1)) * dinfo.Length + order2.IndexOf(name2)) * dinfo.Length + i
+        Next
+        Array.Sort(keys, dinfo)
+    End Sub
 #End Region
 End Class

@@ -1,14 +1,47 @@
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_PAR
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_LAD
+Imports DLLType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.DLLType, ErrorList = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.ErrorList, ModelDLLReference = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.ModelDLLReference, L5A_DataSystem = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5A_DataSystem
+Imports PatternSelectData = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP.PatternSelectData, L5A_DataStep = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP.L5A_DataStep
+Imports ParameterInfomation = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_PAR.ParameterInfomation, SystemDataInformation = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_PAR.SystemDataInformation
+'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_LAD
 
 Partial Public Class MDIParent
     Inherits System.Windows.Forms.Form
     Implements IL5A_Host
 
 #Region " PlugIn "
+    ''' <summary>
+    ''' パラメータグループ印刷要求（PAR）
+    ''' </summary>
+    ''' <param name="groupName">PAR側で表示中のグループ（初期選択）</param>
+    ''' <remarks>印刷対象はパラメータのみ。ダイアログで押された印刷/プレビューで開始する。</remarks>
+    Private Sub PrintParameterGroup(ByVal groupName As String)
+        ' データがなければExit
+        If _l5aStatus.HasSystemdata = False Then
+            Exit Sub
+        End If
+
+        ' データ整合チェック
+        If Me.UpdateData(False, False, String.Empty, False, True, False) = False Then
+            Exit Sub
+        End If
+
+        ' Cancel leaves both buttons of the group dialog visible, so the user chooses there.
+        Dim printDialogResult As PrintSelectionDialog.PrintDialogResults = PrintSelectionDialog.PrintDialogResults.Cancel
+        Dim printGroupList As New List(Of ParameterInfomation)
+        If ShowPrintParameterGroup(groupName, printDialogResult, printGroupList) <> DialogResult.OK Then
+            Exit Sub
+        End If
+        If printGroupList.Count <= 0 Then
+            Exit Sub
+        End If
+
+        _printGroup = printGroupList
+        _selectPrintPattern = New List(Of Boolean)
+        PrintInitialize = True
+        _printSelection = printMode.Parameter
+
+        printStart(printDialogResult)
+    End Sub
 #End Region
 
 #Region " Controls "
@@ -119,6 +152,52 @@ Partial Public Class MDIParent
 #Region " Print "
 
 #Region " private Method "
+    ''' <summary>
+    ''' CSVの1項目に変換する
+    ''' </summary>
+    ''' <param name="StringData">項目の文字列</param>
+    ''' <returns>区切り文字・引用符・空白を含む場合は""で囲み、値の中の"を""にした文字列</returns>
+    ''' <remarks>ErrorListDialogのCSV出力と同じ規則。Nothingは空文字として扱う。</remarks>
+    Private Function ConvertCSV(ByVal StringData As String) As String
+        If StringData Is Nothing Then
+            Return String.Empty
+        End If
+        Dim CSVDelimiters As Char() = {""""c, ControlChars.Cr, ControlChars.Lf, ","c, " "c, "　"c}
+        If StringData.IndexOfAny(CSVDelimiters) > -1 OrElse _
+           StringData.StartsWith(ControlChars.Tab) OrElse StringData.EndsWith(ControlChars.Tab) Then
+            ' 値の中の " を "" に置き換える
+            Return """" + Replace(StringData, """", """""") + """"
+        End If
+        Return StringData
+    End Function
+
+    ''' <summary>
+    ''' 印刷用システムデータ情報の取得
+    ''' </summary>
+    ''' <returns>項目名とデータの組（ユニット種別・制御モジュール・本体ver・ソフトver）</returns>
+    ''' <remarks>シンプルCSVヘッダと同じ項目。制御モジュールはヘッダと同じシリーズでは出さない。</remarks>
+    Private Function GetPrintSystemInfo() As SystemDataInformation()
+        Dim systemData As L5A_DataSystem = _L5AWorkData.SystemData
+        Dim result As New List(Of SystemDataInformation)
+
+        'ユニット種別
+        result.Add(New SystemDataInformation With {.Name = getRemovePrintHedderSpace(My.Resources.PRINT_HEADER_TYPE), .Data = GetMSCodeString(systemData)})
+
+        '制御モジュール
+        Dim isNotDisplayCTLMDList As Integer() = New Integer() {1, 4, 2, 5, 7, 8, 9}
+        If Not isNotDisplayCTLMDList.Contains(_l5aProperty.SelectedDLLSeries) Then
+            result.Add(New SystemDataInformation With {.Name = getRemovePrintHedderSpace(My.Resources.PRINT_HEADER_MODE), .Data = GetCTLMDString(systemData)})
+        End If
+
+        '本体ver
+        result.Add(New SystemDataInformation With {.Name = getRemovePrintHedderSpace(My.Resources.PRINT_HEADER_UNIT_VER), .Data = systemData.SYS_HVER})
+
+        'ソフトver
+        result.Add(New SystemDataInformation With {.Name = getRemovePrintHedderSpace(My.Resources.PRINT_HEADER_PARAM_VER), .Data = systemData.PARA_VER})
+
+        Return result.ToArray()
+    End Function
+
     ''' <summary>
     ''' シンプルCSVファイル情報の処理
     ''' </summary>
@@ -549,6 +628,75 @@ Partial Public Class MDIParent
 #Region " PrintSelectionFrom "
 
 #Region " private Method "
+    ''' <summary>
+    ''' 印刷するパラメータグループの選択ダイアログ
+    ''' </summary>
+    ''' <param name="groupName">初期選択するグループ（空文字は全グループ）</param>
+    ''' <param name="printDialogResult">印刷/プレビューの指定。OK時はダイアログで押されたボタン</param>
+    ''' <param name="printList">OK時にチェックされたグループ</param>
+    ''' <returns>ダイアログの結果</returns>
+    Private Function ShowPrintParameterGroup(ByVal groupName As String, ByRef printDialogResult As PrintSelectionDialog.PrintDialogResults, ByRef printList As List(Of ParameterInfomation)) As DialogResult
+        Dim dialog As New ParameterGroupListForm
+        dialog.PrintableMenuList = getPrintableParametermenuList(groupName)
+        dialog.PrintMode = printDialogResult
+
+        Dim result As DialogResult = dialog.ShowDialog(Me)
+        If result = Windows.Forms.DialogResult.OK Then
+            printDialogResult = dialog.PrintMode
+            printList = dialog.PrintList
+        End If
+        dialog.Dispose()
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' 印刷可能なパラメータメニュー（グループ）一覧
+    ''' </summary>
+    ''' <param name="groupName">選択状態にするメニューのキー名（空文字は全メニュー）</param>
+    ''' <returns>メニューごとのパラメータ情報（マーク・名称・キー名・データ・表示グループ・選択）</returns>
+    ''' <remarks>
+    ''' メニューはパラメータDLLのリソースにあるPNO_MENU_キーをその順で並べる。ParaAttrは
+    ''' メニューの表示属性。現在の表示レベルで表示するパラメータがないメニューはIsSkip。
+    ''' </remarks>
+    Private Function getPrintableParametermenuList(ByVal groupName As String) As List(Of ParameterInfomation)
+        Dim result As New List(Of ParameterInfomation)
+        Dim DLLVersion As String = _L5AWorkData.SystemData.PARA_VER
+        Dim nept As IL5A_Host.NeptuneResource = GetALLRegister(DLLVersion)
+        If IsNothing(nept) OrElse IsNothing(nept.Items) Then
+            Return result
+        End If
+
+        For Each item As IL5A_Host.NeptuneResource In nept.Items
+            If IsNothing(item.KeyName) OrElse Not item.KeyName.StartsWith("PNO_MENU_") Then
+                Continue For
+            End If
+
+            Dim sheetNo, menuIndex, paramNum, groupNum, paramNo, dispAtr As Integer
+            If Not PAR_GetMenuInfoByName(item.KeyName, sheetNo, menuIndex, paramNum, groupNum, paramNo, dispAtr, DLLVersion) Then
+                Continue For
+            End If
+
+            Dim pno As Integer = 0
+            Dim data As String = String.Empty
+            If PAR_GetParameterNoByName(item.KeyName, pno, DLLVersion) Then
+                PAR_GetParameter(pno, data, DLLVersion)
+            End If
+
+            Dim menu As New ParameterInfomation
+            menu.paraKeyName = item.KeyName
+            menu.paramNo = pno
+            menu.ParaMark = item.Mark
+            menu.ParaDispName = item.Name
+            menu.ParaData = Trim(data)
+            menu.ParaAttr = dispAtr
+            menu.IsSkip = IsNothing(GetAllParaInfoByScreen(item.KeyName, CType(_l5aProperty.LEVL_PARAMETER, IL5A_Host.LEVL_PARAMETER), DLLVersion))
+            menu.Flg_UpDate = String.IsNullOrEmpty(groupName) OrElse item.KeyName.Equals(groupName)
+            result.Add(menu)
+        Next
+
+        Return result
+    End Function
+
     Private Function ShowDialogPrintSelectionForm() As PrintSelectionDialog.PrintDialogResults
         Dim dialog As New PrintSelectionDialog
         dialog.L5A_DataSystem = _L5AWorkData.SystemData

@@ -396,6 +396,126 @@ Partial Public Class MDIParent
 
     End Function
 
+    ''' <summary>
+    ''' 通信ダイアログの送信待ち要求を取り消す
+    ''' </summary>
+    ''' <remarks>
+    ''' Requests an earlier dialog left in the queue are not sent; each still ends with a COMM_ERR
+    ''' result.
+    ''' </remarks>
+    Private Sub requestSkipComminication()
+        Dim req As New IL5A_Host.uCommRequest
+        req.SourceId = CInt(IL5A_Host.CommSourceIDType.CommDialog)
+        req.SourceId_Kbn = -1
+        req.Address = ""
+        req.priority = 0
+        req.FuncCode = Communication.RSSEQ_REQ_REMOVE
+        Dim result As Boolean = False
+        Communication_Request(req, result)
+    End Sub
+
+    ''' <summary>
+    ''' 通信ダイアログがOKで閉じた後の処理
+    ''' </summary>
+    ''' <remarks>
+    ''' アップロードは一時データを作業データにし、通信比較は比較結果を表示し、システムデータの
+    ''' アップロードはシステムデータ画面へ渡し、モニタはモニタ画面を開く。ダウンロード、削除、
+    ''' 初期化はダイアログの中で完了しているため、ここでは何もしない。
+    ''' </remarks>
+    Private Sub showCommunicationDialog_OKSub(ByVal CommunicationDialogType As CommunicationDialog.CommunicationDialogType)
+        Select Case CommunicationDialogType
+            Case CommunicationDialog.CommunicationDialogType.Upload_All, _
+                CommunicationDialog.CommunicationDialogType.Upload_Parameter, _
+                CommunicationDialog.CommunicationDialogType.Upload_Ladder, _
+                CommunicationDialog.CommunicationDialogType.Upload_Pattern, _
+                CommunicationDialog.CommunicationDialogType.Upload_Pattern_One
+
+                '-----------------------------------------------------------
+                'アップロードしたデータ（一時データ）を作業データにする。手順はファイルを開く時と同じ
+                Me.SetDLLTypeByModel(_L5ATempData.SystemData.GetModel, _L5ATempData.SystemData.GetSYS_TYPE1, False)
+                SetDLLTypeByType(pluginLLP.TmpDLLType, True)
+                DeleteDLLType(False)
+
+                CommitParameterDataToDLL(True)
+                CommitPattrnDataToDLL()
+
+                _L5ATempData.LadderData.InitializeConstRegistInfo(Me, _L5ATempData.SystemData.PARA_VER, False, CType(-1, IL5A_Host.DLLType))
+                pluginLAD.Host = Me
+                pluginLAD.WriteParameterData(_L5ATempData.LadderData, _L5ATempData.SystemData.PARA_VER)
+                _L5ATempData.LadderData.MaxStepCnt = IL5A_LAD.L5A_DataLadder.GetMaxStepCount(Me, _L5ATempData.SystemData.PARA_VER)
+
+                ' What was uploaded is not in any file yet, so it counts as modified.
+                Select Case CommunicationDialogType
+                    Case CommunicationDialog.CommunicationDialogType.Upload_All
+                        _L5ATempData.ParameterData.Modified = True
+                        _L5ATempData.LadderData.Modified = True
+                        _L5ATempData.StepData.Modified = True
+                        ' A full upload is new data: the next save asks for a file name.
+                        _l5aStatus.FilePath = String.Empty
+                    Case CommunicationDialog.CommunicationDialogType.Upload_Parameter
+                        _L5ATempData.ParameterData.Modified = True
+                    Case CommunicationDialog.CommunicationDialogType.Upload_Ladder
+                        _L5ATempData.LadderData.Modified = True
+                    Case Else
+                        _L5ATempData.StepData.Modified = True
+                End Select
+
+                _L5AWorkData = CType(_L5ATempData.Clone(), L5AData)
+                _L5ATempData = Nothing
+                _l5aStatus.HasSystemdata = True
+
+                SynchronizeParameterDLL()
+                SynchronizeParameterDLLbyStep()
+
+                RefleshTitleBar()
+                GetRegisterInformation(GetDllType(CType(-1, IL5A_Host.DLLType)), _L5AWorkData.SystemData.PARA_VER, False)
+                AddSubWindow(IL5A_Host.TypeSubWindow.SubWindowFile, _subwinFileWindow, False)
+                If (Not IsNothing(_subwinFileWindow)) Then
+                    _subwinFileWindow.LADDER_USE = _L5AWorkData.SystemData.LADDER_USE
+                    _subwinFileWindow.RefleshWindow()
+                End If
+
+                _l5aProperty.PreviousMSTYPE = _L5AWorkData.SystemData.SYS_MSTYPE
+                _l5aProperty.Save()
+
+                'ラダー側に最新のL5A_Statusを通知する。
+                pluginLAD.L5AStatus = _l5aStatus
+                'DLLデータが変わったことを全て通知する
+                ChangeNotificationParamater(IL5A_Host.INITIALIZE_PROGDATA_TYPE.ALL)
+
+            Case CommunicationDialog.CommunicationDialogType.Compare_Parameter
+                DataCompare(CompareType.Parameter_Communication)
+
+            Case CommunicationDialog.CommunicationDialogType.Compare_Ladder
+                DataCompare(CompareType.Ladder_Communication)
+
+            Case CommunicationDialog.CommunicationDialogType.Compare_LadderConst
+                DataCompare(CompareType.LadderConst_Communication)
+
+            Case CommunicationDialog.CommunicationDialogType.Compare_Pattern
+                ' The uploaded pattern holds raw integers; they get their decimal points first.
+                SetDPDataTempData_CommCompare()
+                DataCompare(CompareType.Pattern_Communication)
+
+            Case CommunicationDialog.CommunicationDialogType.Upload_Systemdata
+                ' システムデータ画面はこの値から画面を作り直す
+                If Not IsNothing(_systemDataForm) Then
+                    _systemDataForm.Neptune_L5ADataSystem = _neptune_l5adatasystem
+                End If
+
+            Case CommunicationDialog.CommunicationDialogType.Monitor_Register
+                ShowRegisterMonitorForm(Me, EventArgs.Empty, _sys_model, _mscode1)
+
+            Case CommunicationDialog.CommunicationDialogType.Monitor_Tuning
+                ShowTuningForm(Me, EventArgs.Empty, _sys_model, _mscode1)
+
+            Case CommunicationDialog.CommunicationDialogType.Monitor_Ladder
+                ' The ladder read from the device is monitored with the device's PARA_VER.
+                ShowLadderMonitorForm(_L5ATempData.LadderData, _CommUtil.USE_PARA_VER)
+
+        End Select
+    End Sub
+
     Private Sub SetCompareToolSelectPtnNo(ByVal SelectPtnNo As Integer)
         _compareToolSelectPtnNo = SelectPtnNo
     End Sub
@@ -499,6 +619,18 @@ Partial Public Class MDIParent
         End If
     End Sub
 
+    ''' <summary>
+    ''' JCパラメータの検索条件（Array.FindIndex用）
+    ''' </summary>
+    ''' <param name="paraInfo">セグメントのパラメータ情報</param>
+    ''' <returns>キー名がPNO_SEG_JCならTrue</returns>
+    Private Function p(ByVal paraInfo As IL5A_PAR.ParameterInfomation) As Boolean
+        If IsNothing(paraInfo) Then
+            Return False
+        End If
+        Return "PNO_SEG_JC".Equals(paraInfo.paraKeyName)
+    End Function
+
     Private Sub ShowCustomSettingForm(ByVal sender As Object, ByVal e As EventArgs)
 
         If IsNothing(pluginPAR) = True Then Exit Sub
@@ -532,6 +664,27 @@ Partial Public Class MDIParent
 
         pluginPAR.ShowCustom(index)
 
+    End Sub
+
+    ''' <summary>
+    ''' ラダー(LAD)へ言語の属性を通知する
+    ''' </summary>
+    ''' <remarks>
+    ''' 言語リストから現在の言語(LCID)の項目を渡す。リストにない言語ならNothing。
+    ''' </remarks>
+    Private Sub setL5ALAD_LanguageProperty()
+        If IsNothing(pluginLAD) Then Exit Sub
+
+        Dim languageProperty As LanguageList = Nothing
+        If Not IsNothing(_languageList) Then
+            For Each item As LanguageList In _languageList
+                If item.CultureInfo.LCID = _l5aProperty.Language Then
+                    languageProperty = item
+                    Exit For
+                End If
+            Next
+        End If
+        pluginLAD.LanguageProperty = languageProperty
     End Sub
 
     Private Sub ShowLadderForm(ByVal sender As Object, ByVal e As EventArgs)

@@ -2,8 +2,8 @@ Imports System.IO
 Imports System.Runtime.InteropServices
 Imports System.Text.Encoding
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_LAD
+Imports DLLType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.DLLType, TypeSubWindow = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.TypeSubWindow, TS_PARAMETER_TABLE = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.TS_PARAMETER_TABLE, ModelDLLReference = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.ModelDLLReference, L5A_DataSystem = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5A_DataSystem
+Imports L5A_DataLadder = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_LAD.L5A_DataLadder
 
 Partial Public Class MDIParent
     Inherits System.Windows.Forms.Form
@@ -270,6 +270,43 @@ Partial Public Class MDIParent
 
         RefleshTitleBar()
         Return True
+
+    End Function
+
+    ''' <summary>
+    ''' ファイルを読込み一時データにする
+    ''' </summary>
+    ''' <param name="Path">開くファイル。空ならファイルを開くダイアログで選び、選んだパスを返す</param>
+    ''' <param name="compareMode">比較の種類。PTN3/PTN5ファイルを選ぶとPattern_File_Kobetuになる</param>
+    ''' <returns>_L5ATempDataにデータを読込めたときTrue</returns>
+    ''' <remarks>個別パターンファイルはパターン1として一時データのステップ情報に読込む。</remarks>
+    Private Function dataOpenSub(ByRef Path As String, ByRef compareMode As CompareType) As Boolean
+
+        ' パスの指定がなければ開くダイアログ
+        If String.IsNullOrEmpty(Path) Then
+            If Not OpenFileDialog(Path, String.Empty, compareMode) Then
+                Return False
+            End If
+        End If
+
+        If compareMode = CompareType.Pattern_File_Kobetu Then
+            '個別パターンファイル
+            Dim ErrList As New IL5A_Host.ErrorList()
+            _L5ATempData = New L5AData
+            _L5ATempData.SystemData.PARA_VER = _L5AWorkData.SystemData.PARA_VER
+            _L5ATempData.StepData.PatternNum.Clear()
+            _L5ATempData.StepData.PatternDatas = Nothing
+            If _L5ATempData.StepData.LoadPattern(New String() {Path}, New Integer() {1}, Me, _L5AWorkData.SystemData.PARA_VER, ErrList) = False _
+                OrElse IsNothing(_L5ATempData.StepData.PatternDatas) OrElse IsNothing(_L5ATempData.StepData.PatternDatas(0)) Then
+                NeptuneMsgBox(My.Resources.MSG_E_PTN_READ, MsgBoxStyle.Exclamation)
+                _L5ATempData = Nothing
+                Return False
+            End If
+            Return True
+        End If
+
+        ' ユーザファイル
+        Return FileRead(Path)
 
     End Function
 

@@ -134,6 +134,69 @@ Partial Public Class MDIParent
     End Sub
 
     ''' <summary>
+    ''' パラメータの比較
+    ''' </summary>
+    ''' <param name="errList">不一致のリスト（No, 名称, マーク, 編集中データ, 比較データ）</param>
+    ''' <param name="dataType">不一致があればDataCompare</param>
+    ''' <param name="compareType">比較の種類（ファイル/通信）</param>
+    ''' <returns>全て一致していればTrue</returns>
+    ''' <remarks>
+    ''' キー名で対応をとり、両方にあるパラメータだけを比べる。前後の空白は無視し、両方数値なら
+    ''' 数値として比べる（"1.0"と"1"は一致）。
+    ''' </remarks>
+    Private Function dataCompare_Parameter(ByRef errList As L5A_MNG.IL5A_Host.ErrorList, ByRef dataType As L5A_MNG.IL5A_Host.ErrListDataType, ByVal compareType As CompareType) As Boolean
+        Dim ret As Boolean = True
+        Dim workInfo() As L5A_MNG.IL5A_PAR.ParameterInfomation = _L5AWorkData.ParameterData.paramInfo
+        Dim tempInfo() As L5A_MNG.IL5A_PAR.ParameterInfomation = _L5ATempData.ParameterData.paramInfo
+        If IsNothing(workInfo) Or IsNothing(tempInfo) Then
+            Return ret
+        End If
+
+        Dim tempTable As New Dictionary(Of String, L5A_MNG.IL5A_PAR.ParameterInfomation)
+        For Each item As L5A_MNG.IL5A_PAR.ParameterInfomation In tempInfo
+            If Not IsNothing(item) AndAlso Not IsNothing(item.paraKeyName) AndAlso Not tempTable.ContainsKey(item.paraKeyName) Then
+                tempTable.Add(item.paraKeyName, item)
+            End If
+        Next
+
+        For Each work As L5A_MNG.IL5A_PAR.ParameterInfomation In workInfo
+            If IsNothing(work) OrElse IsNothing(work.paraKeyName) OrElse Not tempTable.ContainsKey(work.paraKeyName) Then
+                Continue For
+            End If
+            Dim temp As L5A_MNG.IL5A_PAR.ParameterInfomation = tempTable(work.paraKeyName)
+            Dim workData As String = Trim(work.ParaData)
+            Dim tempData As String = Trim(temp.ParaData)
+
+            Dim isEqual As Boolean = workData.Equals(tempData)
+            If Not isEqual AndAlso work.ParaType <> L5A_MNG.IL5A_Host.TE_PARA_TYPE.PARAM_FORMAT_ASCII _
+                AndAlso IsNumeric(workData) AndAlso IsNumeric(tempData) Then
+                isEqual = (CDbl(workData) = CDbl(tempData))
+            End If
+            If isEqual Then
+                Continue For
+            End If
+
+            Dim strAry(4) As String
+            If IsNothing(errList.Items) Then
+                strAry(0) = "1"
+            Else
+                strAry(0) = (errList.Items.Count + 1).ToString
+            End If
+            strAry(1) = If(String.IsNullOrEmpty(work.ParaDispName), work.paraKeyName, work.ParaDispName)
+            strAry(2) = work.ParaMark
+            strAry(3) = workData
+            strAry(4) = tempData
+            errList.Add(strAry)
+            ret = False
+        Next
+
+        If Not ret Then
+            dataType = L5A_MNG.IL5A_Host.ErrListDataType.DataCompare
+        End If
+        Return ret
+    End Function
+
+    ''' <summary>
     ''' LIMITチェック
     ''' </summary>
     ''' <param name="CompareType"></param>
@@ -144,7 +207,7 @@ Partial Public Class MDIParent
         Dim IsEnableCheck As Boolean = True
         ' Individual pattern files skip the system data check entirely, so they can be compared
         ' whatever their model.
-        If CompareType = MDIParent.CompareType.Pattern_File_Kobetu Then
+        If CompareType = LL50A.MDIParent.CompareType.Pattern_File_Kobetu Then
             Return IsEnableCheck
         End If
 

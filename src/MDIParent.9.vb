@@ -172,6 +172,58 @@ Partial Public Class MDIParent
         Return result
     End Function
 
+    ''' <summary>
+    ''' 通信ダイアログからの通信要求
+    ''' </summary>
+    Private Sub MDIParent_CommnunicationDialog_CommRequest(ByVal CommRequest As IL5A_Host.uCommRequest, ByRef result As Boolean)
+        RequestCommunication(CommRequest, result)
+    End Sub
+
+    ''' <summary>
+    ''' ラダーモニタ（プラグインLAD）からの通信要求
+    ''' </summary>
+    Private Sub pluginLAD_CommRequest(ByVal CommRequest As IL5A_Host.uCommRequest, ByRef result As Boolean)
+        RequestCommunication(CommRequest, result)
+    End Sub
+
+    ''' <summary>
+    ''' レジスタモニタ・設定調整（プラグインMNT）からの通信要求
+    ''' </summary>
+    Private Sub pluginMNT_CommRequest(ByVal CommRequest As IL5A_Host.uCommRequest, ByRef result As Boolean)
+        RequestCommunication(CommRequest, result)
+    End Sub
+
+    ''' <summary>
+    ''' 通信要求を通信制御に渡す。切断要求(DISCONNECT)は送信中・送信待ちの要求を停止する。
+    ''' </summary>
+    ''' <remarks>
+    ''' A stopped request is reported back by Communication with SourceId_Kbn = -1. When nothing is
+    ''' queued there is nothing to stop, so the same end report is posted here instead, after the
+    ''' requester's handler has returned.
+    ''' </remarks>
+    Private Sub RequestCommunication(ByVal CommRequest As IL5A_Host.uCommRequest, ByRef result As Boolean)
+        If CommRequest.FuncCode <> IL5A_Host.CommFuncCode.DISCONNECT Then
+            Communication_Request(CommRequest, result)
+            Exit Sub
+        End If
+
+        ''切断
+        If _Comm.CommandBuffercount > 0 Then
+            Communication_Request(CommRequest, result)
+            result = True
+            Exit Sub
+        End If
+        Dim CommReturn As New IL5A_Host.uCommReceive
+        CommReturn.Errcd = IL5A_Host.RSSEQ_ERR.COMM_EXIT
+        CommReturn.sErrMsg = String.Empty
+        CommReturn.SourceId = CommRequest.SourceId
+        CommReturn.SourceId_Kbn = -1
+        CommReturn.FuncCode = CommRequest.FuncCode
+        CommReturn.ReceivedTime = Now
+        Me.BeginInvoke(New Action(Of IL5A_Host.uCommReceive)(AddressOf Communication_End), CommReturn)
+        result = True
+    End Sub
+
     Private Sub CreateCommInstance()
         _Comm = New Communication
         AddHandler _Comm.Com_End, AddressOf Communication_End
@@ -180,7 +232,7 @@ Partial Public Class MDIParent
 
     End Sub
 
-    Public Function CommitNeptunePARAVER(ByVal byteData() As Byte) As String
+    Public Function CommitNeptunePARAVER(ByVal byteData() As Byte) As String Implements L5A_MNG.IL5A_Host.CommitNeptunePARAVER
         Dim sTemp As String = _CommUtil.USE_PARA_VER
         ' While the LAD monitor or the MNT plug-in is running, the current version is returned and
         ' the text is not discarded.

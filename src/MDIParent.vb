@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports L5AStatus = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5AStatus, DRegisterInfo = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.DRegisterInfo, NeptuneResource = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.NeptuneResource, L5A_DataSystem = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5A_DataSystem
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
@@ -144,7 +144,7 @@ Partial Public Class MDIParent
 
     Private _cancelStartGuideDialog As Boolean 'StartGuideDialog中断フラグ
 
-    Private saveLevl As Integer
+    Private saveLevl As Integer = -1
 
     Private _isExecuteComm As Boolean 'これからコミニュケーション処理をするという意思(trueで実行)
 

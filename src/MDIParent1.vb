@@ -1,5 +1,5 @@
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports DLLType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.DLLType, DRegisterMapInfo = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.DRegisterMapInfo, NeptuneResource = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.NeptuneResource
 
 Partial Public Class MDIParent
     Inherits System.Windows.Forms.Form

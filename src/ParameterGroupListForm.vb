@@ -1,4 +1,4 @@
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_PAR
+Imports ParameterInfomation = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_PAR.ParameterInfomation
 
 Public Class ParameterGroupListForm
     Private _AllmenuList As List(Of ParameterInfomation)

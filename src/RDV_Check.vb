@@ -1,6 +1,6 @@
 Imports Microsoft.VisualBasic
 Imports System
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports TE_PARA_TYPE = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.TE_PARA_TYPE
 
 ''' <summary>
 ''' Decides whether a tuning parameter may be written, using the remote-deviation values of loop 1

@@ -1,7 +1,7 @@
 Imports System
 Imports System.Globalization
 Imports System.IO
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports FolderInfo = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.FolderInfo
 
 Partial Public NotInheritable Class SplashScreen
 

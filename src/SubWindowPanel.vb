@@ -1,4 +1,4 @@
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports TypeSubWindow = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.TypeSubWindow
 ''' <summary>
 ''' The top container holds DRegister in Panel1 and FBD in Panel2, and the bottom one holds
 ''' SequenceTable in Panel1. Its Panel2 never receives a form here.

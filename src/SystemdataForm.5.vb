@@ -1,6 +1,6 @@
 Option Strict On
 Option Explicit On
-Imports jp.co.welbetor.[Is].LL50A.L5A_MNG.IL5A_Host
+Imports DLLType = jp.co.welbetor.[Is].LL50A.L5A_MNG.IL5A_Host.DLLType, ModelDLLReference = jp.co.welbetor.[Is].LL50A.L5A_MNG.IL5A_Host.ModelDLLReference
 Partial Public Class SystemdataForm
     Inherits System.Windows.Forms.Form
 

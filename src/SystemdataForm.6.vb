@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports jp.co.welbetor.[is].L5A_MNG.L5A_MNG
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports DLLType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.DLLType
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5A_DataSystem
 Imports jp.co.welbetor.[is].LL50A.System
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
@@ -80,11 +80,11 @@ Partial Public Class SystemdataForm
         ' ParaVer.比較
         result = _mdi.VersionCompare(SelectedVersion, BeforeVersion)
 
-        If (result = MDIParent.VersionCompareResult.IsOld) Then '古い場合
+        If (result = LL50A.MDIParent.VersionCompareResult.IsOld) Then '古い場合
             ' メッセージBOXの表示
             rtn = False
             Call _host.NeptuneMsgBox(My.Resources.MSG_N_UNCHANGE_PARAVER, MsgBoxStyle.Exclamation)
-        ElseIf (result = MDIParent.VersionCompareResult.IsNew) Then  '新しい場合
+        ElseIf (result = LL50A.MDIParent.VersionCompareResult.IsNew) Then  '新しい場合
             ' 継続するのか
             rtn = Me._host.NeptuneMsgBox(My.Resources.MSG_N_CHANGE_PARAVER, MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes
         End If

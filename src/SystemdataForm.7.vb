@@ -1,4 +1,4 @@
-Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
+Imports DLLType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.DLLType, SelectionItem = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.SelectionItem, TS_PARAMETER_TABLE = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.TS_PARAMETER_TABLE, L5A_DataSystem = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5A_DataSystem
 
 Partial Public Class SystemdataForm
     Inherits System.Windows.Forms.Form

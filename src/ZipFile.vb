@@ -35,7 +35,7 @@ Public Class ZipFile
             thisWriter.WriteSuperHeader(0, &H6)
 
             Dim fileNameEndIndex As Integer = zipName.LastIndexOf(".")
-            Dim fileNameStartIndex As Integer = zipName.LastIndexOf("\")
+            Dim fileNameStartIndex As Integer = zipName.LastIndexOf(IO.Path.DirectorySeparatorChar)
             ' The name runs from the last backslash, which it includes, up to the last dot.
             ' "C:\data\set.zip" gives start 7, end 11, so the name is "\set". A name with no
             ' backslash, or a dot only before the last backslash, makes Substring throw.
@@ -58,7 +58,7 @@ Public Class ZipFile
             thisWriter = New ZipWriter(baseStream)
 
             Dim fileNameEndIndex As Integer = zipName.LastIndexOf(".")
-            Dim fileNameStartIndex As Integer = zipName.LastIndexOf("\")
+            Dim fileNameStartIndex As Integer = zipName.LastIndexOf(IO.Path.DirectorySeparatorChar)
             thisReader = New ZipReader(baseStream, zipName.Substring(fileNameStartIndex, (fileNameEndIndex - fileNameStartIndex)))
 
             zipEntries = thisReader.GetAllEntries()
