@@ -382,7 +382,12 @@ Partial Public Class MDIParent
     Private Function IsWindowEnabled() As Boolean
         ' This parameterless overload calls the USER32 declaration. The window is disabled while a
         ' modal dialog is open, and the result is nonzero when it is enabled.
-        Return (IsWindowEnabled(Me.Handle.ToInt32) <> 0)
+        Try
+            Return (IsWindowEnabled(Me.Handle.ToInt32) <> 0)
+        Catch ex As TypeLoadException
+            ' USER32 is Windows' own (Mono finds no such entry point): there the form's Enabled state answers.
+            Return Me.Enabled
+        End Try
     End Function
 
     Private Sub MyApplication_StartupNextInstance(sender As Object, e As Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventArgs)

@@ -11,8 +11,9 @@ Partial Public NotInheritable Class SplashScreen
 #Region "Initialize Method"
     '***************************************************************
     Sub New()
-        ' Relative paths used after this point resolve against the Windows system folder.
-        System.IO.Directory.SetCurrentDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.System))
+        ' Relative paths used after this point resolve against the Windows system folder. Mono has
+        ' none (an empty path), and the separator then makes it the root folder.
+        System.IO.Directory.SetCurrentDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.System) & System.IO.Path.DirectorySeparatorChar)
 
         Dim ls As New L5AProperty
         ls.Load()
