@@ -242,8 +242,11 @@ Partial Public Class MDIParent
         End If
 
         ' The previous child's tool strip items are removed before the new child's are merged,
-        ' so items do not pile up when switching windows.
-        ToolStripManager.RevertMerge(Me.ToolStrip)
+        ' so items do not pile up when switching windows. Mono throws when nothing is merged yet.
+        Try
+            ToolStripManager.RevertMerge(Me.ToolStrip)
+        Catch ex As ArgumentNullException
+        End Try
 
         ' -2 means no register window state is remembered. The next activation then shows the
         ' register window by default.

@@ -251,14 +251,15 @@ Partial Public Class MDIParent
         'コマンドライン引数を全て判定
         For Each arg In CommandLineArgs
 
-            ' Arguments starting with "/" are passed over. Among existing file paths the last one
-            ' wins, and Path stays empty when none exists.
-            If arg.StartsWith("/") = True Then
-                'オプション指定の場合
-            ElseIf My.Computer.FileSystem.FileExists(arg) = True Then
+            ' Other arguments starting with "/" are passed over. Among existing file paths the last one
+            ' wins (checked first: an absolute path under Mono starts with "/"), and Path stays empty
+            ' when none exists.
+            If My.Computer.FileSystem.FileExists(arg) = True Then
                 'ファイルが存在する場合
 
                 Path = arg
+            ElseIf arg.StartsWith("/") = True Then
+                'オプション指定の場合
             End If
 
         Next
@@ -405,6 +406,102 @@ Partial Public Class MDIParent
         Me.pluginLAD.UserLadderExport(_l5aProperty.FolderInfo.UserFileFolder, _L5AWorkData.LadderData.LadderCampasData(2))
 
     End Sub
+
+    ''' <summary>
+    ''' [Menu] ToolStripMenuItemCuttomLadderImport - ToolStripMenuItemImportCustomLadderFile　処理
+    ''' </summary>
+    Private Sub ToolStripMenuItemImportCustomLadderFile_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemImportCustomLadderFile.Click
+        If IsNothing(Me.pluginLAD) = True Then Return
+
+        Dim [of] As New OpenFileDialog
+        [of].Filter = My.Resources.FILEDIALOG_FILTER_ALL
+        [of].InitialDirectory = _l5aProperty.FolderInfo.CustomLadderExportPath
+        If [of].ShowDialog() <> Windows.Forms.DialogResult.OK Then Return
+
+        Me.pluginLAD.ImportCustomLadderFile([of].FileName)
+    End Sub
+
+    ''' <summary>
+    ''' [Menu] ToolStripMenuItemCuttomLadderImport - ToolStripMenuItemImportCustomLadderDirectory　処理
+    ''' </summary>
+    Private Sub ToolStripMenuItemImportCustomLadderDirectory_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemImportCustomLadderDirectory.Click
+        If IsNothing(Me.pluginLAD) = True Then Return
+
+        Dim FolderBrowser As New FolderBrowserDialog
+        FolderBrowser.SelectedPath = _l5aProperty.FolderInfo.CustomLadderExportPath
+        If FolderBrowser.ShowDialog() <> Windows.Forms.DialogResult.OK Then Return
+
+        ' フォルダ内のカスタムラダーファイルをすべてインポート (それ以外のファイルはプラグインが読み飛ばす)
+        For Each filePath As String In Directory.GetFiles(FolderBrowser.SelectedPath)
+            Me.pluginLAD.ImportCustomLadderFile(filePath)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' [Menu] ToolStripMenuItemCustomLadderExport - ToolStripMenuItemExportCustomLadderCommand　処理
+    ''' </summary>
+    Private Sub ToolStripMenuItemExportCustomLadderCommand_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemExportCustomLadderCommand.Click
+        If IsNothing(Me.pluginLAD) = True Then Return
+
+        Dim commandPath As String = selectCustomLadderCommand(True)
+        If String.IsNullOrEmpty(commandPath) Then Return
+
+        Me.pluginLAD.ExportCustomLadderFile(commandPath, _l5aProperty.FolderInfo.CustomLadderExportPath)
+    End Sub
+
+    ''' <summary>
+    ''' [Menu] ToolStripMenuItemCustomLadderExport - ToolStripMenuItemExportCustomLadderAll　処理
+    ''' </summary>
+    Private Sub ToolStripMenuItemExportCustomLadderAll_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemExportCustomLadderAll.Click
+        If IsNothing(Me.pluginLAD) = True Then Return
+
+        For Each commandPath As String In Me.pluginLAD.GetListpathCustomLadderFiles(True)
+            Me.pluginLAD.ExportCustomLadderFile(commandPath, _l5aProperty.FolderInfo.CustomLadderExportPath)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' [Menu] ToolsMenu - ToolStripMenuItemEditCustomLadderCommand　処理
+    ''' A command with a password is opened only after the password is confirmed; a new command or
+    ''' one without a password gets one set first (it may be left empty).
+    ''' </summary>
+    Private Sub ToolStripMenuItemEditCustomLadderCommand_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemEditCustomLadderCommand.Click
+        If IsNothing(Me.pluginLAD) = True Then Return
+
+        Dim commandPath As String = selectCustomLadderCommand(False)
+        If String.IsNullOrEmpty(commandPath) Then Return
+
+        Dim password As String = Me.pluginLAD.GetCustomLadderPassword(commandPath)
+        Dim dialog As New PasswordDialog
+        dialog.Host = Me
+        If String.IsNullOrEmpty(password) Then
+            If dialog.ShowDialog(PasswordDialog.PasswordWindowType.SettingCustomLadderCommand) <> DialogResult.OK Then Return
+            password = dialog.Password
+        Else
+            dialog.Password = L5A_MNG.IL5A_Host.MD5.getMd5Hash(password)
+            If dialog.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmCustomLadderCommand) <> DialogResult.OK Then Return
+        End If
+
+        Me.pluginLAD.ShowCustomLadderCommandForm(commandPath, password)
+    End Sub
+
+    ''' <summary>
+    ''' カスタムラダーコマンドの選択. The dialog opens in the folder of the plug-in's custom ladder
+    ''' files (else the export folder); a new file name is allowed unless mustExist.
+    ''' </summary>
+    Private Function selectCustomLadderCommand(ByVal mustExist As Boolean) As String
+        Dim [of] As New OpenFileDialog
+        [of].Filter = My.Resources.FILEDIALOG_FILTER_ALL
+        [of].CheckFileExists = mustExist
+        Dim commandFiles As List(Of String) = Me.pluginLAD.GetListpathCustomLadderFiles(True)
+        If commandFiles.Count > 0 Then
+            [of].InitialDirectory = Path.GetDirectoryName(commandFiles(0))
+        Else
+            [of].InitialDirectory = _l5aProperty.FolderInfo.CustomLadderExportPath
+        End If
+        If [of].ShowDialog() <> Windows.Forms.DialogResult.OK Then Return String.Empty
+        Return [of].FileName
+    End Function
 
 
 #Region "Zip制御"

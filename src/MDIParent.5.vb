@@ -256,8 +256,7 @@ Partial Public Class MDIParent
         ' サブフォーム
         Select Case WindowType
             Case IL5A_Host.TypeSubWindow.SystemdataWindow
-                ' Created and wired once. Later calls reuse the same window and only re-attach it
-                ' to this MDI parent.
+                ' Created and wired once. Later calls reuse the same window.
                 If IsNothing(Me._subwinFileWindow) = True Then
                     Me._subwinFileWindow = New SubformFile
                     AddHandler _subwinFileWindow.ShowSystemDataForm, AddressOf ShowSystemdataForm
@@ -279,7 +278,8 @@ Partial Public Class MDIParent
 
                     Me._subwinFileWindow.DLLType = IL5A_Host.ModelDLLReference.GetSeriesByModel(sys_model, Me._L5AWorkData.SystemData.GetSYS_TYPE1)
                 End If
-                Me._subwinFileWindow.MdiParent = Me
+                ' Not an MDI child: Mono refuses a form with an MDI parent in the panel's Controls.
+                Me._subwinFileWindow.TopLevel = False
 
                 SubFormTemp = Me._subwinFileWindow
 
@@ -308,7 +308,7 @@ Partial Public Class MDIParent
                         Me._subwinRegsWindow.SetRegisterInfo(Me._dRegiInfo, CType(Me._DRegiTreeNode.Clone(), TreeNode))
                     End If
 
-                    Me._subwinRegsWindow.MdiParent = Me
+                    Me._subwinRegsWindow.TopLevel = False
 
                     SubFormTemp = Me._subwinRegsWindow
 

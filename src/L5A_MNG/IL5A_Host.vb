@@ -69,9 +69,10 @@ Namespace L5A_MNG
             F3FU40_N = 29
             L5A_D3_SERIES = 30
             L5A_F3_SERIES = 31
-            L5A_11_dll = 32
-            L5A_60_dll = 33
-            L5A_61_dll = 34
+            ' The series whose files hold patterns (SubformFile's Step node) and custom displays.
+            L5A_11_dll = UP50A
+            L5A_60_dll = UP35A
+            L5A_61_dll = UT70A
             NEPTUNEDLL_STD = 35
             NEPTUNEDLL_RPT = 36
             NEPTUNEDLL_P2RI = 37
@@ -447,7 +448,8 @@ Namespace L5A_MNG
             DownloadParameter = 20
             DownloadLadder = 21
             DownloadPattern = 22
-            ForceChange = 23
+            ' DataOpen's check: a user file opened with no file loaded passes (same value as UserfileOpen).
+            ForceChange = 0
         End Enum
 
         ''' <summary>
@@ -1001,6 +1003,20 @@ Namespace L5A_MNG
                 End If
                 Return -1
             End Function
+
+            ''' <summary>
+            ''' 選択肢の文字列の位置を返す（見つからない場合 -1）
+            ''' </summary>
+            Public Function GetSelectionIndex(ByVal item As String) As Integer
+                If Not IsNothing(SelectionItems) Then
+                    For i As Integer = 0 To SelectionItems.Length - 1
+                        If SelectionItems(i).Item = item Then
+                            Return i
+                        End If
+                    Next
+                End If
+                Return -1
+            End Function
         End Structure
 #End Region
 
@@ -1017,8 +1033,12 @@ Namespace L5A_MNG
 
             'システムデータがあるか
             Public Property HasSystemdata() As Boolean
-            'ファイル名
-            Public Property FileName() As String
+            'ファイル名 (the name part of FilePath)
+            Public ReadOnly Property FileName() As String
+                Get
+                    Return System.IO.Path.GetFileName(FilePath)
+                End Get
+            End Property
             'ファイルパス
             Public Property FilePath() As String
             'ウィザード中か
@@ -1034,7 +1054,6 @@ Namespace L5A_MNG
 
             Public Sub Initialize()
                 HasSystemdata = False
-                FileName = String.Empty
                 FilePath = String.Empty
                 OnWizard = False
                 LadderState = Nothing

@@ -102,6 +102,14 @@ Namespace L5A_MNG
         Sub UserLadderExport(ByVal userFileFolder As String, ByVal ladderCanvas As LadderClass)
         ''' <summary>カスタムラダーファイルのパス一覧</summary>
         Function GetListpathCustomLadderFiles(ByVal isAll As Boolean) As List(Of String)
+        ''' <summary>カスタムラダーファイルのインポート. False when the file is not a custom ladder file.</summary>
+        Function ImportCustomLadderFile(ByVal filePath As String) As Boolean
+        ''' <summary>カスタムラダーファイル (GetListpathCustomLadderFiles の一つ) を exportFolder へエクスポート</summary>
+        Function ExportCustomLadderFile(ByVal customLadderPath As String, ByVal exportFolder As String) As Boolean
+        ''' <summary>カスタムラダーコマンドのパスワード (未設定は空)</summary>
+        Function GetCustomLadderPassword(ByVal customLadderPath As String) As String
+        ''' <summary>カスタムラダーコマンド定義画面の表示 (ファイルが無ければ新規)</summary>
+        Sub ShowCustomLadderCommandForm(ByVal customLadderPath As String, ByVal password As String)
         ''' <summary>ニモニックファイルのコンパイル</summary>
         Sub ConvCompileData(ByRef stLadder As Byte(), ByVal compilePath As String, ByVal resultPath As String, ByVal dllType As IL5A_Host.DLLType, ByVal paraVer As String, ByVal isDebug As Boolean, ByVal isOutputResult As Boolean, ByVal debugStep As Integer)
         ''' <summary>カスタムラダーを含むファイルを読込めるか</summary>

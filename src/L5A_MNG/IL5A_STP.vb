@@ -111,7 +111,8 @@ Namespace L5A_MNG
         ''' <summary>
         ''' The parameters common to all patterns (system items such as PNO_SYS_MODEL and
         ''' PNO_SYS_PROG, ranges, time mode), looked up by key name. KeyNames lists the keys in
-        ''' order.
+        ''' order. A new instance holds the default keys with empty values (the communication
+        ''' dialog reads them from the controller).
         ''' </summary>
         Class BaseParameter : Implements ICloneable
 
@@ -121,8 +122,11 @@ Namespace L5A_MNG
             Public Parameter As Dictionary(Of String, IL5A_PAR.ParameterInfomation)
 
             Sub New()
-                KeyNames = New String() {}
+                KeyNames = New String() {"PNO_SYS_MODEL", "PNO_SYS_TYPE1", "PNO_SYS_PROG", "PNO_PROG_SEGT", "PNO_PV_DP_L1", "PNO_PV_RH_L1", "PNO_PV_RL_L1", "PNO_PV_RH_L2", "PNO_PV_RL_L2"}
                 Parameter = New Dictionary(Of String, IL5A_PAR.ParameterInfomation)
+                For Each key As String In KeyNames
+                    Parameter(key) = New IL5A_PAR.ParameterInfomation() With {.paraKeyName = key, .ParaData = String.Empty}
+                Next
             End Sub
 
             ''' <summary>
@@ -138,6 +142,7 @@ Namespace L5A_MNG
                 If IsNothing(Parameter) Then
                     ResultData.Parameter = Nothing
                 Else
+                    ResultData.Parameter.Clear()
                     For Each item As KeyValuePair(Of String, IL5A_PAR.ParameterInfomation) In Parameter
                         If IsNothing(item.Value) Then
                             ResultData.Parameter.Add(item.Key, Nothing)
@@ -211,6 +216,7 @@ Namespace L5A_MNG
                     Next
                 End If
                 result.KeyNames = keys.ToArray()
+                result.Parameter.Clear()
                 Dim items As XElement = element.Element("Parameter")
                 If Not IsNothing(items) Then
                     For Each item As XElement In items.Elements("Item")

@@ -20,6 +20,10 @@ Public Class LAD
     Private Const RETRY_MAX As Integer = 1
     Private Const USER_LADDER_FILE As String = "UserLadder.xml"
     Private Const CUSTOM_LADDER_FOLDER As String = "CustomLadder"
+    Private Const CUSTOM_LADDER_EXTENSION As String = ".clc"
+    Private Const KEY_NAME As String = "Name"
+    Private Const KEY_PASSWORD As String = "Password"
+    Private Const KEY_STEPNUM As String = "StepNum"
     Private Const KEY_PROGRAM_NAME As String = "ProgramName"
     Private Const KEY_BURNOUT As String = "BurnOut"
     Private Const KEY_CANVAS As String = "Canvas"
@@ -49,6 +53,9 @@ Public Class LAD
     Private WithEvents _form As ValueListForm
     Private WithEvents _monitorForm As ValueListForm
     Private WithEvents _debugForm As ValueListForm
+    ' カスタムラダーコマンド定義画面と編集中のファイル
+    Private WithEvents _customForm As ValueListForm
+    Private _customLadderPath As String
 
 #Region "Property"
     Public ReadOnly Property PluginInfo() As IL5A_LAD.PluginInformation Implements IL5A_LAD.PluginInfo
@@ -446,19 +453,66 @@ Public Class LAD
     End Sub
 
     ''' <summary>
-    ''' The files of the CustomLadder folder beside this DLL (none when it is absent).
+    ''' The custom ladder files (*.clc) of the CustomLadder folder beside this DLL (none when it is
+    ''' absent). A custom ladder file is plain text: Name=, Password= and StepNum= lines.
     ''' </summary>
     Public Function GetListpathCustomLadderFiles(ByVal isAll As Boolean) As List(Of String) Implements IL5A_LAD.GetListpathCustomLadderFiles
         Dim result As New List(Of String)
-        Dim folder As String = Path.Combine(Path.GetDirectoryName(GetType(LAD).Assembly.Location), CUSTOM_LADDER_FOLDER)
+        Dim folder As String = CustomLadderFolder()
         If Directory.Exists(folder) Then
-            result.AddRange(Directory.GetFiles(folder))
+            result.AddRange(Directory.GetFiles(folder, "*" & CUSTOM_LADDER_EXTENSION).OrderBy(Function(x) x))
             If Not isAll AndAlso Not IsNothing(_ladderSetting) AndAlso _ladderSetting.MaxCustomLadderCommand > 0 AndAlso result.Count > _ladderSetting.MaxCustomLadderCommand Then
                 result = result.GetRange(0, _ladderSetting.MaxCustomLadderCommand)
             End If
         End If
         Return result
     End Function
+
+    ''' <summary>
+    ''' Reads a custom ladder file and writes it into the CustomLadder folder (same name, .clc).
+    ''' </summary>
+    Public Function ImportCustomLadderFile(ByVal filePath As String) As Boolean Implements IL5A_LAD.ImportCustomLadderFile
+        Dim values As Dictionary(Of String, String) = ReadCustomLadder(filePath)
+        If IsNothing(values) Then Return False
+        Directory.CreateDirectory(CustomLadderFolder())
+        WriteCustomLadder(Path.Combine(CustomLadderFolder(), Path.GetFileNameWithoutExtension(filePath) & CUSTOM_LADDER_EXTENSION), values)
+        Return True
+    End Function
+
+    Public Function ExportCustomLadderFile(ByVal customLadderPath As String, ByVal exportFolder As String) As Boolean Implements IL5A_LAD.ExportCustomLadderFile
+        Dim values As Dictionary(Of String, String) = ReadCustomLadder(customLadderPath)
+        If IsNothing(values) OrElse String.IsNullOrEmpty(exportFolder) Then Return False
+        Directory.CreateDirectory(exportFolder)
+        WriteCustomLadder(Path.Combine(exportFolder, Path.GetFileName(customLadderPath)), values)
+        Return True
+    End Function
+
+    Public Function GetCustomLadderPassword(ByVal customLadderPath As String) As String Implements IL5A_LAD.GetCustomLadderPassword
+        Dim values As Dictionary(Of String, String) = ReadCustomLadder(customLadderPath)
+        If IsNothing(values) Then Return String.Empty
+        Return values(KEY_PASSWORD)
+    End Function
+
+    ''' <summary>
+    ''' Lists the command's name and step count; each change is written to the file at once (a new
+    ''' file is written when the form opens).
+    ''' </summary>
+    Public Sub ShowCustomLadderCommandForm(ByVal customLadderPath As String, ByVal password As String) Implements IL5A_LAD.ShowCustomLadderCommandForm
+        Dim values As Dictionary(Of String, String) = ReadCustomLadder(customLadderPath)
+        If IsNothing(values) Then
+            values = New Dictionary(Of String, String)
+            values(KEY_NAME) = Path.GetFileNameWithoutExtension(customLadderPath)
+            values(KEY_STEPNUM) = "0"
+        End If
+        values(KEY_PASSWORD) = If(password, String.Empty)
+        WriteCustomLadder(customLadderPath, values)
+        _customLadderPath = customLadderPath
+        If IsOpen(_customForm) Then _customForm.Close()
+        _customForm = New ValueListForm("Custom ladder command " & Path.GetFileName(customLadderPath), _host, False)
+        _customForm.SetRows(New String() {KEY_NAME, KEY_STEPNUM}, New String() {values(KEY_NAME), values(KEY_STEPNUM)})
+        _customForm.Show()
+        _customForm.Activate()
+    End Sub
 
     ''' <summary>
     ''' "Compiles" a mnemonic file: every line that is not blank and not a comment (';') is a step
@@ -524,6 +578,31 @@ Public Class LAD
         If _host.PAR_GetParameterNoByName(key, pno, paraVer) Then
             _host.PAR_SetParameter(pno, If(value, String.Empty), paraVer)
         End If
+    End Sub
+
+    Private Shared Function CustomLadderFolder() As String
+        Return Path.Combine(Path.GetDirectoryName(GetType(LAD).Assembly.Location), CUSTOM_LADDER_FOLDER)
+    End Function
+
+    ''' <summary>
+    ''' Name, Password and StepNum of a custom ladder file; Nothing when the file is missing or
+    ''' lacks a name or a step count.
+    ''' </summary>
+    Private Shared Function ReadCustomLadder(ByVal filePath As String) As Dictionary(Of String, String)
+        If String.IsNullOrEmpty(filePath) OrElse Not File.Exists(filePath) Then Return Nothing
+        Dim values As New Dictionary(Of String, String)
+        values(KEY_PASSWORD) = String.Empty
+        For Each line As String In File.ReadAllLines(filePath)
+            Dim separator As Integer = line.IndexOf("="c)
+            If separator > 0 Then values(line.Substring(0, separator).Trim()) = line.Substring(separator + 1).Trim()
+        Next
+        Dim steps As Integer
+        If Not values.ContainsKey(KEY_NAME) OrElse Not values.ContainsKey(KEY_STEPNUM) OrElse Not Integer.TryParse(values(KEY_STEPNUM), steps) Then Return Nothing
+        Return values
+    End Function
+
+    Private Shared Sub WriteCustomLadder(ByVal filePath As String, ByVal values As Dictionary(Of String, String))
+        File.WriteAllLines(filePath, New String() {KEY_NAME & "=" & values(KEY_NAME), KEY_PASSWORD & "=" & values(KEY_PASSWORD), KEY_STEPNUM & "=" & values(KEY_STEPNUM)})
     End Sub
 
     Private Shared Function EncodeCanvases(ByVal canvases As IL5A_LAD.LadderClass()) As Byte()
@@ -606,6 +685,21 @@ Public Class LAD
 
     Private Sub _form_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles _form.FormClosed
         RaiseEvent ClosedLadder(New IL5A_LAD.LadderStatus())
+    End Sub
+
+    Private Sub _customForm_ValueChanged(ByVal index As Integer, ByVal key As String, ByVal value As String) Handles _customForm.ValueChanged
+        Dim values As Dictionary(Of String, String) = ReadCustomLadder(_customLadderPath)
+        If IsNothing(values) Then Exit Sub
+        Dim steps As Integer
+        If key = KEY_NAME AndAlso value.Trim().Length > 0 Then
+            values(KEY_NAME) = value.Trim()
+        ElseIf key = KEY_STEPNUM AndAlso Integer.TryParse(value.Trim(), steps) AndAlso steps >= 0 Then
+            values(KEY_STEPNUM) = steps.ToString()
+        Else
+            _customForm.SetValue(index, values(key))
+            Exit Sub
+        End If
+        WriteCustomLadder(_customLadderPath, values)
     End Sub
 
     Private Sub _monitorForm_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles _monitorForm.FormClosed

@@ -2,8 +2,8 @@
 ' lists the parameters it was handed; it is not the real editor.
 
 ''' <summary>
-''' パラメータ画面 (stand-in). The list edits DataParameter in place; in the wizard the Save and
-''' Cancel buttons raise SaveWizard and AbortWizard.
+''' パラメータ画面 (stand-in). The list edits DataParameter in place and writes each change to the
+''' parameter DLL; in the wizard the Save and Cancel buttons raise SaveWizard and AbortWizard.
 ''' </summary>
 Public Class PAR
     Implements IL5A_PAR
@@ -273,6 +273,8 @@ Public Class PAR
         If info.ParaData = value Then Exit Sub
         info.ParaData = value
         info.Flg_UpDate = True
+        ' The parameter DLL holds the values the host downloads and saves.
+        If Not IsNothing(_host) Then _host.PAR_SetParameter(info.paramNo, value, _paraVer)
         _dataParameter.Modified = True
     End Sub
 

@@ -1,0 +1,68 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports jp.co.welbetor.Is.LL50A.L5A_MNG
+
+''' <summary>
+''' Plain slips that gave a wrong result: pattern numbers passed to DeletePattern, the parameter
+''' level kept at start, and a string parameter that ends a received list.
+''' </summary>
+Public Class SlipTests
+
+    <Fact>
+    Public Sub DeletePatternTakesThePatternNumberNotTheIndex()
+        Dim f As New MDIParent()
+        Try
+            Dim stepData As New IL5A_STP.L5A_DataStep()
+            Dim second As New IL5A_STP.PatternData()
+            second.PTN_No = 2
+            stepData.PatternDatas = New IL5A_STP.PatternData() {stepData.PatternDatas(0), second}
+            stepData.PatternNum.Add(2)
+            Dim stp As IL5A_STP = DirectCast(GetType(MDIParent).GetField("pluginSTP", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), IL5A_STP)
+            stp.L5A_StepData = stepData
+
+            ' Index 0 is no pattern; the last index + 1 is the last pattern.
+            Assert.False(f.DeletePattern(0, False, False))
+            Assert.True(f.DeletePattern(2, False, False))
+            Assert.Equal(New Integer() {1}, stepData.PatternDatas.Select(Function(p) p.PTN_No).ToArray())
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StartKeepsTheSavedParameterLevel()
+        Dim f As New MDIParent()
+        Try
+            ' No start guide dialog: Shown then passes the level check only.
+            f.L5AProperty.VisibleGuide = False
+            f.L5AProperty.LEVL_PARAMETER = 3
+            f.Show()
+            Application.DoEvents()
+            Assert.Equal(3, f.L5AProperty.LEVL_PARAMETER)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    Private Shared Function Comm(ByVal keyName As String, ByVal dataType As IL5A_Host.TE_PARA_TYPE) As IL5A_Host.CommList
+        Dim item As New IL5A_Host.CommList()
+        item.KeyName = keyName
+        item.DataType = dataType
+        Return item
+    End Function
+
+    <Fact>
+    Public Sub StringParameterThatEndsTheListIsDecoded()
+        Dim f As New MDIParent()
+        Try
+            Dim list() As IL5A_Host.CommList = {Comm("PNO_N", IL5A_Host.TE_PARA_TYPE.TE_PARA_DEC0), Comm("PNO_S", IL5A_Host.TE_PARA_TYPE.TE_PARA_STR), Comm("PNO_S", IL5A_Host.TE_PARA_TYPE.TE_PARA_STR)}
+            Call New CommUtil(f).ExchangeRecvData(list, New Byte() {0, 7, &H41, &H42, &H43, &H44})
+            Assert.Equal(7, list(0).nData)
+            Assert.Equal("ABCD", list(1).Data)
+            Assert.Equal("ABCD", list(2).Data)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+End Class
