@@ -40,6 +40,9 @@ Public Class SlipTests
             Application.DoEvents()
             Assert.Equal(3, f.L5AProperty.LEVL_PARAMETER)
         Finally
+            ' Load started a Communication whose timer outlives the form; it would tick into other tests.
+            Dim comm As Object = GetType(MDIParent).GetField("_Comm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+            DirectCast(GetType(Communication).GetField("_BufTimer", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(comm), Timer).Stop()
             f.Dispose()
         End Try
     End Sub
