@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Windows.Forms
 Imports jp.co.welbetor.Is.LL50A.L5A_MNG
 
 ''' <summary>
@@ -41,7 +42,8 @@ Public Class CustomLadderTests
         Try
             Dim prop As L5AProperty = DirectCast(GetType(MDIParent).GetField("_l5aProperty", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), L5AProperty)
             prop.FolderInfo.CustomLadderExportPath = export
-            GetType(MDIParent).GetMethod("ToolStripMenuItemExportCustomLadderAll_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {Nothing, EventArgs.Empty})
+            Dim item As ToolStripMenuItem = DirectCast(GetType(MDIParent).GetProperty("ToolStripMenuItemExportCustomLadderAll", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ToolStripMenuItem)
+            item.PerformClick()
         Finally
             f.Dispose()
         End Try
