@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports jp.co.welbetor.Is.LL50A.L5A_MNG
 
 ''' <summary>The user file as File > Save As / Open / File password use it (L5AData, MD5).</summary>
@@ -88,6 +89,65 @@ Public Class UserFileTests
     Public Sub OpenWithNoFileLoadedUsesTheUserFileVersionCheck()
         ' DataOpen checks the version as ForceChange: with no file loaded it must pass like UserfileOpen.
         Assert.Equal(IL5A_Host.PARA_VER_CheckType.UserfileOpen, IL5A_Host.PARA_VER_CheckType.ForceChange)
+    End Sub
+
+    <Fact>
+    Public Sub CompareFilesListsTheChangedParameter()
+        ' File > Compare files: the open data (55) against the chosen file (77) gives one row.
+        Dim f As New MDIParent()
+        Try
+            Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+            Dim work As L5AData = NewData()
+            work.ParameterData.paramInfo(0).ParaData = "55"
+            GetType(MDIParent).GetField("_L5AWorkData", flags).SetValue(f, work)
+            GetType(MDIParent).GetField("_L5ATempData", flags).SetValue(f, NewData())
+            Dim parameterCompare As Object = [Enum].ToObject(GetType(MDIParent).GetNestedType("CompareType", BindingFlags.NonPublic), 0)
+            Dim args() As Object = {New IL5A_Host.ErrorList(), IL5A_Host.ErrListDataType.DataCompare, parameterCompare}
+            Assert.False(CBool(GetType(MDIParent).GetMethod("dataCompare_Parameter", flags).Invoke(f, args)))
+            Dim errList As IL5A_Host.ErrorList = DirectCast(args(0), IL5A_Host.ErrorList)
+            Assert.Single(errList.Items)
+            Assert.Equal(New String() {"1", "PNO_P_L1_P0", Nothing, "55", "77"}, errList.Items(0).SubItems)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>Pattern 1 (one segment) of the given SYS_MODEL.</summary>
+    Private Shared Function NewStep(ByVal model As String) As IL5A_STP.L5A_DataStep
+        Dim stepData As New IL5A_STP.L5A_DataStep()
+        Dim ptn As IL5A_STP.PatternData = stepData.PatternDatas(0)
+        ptn.PTN_PNAME = "Ramp"
+        ptn.BaseParameter.Parameter("PNO_SYS_MODEL").ParaData = model
+        Dim seg As New IL5A_STP.DataSEG()
+        seg.paramInfo = New IL5A_PAR.ParameterInfomation() {New IL5A_PAR.ParameterInfomation() With {.paraKeyName = "PNO_SEG_TSP", .ParaData = "150"}}
+        ptn.PROG_SEG = New IL5A_STP.DataSEG() {seg}
+        Return stepData
+    End Function
+
+    <Fact>
+    Public Sub PatternFileSaveThenOpenGivesTheSamePattern()
+        ' File > Save pattern writes pattern 1; File > Open pattern reads it into slot 3.
+        Dim p As String = NewPath(".PTN5")
+        NewStep("6").SavePattern(New String() {p}, New Integer() {1})
+
+        Dim f As New MDIParent()
+        Try
+            Dim loaded As New IL5A_STP.L5A_DataStep()
+            Dim errList As New IL5A_Host.ErrorList()
+            Assert.True(loaded.LoadPattern(New String() {p}, New Integer() {3}, f, "R1.01.01", errList))
+            Assert.Equal(3, loaded.PatternDatas(0).PTN_No)
+            Assert.Equal("Ramp", loaded.PatternDatas(0).PTN_PNAME)
+            Assert.Equal("150", loaded.PatternDatas(0).PROG_SEG(0).paramInfo(0).ParaData)
+            Assert.Null(errList.Items)
+
+            ' A pattern file of a model without program patterns is refused and listed.
+            Dim other As String = NewPath(".PTN5")
+            NewStep("0").SavePattern(New String() {other}, New Integer() {1})
+            Assert.False(loaded.LoadPattern(New String() {other}, New Integer() {2}, f, "R1.01.01", errList))
+            Assert.Equal("2", errList.Items(0).SubItems(1))
+        Finally
+            f.Dispose()
+        End Try
     End Sub
 
 End Class

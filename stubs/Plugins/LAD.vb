@@ -191,6 +191,7 @@ Public Class LAD
         End If
         If Not IsOpen(_form) Then
             _form = New ValueListForm("Ladder " & If(IsNothing(_ladderData), String.Empty, _ladderData.ProgramName), _host, False)
+            _form.Name = "LadderForm"
         End If
         ReloadData()
         _form.Show()
@@ -205,6 +206,7 @@ Public Class LAD
         _monitorParaVer = monitorParaVer
         If Not IsOpen(_monitorForm) Then
             _monitorForm = New ValueListForm("Ladder monitor " & monitorParaVer, _host, True)
+            _monitorForm.Name = "LadderForm"
             _monitorForm.AddButton("Read", AddressOf MonitorRead_Click)
         End If
         Dim keys As New List(Of String)

@@ -22,6 +22,11 @@ Public Class LLP
     ' パターン領域
     Private Const PATTERN_AREA_FIRST As Integer = 8001
     Private Const PATTERN_AREA_LAST As Integer = 8200
+    ' セグメントの窓 (運転情報はセグメント番号1に保持)
+    Private Const SEGMENT_AREA_FIRST As Integer = 8101
+    Private Const SEGMENT_AREA_LAST As Integer = 8180
+    ' パターンの使用セグメント数
+    Private Const KEY_USE_SEG As String = "PNO_PTN_USE_SEG_D"
     Private Const MENU_PREFIX As String = "PNO_MENU_"
     Private Const DP_END As Integer = &HFFFF
 
@@ -546,7 +551,9 @@ Public Class LLP
         Dim r As ParameterTable.Row = _table.FindByNo(pno)
         If IsNothing(r) Then Return False
         Dim key As String = PatternKey(ResolveVersion(DLLVersion, dllType), a_ptnno, a_segno)
-        If _ptnValues.ContainsKey(key) AndAlso _ptnValues(key).ContainsKey(pno) Then
+        If r.Key = KEY_USE_SEG Then
+            pData = SegmentCount(ResolveVersion(DLLVersion, dllType), a_ptnno).ToString(CultureInfo.InvariantCulture)
+        ElseIf _ptnValues.ContainsKey(key) AndAlso _ptnValues(key).ContainsKey(pno) Then
             pData = _ptnValues(key)(pno)
         Else
             pData = r.InitialData()
@@ -585,6 +592,19 @@ Public Class LLP
         Dim r As ParameterTable.Row = _table.FindByNo(pno)
         If IsNothing(r) Then Return False
         Dim key As String = PatternKey(ResolveVersion(DLLVersion, IL5A_Host.DLLType.None), a_ptnno, a_segno)
+        If r.Key = KEY_USE_SEG Then
+            ' Writing the segment count drops the segment values held above it.
+            Dim count As Integer
+            If Not Integer.TryParse(pData, count) Then Return False
+            Dim head As String = ResolveVersion(DLLVersion, IL5A_Host.DLLType.None) & "|" & a_ptnno.ToString() & "|"
+            For Each k As String In _ptnValues.Keys.ToList()
+                If Not k.StartsWith(head) OrElse Integer.Parse(k.Substring(head.Length)) <= count Then Continue For
+                For Each no As Integer In _ptnValues(k).Keys.ToList()
+                    If IsSegmentArea(_table.FindByNo(no)) Then _ptnValues(k).Remove(no)
+                Next
+            Next
+            Return True
+        End If
         If Not _ptnValues.ContainsKey(key) Then
             _ptnValues(key) = New Dictionary(Of Integer, String)
         End If
@@ -627,6 +647,30 @@ Public Class LLP
 
     Private Shared Function PatternKey(ByVal ver As String, ByVal ptnno As Integer, ByVal segno As Integer) As String
         Return ver & "|" & ptnno.ToString() & "|" & segno.ToString()
+    End Function
+
+    ''' <summary>
+    ''' The segments held for the pattern: the highest segment number with a value of the segment window.
+    ''' </summary>
+    Private Function SegmentCount(ByVal ver As String, ByVal ptnno As Integer) As Integer
+        Dim count As Integer = 0
+        Dim head As String = ver & "|" & ptnno.ToString() & "|"
+        For Each item As KeyValuePair(Of String, Dictionary(Of Integer, String)) In _ptnValues
+            If Not item.Key.StartsWith(head) Then Continue For
+            Dim segno As Integer = Integer.Parse(item.Key.Substring(head.Length))
+            If segno <= count Then Continue For
+            For Each pno As Integer In item.Value.Keys
+                If IsSegmentArea(_table.FindByNo(pno)) Then
+                    count = segno
+                    Exit For
+                End If
+            Next
+        Next
+        Return count
+    End Function
+
+    Private Shared Function IsSegmentArea(ByVal r As ParameterTable.Row) As Boolean
+        Return Not IsNothing(r) AndAlso r.DReg >= SEGMENT_AREA_FIRST AndAlso r.DReg <= SEGMENT_AREA_LAST
     End Function
 
     Private Shared Function IsPatternArea(ByVal r As ParameterTable.Row) As Boolean

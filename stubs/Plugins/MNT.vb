@@ -172,6 +172,7 @@ Public Class MNT
         m.Type = type
         m.Form = New ValueListForm(type.ToString() & " monitor " & _sysModel & " " & _usePARA_VER, _host, False)
         m.Form.Tag = m
+        If type = IL5A_MNT.MonitorType.Tuning Then m.Form.Name = "RegisterTuning"
         If Not IsNothing(_host) Then
             Dim resource As IL5A_Host.NeptuneResource = _host.GetALLRegister(_usePARA_VER, _dllType)
             If Not IsNothing(resource) AndAlso Not IsNothing(resource.Items) Then

@@ -160,6 +160,7 @@ Public Class PAR
     Public Sub Show() Implements IL5A_PAR.Show
         If Not IsOpen(_form) Then
             _form = New ValueListForm("Parameter " & _paraVer, _host, False)
+            _form.Name = "ParameterForm"
             If Not IsNothing(_l5aStatus) AndAlso _l5aStatus.OnWizard Then
                 _form.AddButton("Cancel", AddressOf WizardCancel_Click)
                 _form.AddButton("Save", AddressOf WizardSave_Click)
@@ -170,6 +171,8 @@ Public Class PAR
         End If
         ReloadData()
         _form.Show()
+        ' The parameter editor works with the host's register window beside it.
+        If Not IsNothing(_host) Then _host.AddSubWindow(IL5A_Host.TypeSubWindow.RegisterWindow, Nothing)
         _form.Activate()
     End Sub
 
@@ -181,6 +184,7 @@ Public Class PAR
             _customForm.Close()
         End If
         _customForm = New ValueListForm("Custom display " & (index + 1).ToString(), _host, False)
+        _customForm.Name = "CustomDisp"
         FillRows(_customForm, _customRowIndexes, True)
         _customForm.Show()
     End Sub

@@ -4,7 +4,8 @@
 Imports System.Globalization
 
 ''' <summary>
-''' パターン画面 (stand-in). The list edits L5A_StepData in place and raises Modified.
+''' パターン画面 (stand-in). The list edits L5A_StepData in place, writes each change to the
+''' parameter DLL and raises Modified; a pattern's "segments" row sets its segment count.
 ''' </summary>
 Public Class STP
     Implements IL5A_STP
@@ -16,6 +17,15 @@ Public Class STP
     ' パターン共通の基本パラメータ: PNO_SYS_ で始まるキーとこれらのキー
     Private Const BASE_PREFIX As String = "PNO_SYS_"
     Private Shared ReadOnly BaseKeys() As String = {"PNO_PROG_SEGT", "PNO_PV_DP_L1", "PNO_PV_RH_L1", "PNO_PV_RL_L1", "PNO_PV_RH_L2", "PNO_PV_RL_L2"}
+    ' 運転情報とセグメントの項目 (Dレジスタの範囲), 使用セグメント数と使用パターンのキー
+    Private Const STAT_DREG_FIRST As Integer = 8003
+    Private Const STAT_DREG_LAST As Integer = 8030
+    Private Const SEG_DREG_FIRST As Integer = 8103
+    Private Const SEG_DREG_LAST As Integer = 8180
+    Private Const KEY_USE_SEG As String = "PNO_PTN_USE_SEG_D"
+    Private Const KEY_PTN_USE As String = "PNO_PTN_USE"
+    ' PNO_PTN_USE1.. のビット数 (MDIParent.GetPTN_USE と同じ)
+    Private Shared ReadOnly PtnUseBits() As Integer = {16, 14, 16, 16, 16, 16, 5}
 
     Private _host As IL5A_Host
     Private _l5aStatus As IL5A_Host.L5AStatus
@@ -29,7 +39,7 @@ Public Class STP
     Private _printLine As Integer
 
     Private WithEvents _form As ValueListForm
-    ' 画面の行: パターンの位置, セグメントの位置 (-1: 運転情報, -2: パターン名), paramInfo の位置
+    ' 画面の行: パターンの位置, セグメントの位置 (-1: 運転情報, -2: パターン名, -3: セグメント数), paramInfo の位置
     Private _rows As New List(Of Integer())
 
 #Region "Property"
@@ -138,6 +148,7 @@ Public Class STP
     Public Sub Show() Implements IL5A_STP.Show
         If Not IsExecute Then
             _form = New ValueListForm("Program pattern " & _paraVer, _host, False)
+            _form.Name = "StepForm"
         End If
         FillRows()
         _form.Show()
@@ -444,6 +455,9 @@ Public Class STP
                 keys.Add(head & " " & KEY_PNAME)
                 values.Add(pattern.PTN_PNAME)
                 _rows.Add(New Integer() {p, -2, -1})
+                keys.Add(head & " segments")
+                values.Add(If(IsNothing(pattern.PROG_SEG), 0, pattern.PROG_SEG.Length).ToString())
+                _rows.Add(New Integer() {p, -3, -1})
                 If Not IsNothing(pattern.PROG_STAT) AndAlso Not IsNothing(pattern.PROG_STAT.paramInfo) Then
                     For i As Integer = 0 To pattern.PROG_STAT.paramInfo.Length - 1
                         If IsNothing(pattern.PROG_STAT.paramInfo(i)) Then Continue For
@@ -467,20 +481,99 @@ Public Class STP
         _form.SetRows(keys, values)
     End Sub
 
+    ''' <summary>
+    ''' Gives the pattern count segments: the pattern items and new segments get the items of the
+    ''' parameter table with the values it holds, and the parameter DLL gets the count and the
+    ''' pattern's use flag.
+    ''' </summary>
+    Private Sub SetSegmentCount(ByVal pattern As IL5A_STP.PatternData, ByVal count As Integer)
+        If IsNothing(pattern.PROG_STAT) Then pattern.PROG_STAT = New IL5A_STP.DataSTAT
+        If IsNothing(pattern.PROG_STAT.paramInfo) OrElse pattern.PROG_STAT.paramInfo.Length = 0 Then
+            pattern.PROG_STAT.paramInfo = TableItems(STAT_DREG_FIRST, STAT_DREG_LAST, pattern.PTN_No, 1)
+        End If
+        Dim old As Integer = If(IsNothing(pattern.PROG_SEG), 0, pattern.PROG_SEG.Length)
+        ReDim Preserve pattern.PROG_SEG(count - 1)
+        For s As Integer = old To count - 1
+            pattern.PROG_SEG(s) = New IL5A_STP.DataSEG
+            pattern.PROG_SEG(s).paramInfo = TableItems(SEG_DREG_FIRST, SEG_DREG_LAST, pattern.PTN_No, s + 1)
+            SetPtnParamInfoData(pattern.PROG_SEG(s).paramInfo, pattern.PTN_No, s + 1, _paraVer)
+        Next
+        If IsNothing(_host) Then Exit Sub
+        Dim pno As Integer
+        If _host.PAR_GetParameterNoByName(KEY_USE_SEG, pno, _paraVer) Then
+            _host.PTN_SetParameter(pno, count.ToString(), _paraVer, 0, pattern.PTN_No, 1)
+        End If
+        ' 使用パターンのビット (パターン1は PNO_PTN_USE1 のビット0)
+        Dim word As Integer = 0
+        Dim bit As Integer = pattern.PTN_No - 1
+        While word < PtnUseBits.Length - 1 AndAlso bit >= PtnUseBits(word)
+            bit -= PtnUseBits(word)
+            word += 1
+        End While
+        Dim data As String = String.Empty
+        If _host.PAR_GetParameterNoByName(KEY_PTN_USE & (word + 1).ToString(), pno, _paraVer) AndAlso _host.PAR_GetParameter(pno, data, _paraVer) Then
+            Dim flags As Integer = 0
+            Integer.TryParse(data, flags)
+            If count > 0 Then flags = flags Or (1 << bit) Else flags = flags And Not (1 << bit)
+            _host.PAR_SetParameter(pno, flags.ToString(), _paraVer)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The items of the register resource from firstDReg to lastDReg with the values the parameter
+    ''' table holds for the pattern and segment.
+    ''' </summary>
+    Private Function TableItems(ByVal firstDReg As Integer, ByVal lastDReg As Integer, ByVal ptnNo As Integer, ByVal segNo As Integer) As IL5A_PAR.ParameterInfomation()
+        Dim list As New List(Of IL5A_PAR.ParameterInfomation)
+        If IsNothing(_host) Then Return list.ToArray()
+        Dim resource As IL5A_Host.NeptuneResource = _host.GetALLRegister(_paraVer)
+        If IsNothing(resource) OrElse IsNothing(resource.Items) Then Return list.ToArray()
+        For Each item As IL5A_Host.NeptuneResource In resource.Items
+            If item.DRegisterAddress < firstDReg OrElse item.DRegisterAddress > lastDReg Then Continue For
+            Dim info As New IL5A_PAR.ParameterInfomation()
+            info.paraKeyName = item.KeyName
+            If Not _host.PAR_GetParameterNoByName(item.KeyName, info.paramNo, _paraVer) Then Continue For
+            info.ParaID = info.paramNo.ToString()
+            info.ParaMark = item.Mark
+            Dim data As String = String.Empty
+            _host.PTN_GetParameter(info.paramNo, data, _paraVer, , ptnNo, segNo)
+            info.ParaData = If(data, String.Empty).Trim()
+            Dim type As Integer
+            If _host.PAR_GetType(info.paramNo, type, _paraVer) Then info.ParaType = CType(type, IL5A_Host.TE_PARA_TYPE)
+            Dim dp As Integer
+            If _host.PTN_GetDPReal(info.paramNo, dp, _paraVer, , ptnNo, segNo) Then info.ParaDecimalPoint = dp
+            list.Add(info)
+        Next
+        Return list.ToArray()
+    End Function
+
     Private Sub _form_ValueChanged(ByVal index As Integer, ByVal key As String, ByVal value As String) Handles _form.ValueChanged
         If IsNothing(_stepData) OrElse index < 0 OrElse index >= _rows.Count Then Exit Sub
         Dim row() As Integer = _rows(index)
         Dim pattern As IL5A_STP.PatternData = _stepData.PatternDatas(row(0))
+        Dim info As IL5A_PAR.ParameterInfomation = Nothing
         Select Case row(1)
+            Case -3
+                Dim count As Integer
+                If Not Integer.TryParse(value, count) OrElse count < 0 OrElse count = If(IsNothing(pattern.PROG_SEG), 0, pattern.PROG_SEG.Length) Then Exit Sub
+                SetSegmentCount(pattern, count)
+                ' The rows change: they are rebuilt after the edit has ended.
+                _form.BeginInvoke(New MethodInvoker(AddressOf FillRows))
             Case -2
                 If pattern.PTN_PNAME = value Then Exit Sub
                 pattern.PTN_PNAME = value
+                info = New IL5A_PAR.ParameterInfomation() With {.paraKeyName = KEY_PNAME, .ParaData = value}
+                SetPtnParamInfoData(New IL5A_PAR.ParameterInfomation() {info}, pattern.PTN_No, 1, _paraVer)
             Case -1
-                If pattern.PROG_STAT.paramInfo(row(2)).ParaData = value Then Exit Sub
-                pattern.PROG_STAT.paramInfo(row(2)).ParaData = value
+                info = pattern.PROG_STAT.paramInfo(row(2))
+                If info.ParaData = value Then Exit Sub
+                info.ParaData = value
+                SetPtnParamInfoData(New IL5A_PAR.ParameterInfomation() {info}, pattern.PTN_No, 1, _paraVer)
             Case Else
-                If pattern.PROG_SEG(row(1)).paramInfo(row(2)).ParaData = value Then Exit Sub
-                pattern.PROG_SEG(row(1)).paramInfo(row(2)).ParaData = value
+                info = pattern.PROG_SEG(row(1)).paramInfo(row(2))
+                If info.ParaData = value Then Exit Sub
+                info.ParaData = value
+                SetPtnParamInfoData(New IL5A_PAR.ParameterInfomation() {info}, pattern.PTN_No, row(1) + 1, _paraVer)
         End Select
         _stepData.Modified = True
         RaiseEvent Modified()
