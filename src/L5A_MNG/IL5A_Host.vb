@@ -126,8 +126,9 @@ Namespace L5A_MNG
             ProgramaMT4 = 85
             RS485P4 = 86
             EthernetCP6 = 87
-            R3388 = 88
-            R3386 = 89
+            ' The program (pattern) series: the cycle reads their pattern status.
+            R3388 = UP50A
+            R3386 = UP35A
         End Enum
 
         ''' <summary>
@@ -1843,7 +1844,7 @@ Namespace L5A_MNG
 
             ''' <summary>
             ''' True when both hold the same model code: the same code type and every member of
-            ''' that code equal.
+            ''' that code equal, except DUMMY_UT35J, which the controller never sends.
             ''' </summary>
             Private Function IsEqualsMSCode(ByVal other As L5A_DataSystem) As Boolean
                 If SYS_MSTYPE <> other.SYS_MSTYPE Then
@@ -1852,7 +1853,9 @@ Namespace L5A_MNG
                 If SYS_MSTYPE = SYS_MSTYPES.DETAIL Then
                     Return SYSCODE_DTL.Equals(other.SYSCODE_DTL)
                 End If
-                Return SYSCODE_STD.Equals(other.SYSCODE_STD)
+                Dim code As SYSCODE_STD_T = SYSCODE_STD
+                code.DUMMY_UT35J = other.SYSCODE_STD.DUMMY_UT35J
+                Return code.Equals(other.SYSCODE_STD)
             End Function
 
             ''' <summary>

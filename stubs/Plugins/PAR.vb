@@ -286,6 +286,10 @@ Public Class PAR
         ChangeValue(_rowIndexes, index, value)
     End Sub
 
+    Private Sub _form_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles _form.FormClosed
+        If Not IsNothing(_host) Then _host.RemoveWindow(IL5A_Host.TypeSubWindow.RegisterWindow)
+    End Sub
+
     Private Sub _customForm_ValueChanged(ByVal index As Integer, ByVal key As String, ByVal value As String) Handles _customForm.ValueChanged
         ChangeValue(_customRowIndexes, index, value)
         If IsOpen(_form) Then FillRows(_form, _rowIndexes, False)

@@ -212,11 +212,16 @@ Public Class STP
 
 #Region "Method (data)"
     ''' <summary>
-    ''' A check list of the patterns of ToolSegData (index 0 for pattern 1; those with segments are
-    ''' checked). ToolPtn, and TempPtn when given, come back with the checked flags.
+    ''' A check list of the patterns of ToolSegData, or of HXSSegData for reading and erasing
+    ''' (index 0 for pattern 1; those with segments are checked). ToolPtn, and TempPtn when given, come back with the checked flags.
     ''' </summary>
     Public Function ShowPatternSelectDialog(ByVal ToolBaseParameter As IL5A_STP.BaseParameter, ByVal tempBaseParameter As IL5A_STP.BaseParameter, ByVal ToolSegData() As IL5A_STP.PatternSelectData, ByVal HXSSegData() As IL5A_STP.PatternSelectData, ByVal PatternSelectOpenType As IL5A_STP.L5A_DataStep.PatternSelectType, ByRef ToolPtn As List(Of Boolean), ByVal PtnFileList As System.Collections.Hashtable, ByVal pMe As IL5A_Host, Optional ByRef TempPtn As List(Of Boolean) = Nothing, Optional ByVal NokoriSeg As Integer = -1) As System.Windows.Forms.DialogResult Implements IL5A_STP.ShowPatternSelectDialog
         Dim source() As IL5A_STP.PatternSelectData = ToolSegData
+        ' Reading and erasing choose among the controller's patterns.
+        Select Case PatternSelectOpenType
+            Case IL5A_STP.L5A_DataStep.PatternSelectType.PATRN_READ_FL, IL5A_STP.L5A_DataStep.PatternSelectType.PATRN_READ_SG, IL5A_STP.L5A_DataStep.PatternSelectType.PATRN_ERAS_SG
+                If Not IsNothing(HXSSegData) Then source = HXSSegData
+        End Select
         If IsNothing(source) Then source = HXSSegData
         If IsNothing(source) Then source = New IL5A_STP.PatternSelectData() {}
 
