@@ -67,8 +67,9 @@ Namespace L5A_MNG
             FX5U = 27
             F3UP11_N = 28
             F3FU40_N = 29
-            L5A_D3_SERIES = 30
-            L5A_F3_SERIES = 31
+            ' The program (pattern) series: PrintSelectionDialog offers their patterns.
+            L5A_D3_SERIES = UP50A
+            L5A_F3_SERIES = UP35A
             ' The series whose files hold patterns (SubformFile's Step node) and custom displays.
             L5A_11_dll = UP50A
             L5A_60_dll = UP35A

@@ -609,6 +609,8 @@ Public Class LLP
             _ptnValues(key) = New Dictionary(Of Integer, String)
         End If
         _ptnValues(key)(pno) = If(pData, String.Empty)
+        ' A segment value makes the pattern one in use, as the controller counts it.
+        If IsSegmentArea(r) Then SetPatternUsed(ResolveVersion(DLLVersion, IL5A_Host.DLLType.None), a_ptnno)
         Return True
     End Function
 #End Region
@@ -668,6 +670,24 @@ Public Class LLP
         Next
         Return count
     End Function
+
+    ''' <summary>
+    ''' Sets the pattern's bit of PNO_PTN_USE1..7 (16, 14, 16, 16, 16, 16 and 5 patterns a word).
+    ''' </summary>
+    Private Sub SetPatternUsed(ByVal ver As String, ByVal ptnno As Integer)
+        Dim bits() As Integer = {16, 14, 16, 16, 16, 16, 5}
+        Dim word As Integer = 0
+        Dim bit As Integer = ptnno - 1
+        While word < bits.Length - 1 AndAlso bit >= bits(word)
+            bit -= bits(word)
+            word += 1
+        End While
+        Dim r As ParameterTable.Row = _table.FindByKey("PNO_PTN_USE" & (word + 1).ToString())
+        If IsNothing(r) Then Exit Sub
+        Dim flags As Integer = 0
+        Integer.TryParse(GetValue(ver, r), flags)
+        PAR_SetParameter(r.PNo, (flags Or (1 << bit)).ToString(), ver)
+    End Sub
 
     Private Shared Function IsSegmentArea(ByVal r As ParameterTable.Row) As Boolean
         Return Not IsNothing(r) AndAlso r.DReg >= SEGMENT_AREA_FIRST AndAlso r.DReg <= SEGMENT_AREA_LAST

@@ -538,7 +538,8 @@ Public Class STP
             Dim info As New IL5A_PAR.ParameterInfomation()
             info.paraKeyName = item.KeyName
             If Not _host.PAR_GetParameterNoByName(item.KeyName, info.paramNo, _paraVer) Then Continue For
-            info.ParaID = info.paramNo.ToString()
+            ' The pattern download finds each item by ParaID = key name.
+            info.ParaID = item.KeyName
             info.ParaMark = item.Mark
             Dim data As String = String.Empty
             _host.PTN_GetParameter(info.paramNo, data, _paraVer, , ptnNo, segNo)
