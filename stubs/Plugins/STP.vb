@@ -187,10 +187,10 @@ Public Class STP
     End Sub
 
     ''' <summary>
-    ''' Prints the CSV lines of every pattern of data between the page margins, going on where the
-    ''' last page ended.
+    ''' Prints the CSV lines of every pattern of data between headerEnd and footerStart (the host
+    ''' passes them as for PAR), going on where the last page ended.
     ''' </summary>
-    Public Sub GetPrintPage(ByVal data As IL5A_STP.L5A_DataStep, ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByVal totalPages As Integer, ByVal currentPage As Integer) Implements IL5A_STP.GetPrintPage
+    Public Sub GetPrintPage(ByVal data As IL5A_STP.L5A_DataStep, ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByVal headerEnd As Integer, ByVal footerStart As Integer) Implements IL5A_STP.GetPrintPage
         Dim lines As New List(Of String)
         If Not IsNothing(data) AndAlso Not IsNothing(data.PatternDatas) Then
             For Each pattern As IL5A_STP.PatternData In data.PatternDatas
@@ -198,9 +198,9 @@ Public Class STP
                 lines.AddRange(PatternLines(pattern))
             Next
         End If
-        Dim y As Integer = e.MarginBounds.Top
+        Dim y As Integer = headerEnd
         Using font As New Font("Arial", 9)
-            While _printLine < lines.Count AndAlso y + LINE_HEIGHT <= e.MarginBounds.Bottom
+            While _printLine < lines.Count AndAlso y + LINE_HEIGHT <= footerStart
                 e.Graphics.DrawString(lines(_printLine), font, Brushes.Black, e.MarginBounds.Left, y)
                 y += LINE_HEIGHT
                 _printLine += 1
