@@ -277,9 +277,10 @@ Partial Public Class MDIParent
                     Me._subwinFileWindow.SYS_MODEL = sys_model
 
                     Me._subwinFileWindow.DLLType = IL5A_Host.ModelDLLReference.GetSeriesByModel(sys_model, Me._L5AWorkData.SystemData.GetSYS_TYPE1)
+                    ' Not an MDI child: Mono refuses a form with an MDI parent in the panel's Controls.
+                    ' Set once: under Mono, TopLevel = False also hides the form.
+                    Me._subwinFileWindow.TopLevel = False
                 End If
-                ' Not an MDI child: Mono refuses a form with an MDI parent in the panel's Controls.
-                Me._subwinFileWindow.TopLevel = False
 
                 SubFormTemp = Me._subwinFileWindow
 

@@ -1862,7 +1862,8 @@ Namespace L5A_MNG
             ''' <summary>
             ''' Checks this data against other (the controller's or another file's) before the
             ''' operation checkType. Compares: the series only; the whole model code; the model
-            ''' code and the control mode; the model code with the ladder in use on both; the
+            ''' code and the control mode; for the ladder monitor, other's series is not one
+            ''' without it (UT75A, UT35L, UT35J, UT32E); the model code with the ladder in use on both; the
             ''' control mode only; or the pattern items (PatternDataCompare) and the model code.
             ''' Kinds that need no check give True.
             ''' </summary>
@@ -1873,9 +1874,14 @@ Namespace L5A_MNG
                     Case SystemdataCheckType.Download_All, SystemdataCheckType.Download_Parameter, _
                          SystemdataCheckType.パラーメータチェック
                         Return IsEqualsMSCode(other)
-                    Case SystemdataCheckType.Upload_Parameter, SystemdataCheckType.Upload_Ladder, _
-                         SystemdataCheckType.Monitor_Ladder
+                    Case SystemdataCheckType.Upload_Parameter, SystemdataCheckType.Upload_Ladder
                         Return IsEqualsMSCode(other) AndAlso CTLMD = other.CTLMD
+                    Case SystemdataCheckType.Monitor_Ladder
+                        Select Case ModelDLLReference.GetSeriesByModel(other.GetModel(), other.GetSYS_TYPE1())
+                            Case DLLType.UT75A, DLLType.UT35L, DLLType.UT35J, DLLType.UT32E
+                                Return False
+                        End Select
+                        Return True
                     Case SystemdataCheckType.Compare_Ladder, SystemdataCheckType.ラダーチェック
                         Return IsEqualsMSCode(other) AndAlso LADDER_USE = 1 AndAlso other.LADDER_USE = 1
                     Case SystemdataCheckType.Download_Ladder
