@@ -283,6 +283,10 @@ Public Class STP
             Dim pno As Integer = info.paramNo
             If Not String.IsNullOrEmpty(info.paraKeyName) Then
                 _host.PAR_GetParameterNoByName(info.paraKeyName, pno, DLLVersion)
+                ' The host writes the item back by its number (WritePtnDataDLL) and a pattern
+                ' download finds it by ParaID = key name, as for the editor's own items.
+                info.paramNo = pno
+                info.ParaID = info.paraKeyName
             End If
             _host.PTN_SetParameter(pno, If(info.ParaData, String.Empty), DLLVersion, 0, PtnNo, SegNo)
         Next
