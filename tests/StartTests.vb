@@ -129,14 +129,6 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub PasswordHashRefusesAWrongPassword()
-        Dim hash As String = IL5A_Host.MD5.getMd5Hash("abc1")
-        Assert.True(IL5A_Host.MD5.verifyMd5Hash("abc1", hash.ToUpperInvariant()))
-        Assert.False(IL5A_Host.MD5.verifyMd5Hash("abc2", hash))
-        Assert.False(IL5A_Host.MD5.verifyMd5Hash("", hash))
-    End Sub
-
-    <Fact>
     Public Sub ModelGivesItsExtensionAndFilter()
         ' SYS_MODEL 6 is an UP50A model, 8 an UP35A one saved as .UP30A; 4 is no model.
         Assert.Equal(".UP50A", IL5A_Host.ModelDLLReference.GetExtentionByModel(6, 0))

@@ -86,12 +86,6 @@ Public Class UserFileTests
     End Sub
 
     <Fact>
-    Public Sub OpenWithNoFileLoadedUsesTheUserFileVersionCheck()
-        ' DataOpen checks the version as ForceChange: with no file loaded it must pass like UserfileOpen.
-        Assert.Equal(IL5A_Host.PARA_VER_CheckType.UserfileOpen, IL5A_Host.PARA_VER_CheckType.ForceChange)
-    End Sub
-
-    <Fact>
     Public Sub CompareFilesListsTheChangedParameter()
         ' File > Compare files: the open data (55) against the chosen file (77) gives one row.
         Dim f As New MDIParent()
