@@ -316,6 +316,17 @@ Partial Public Class MDIParent
             Return False
         End If
 
+        ' A plain open replaces the open data, so that data is closed first as DataNew does (save
+        ' question, child windows). Cancel keeps it and opens nothing.
+        If compareMode = CompareType.none Then
+            Dim openedData As L5AData = _L5ATempData
+            If Not DataClose() Then
+                _L5ATempData = Nothing
+                Return False
+            End If
+            _L5ATempData = openedData
+        End If
+
         If Not ModelCheck(_L5ATempData.SystemData.SYSCODE_DTL.SYS_MODEL, _
                       _L5ATempData.SystemData.GetSYS_TYPE1, _
                       _L5ATempData.SystemData.SYSCODE_DTL.SYS_PROG, _

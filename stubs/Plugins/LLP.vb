@@ -40,6 +40,8 @@ Public Class LLP
     Private _values As New Dictionary(Of String, Dictionary(Of Integer, String))
     ' PARA_VER|ptn|seg → (pno → data)
     Private _ptnValues As New Dictionary(Of String, Dictionary(Of Integer, String))
+    ' DLLType|PARA_VER taken into use by PAR_SetInitializeDLL
+    Private _inUse As New List(Of String)
 
     ''' <summary>
     ''' A plain menu: the rows of one register area (DReg in blocks of 100).
@@ -172,10 +174,16 @@ Public Class LLP
     End Sub
 
     ''' <summary>
-    ''' Returns the values of the version to the initial values of the table.
+    ''' The first call for a type and version (GetALLRegister, once its registers are read) takes the DLL
+    ''' into use with the values already set; every later call (closing the data, aborting the wizard)
+    ''' returns the values of the version to the initial values of the table.
     ''' </summary>
     Public Function PAR_SetInitializeDLL(ByVal DLLVersion As String, ByVal DLLType As IL5A_Host.DLLType) As Boolean Implements IL5A_LLP.PAR_SetInitializeDLL
         Dim ver As String = ResolveVersion(DLLVersion, DLLType)
+        If Not _inUse.Contains(GetDLLType(DLLType).ToString() & "|" & ver) Then
+            _inUse.Add(GetDLLType(DLLType).ToString() & "|" & ver)
+            Return ExistPARA_VER(ver, DLLType, True)
+        End If
         If _values.ContainsKey(ver) Then
             _values.Remove(ver)
         End If
