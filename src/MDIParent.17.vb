@@ -480,7 +480,7 @@ Partial Public Class MDIParent
             Me.SetPARDLL_LangguageID(dtype, version)
 
             'Systemdataチェック
-            If SystemdataCheckPROG(_L5ATempData.StepData.PatternDatas(0).BaseParameter, L5A_MNG.IL5A_Host.L5A_DataSystem.SystemdataCheckType.AllCheckPNO_SYS_CHK_SLOW, False) = False Then
+            If SystemdataCheckPROG(_L5ATempData.StepData.PatternDatas(0).BaseParameter, L5A_MNG.IL5A_Host.L5A_DataSystem.SystemdataCheckType.AllCheckPNO_SYS_CHK_SLOW, True) = False Then
                 Exit Sub
             End If
 

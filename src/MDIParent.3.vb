@@ -555,7 +555,9 @@ Partial Public Class MDIParent
 
     Private Sub StartGuideDialogTimer_Start()
         ' The 1 ms timer only defers the start guide until the message loop is running, so it
-        ' opens after the current startup handler has returned.
+        ' opens after the current startup handler has returned. A timer still waiting is stopped,
+        ' so one start guide opens.
+        If Not IsNothing(_timerStartGuideDialog) Then _timerStartGuideDialog.Stop()
         _timerStartGuideDialog = New Timer
         AddHandler _timerStartGuideDialog.Tick, AddressOf timerStartGuideDialogTick
         _timerStartGuideDialog.Interval = 1

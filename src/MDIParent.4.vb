@@ -466,6 +466,12 @@ Partial Public Class MDIParent
 
                 SynchronizeParameterDLL()
                 SynchronizeParameterDLLbyStep()
+                ' Running editors show the uploaded data.
+                If pluginPAR.IsExecute Or pluginPAR.isExecute_Custom Then
+                    pluginPAR.ReloadData()
+                End If
+                pluginLAD.LadderData = _L5AWorkData.LadderData
+                pluginLAD.ReloadData()
 
                 RefleshTitleBar()
                 GetRegisterInformation(GetDllType(CType(-1, IL5A_Host.DLLType)), _L5AWorkData.SystemData.PARA_VER, False)

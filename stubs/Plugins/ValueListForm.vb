@@ -81,6 +81,16 @@ Friend Class ValueListForm
         Return button
     End Function
 
+    ''' <summary>
+    ''' Read by name before the program uses the data (GridValueCommit): the stand-in's grid never
+    ''' cancels a validation.
+    ''' </summary>
+    Public ReadOnly Property ValidationCancel() As Boolean
+        Get
+            Return False
+        End Get
+    End Property
+
     Private Sub _grid_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles _grid.CellEndEdit
         If e.RowIndex < 0 OrElse e.ColumnIndex <> 1 Then Exit Sub
         Dim row As DataGridViewRow = _grid.Rows(e.RowIndex)
