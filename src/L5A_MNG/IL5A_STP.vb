@@ -155,12 +155,13 @@ Namespace L5A_MNG
             End Function
 
             ''' <summary>
-            ''' システム情報固有項目のチェック: every PNO_SYS_ item held by both must have the same
-            ''' value (numbers compared as numbers, other text after trimming).
+            ''' Checks the program item of the system data: PNO_SYS_PROG held by both must have the
+            ''' same value (numbers compared as numbers, other text after trimming). The model is
+            ''' checked apart (CheckPatternModel).
             ''' </summary>
             Public Function checkSYS_PROG(ByVal distinationData As BaseParameter) As Boolean
                 For Each item As KeyValuePair(Of String, IL5A_PAR.ParameterInfomation) In Parameter
-                    If Not item.Key.StartsWith("PNO_SYS_") OrElse IsNothing(item.Value) Then
+                    If Not item.Key.Equals("PNO_SYS_PROG") OrElse IsNothing(item.Value) Then
                         Continue For
                     End If
                     If Not distinationData.Parameter.ContainsKey(item.Key) OrElse IsNothing(distinationData.Parameter(item.Key)) Then
