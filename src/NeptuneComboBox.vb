@@ -32,6 +32,14 @@ Public Class NeptuneComboBox
         Me.SelectedIndex = _cancelSelectedIndex
     End Sub
 
+    Protected Overrides Sub OnDropDown(ByVal e As System.EventArgs)
+        ' The choice shown when the list opens is the one a pick from it returns to, also when the
+        ' same item is picked again (no SelectedIndexChanged) after a change from code.
+        _currentIndex = Me.SelectedIndex
+        _cancelSelectedIndex = _currentIndex
+        MyBase.OnDropDown(e)
+    End Sub
+
     Protected Overrides Sub OnSelectedIndexChanged(ByVal e As System.EventArgs)
         RememberIndex()
         MyBase.OnSelectedIndexChanged(e)

@@ -10,6 +10,11 @@ Public Class ControlsTests
             Me.SelectedIndex = index
             OnSelectionChangeCommitted(EventArgs.Empty)
         End Sub
+
+        Public Sub UserPicksFromTheList(ByVal index As Integer)
+            OnDropDown(EventArgs.Empty)
+            UserSelects(index)
+        End Sub
     End Class
 
     <Fact>
@@ -39,6 +44,19 @@ Public Class ControlsTests
             Assert.Equal(1, combo.SelectedIndex)
 
             Assert.Equal(New Integer() {0, 1, 1}, seenBefore.ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NeptuneComboBoxPickingTheShownChoiceAgainReturnsToIt()
+        ' The system data form sets PARA_VER from code, then the user picks the same item in the list.
+        Using combo As New UserComboBox()
+            combo.Items.AddRange(New Object() {"A", "B"})
+            combo.SelectedIndex = 0
+            Dim seenBefore As Integer = -2
+            AddHandler combo.SelectionChangeCommitted, Sub(sender As Object, e As EventArgs) seenBefore = combo.CancelSelectedIndex
+            combo.UserPicksFromTheList(0)
+            Assert.Equal(0, seenBefore)
         End Using
     End Sub
 
