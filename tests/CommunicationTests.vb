@@ -106,6 +106,16 @@ Public Class CommunicationTests
             Assert.Equal(IL5A_Host.RSSEQ_ERR.COMM_SUCCESS, reply.Errcd)
             f.ExchangeRecvData(read._CommMode(0).AdrList, reply.byteRecvData)
             Assert.Equal(77, CInt(read._CommMode(0).AdrList(0).nData))
+
+            ' User-default setting keeps 77, user-default initialize puts it back over 88, factory initialize the table's 50.
+            For Each item As String() In {({"PNO_USER_DEF_SET", "1", "77"}), ({"PNO_P_L1_P0", "88", "88"}), ({"PNO_USER_INIT", "12345", "77"}), ({"PNO_PARA_INIT", "-12345", "50"})}
+                write = Script(IL5A_Host.CommFuncCode.uCMN_DWRITE32, item(0), item(1))
+                host.SetCommunicationAddress(write, False, "R1.01.01", IL5A_Host.DLLType.UP50A)
+                Assert.Equal(IL5A_Host.RSSEQ_ERR.COMM_SUCCESS, Send(comm, host.GetCommunicationRequestCommand(write, IL5A_Host.CommSourceIDType.CommDialog)).Errcd)
+                reply = Send(comm, host.GetCommunicationRequestCommand(read, IL5A_Host.CommSourceIDType.CommDialog))
+                f.ExchangeRecvData(read._CommMode(0).AdrList, reply.byteRecvData)
+                Assert.Equal(CInt(item(2)), CInt(read._CommMode(0).AdrList(0).nData))
+            Next
         Finally
             f.Dispose()
         End Try

@@ -11,6 +11,9 @@ Public Class Controller
     Private Const WINDOW_SIZE As Integer = 80
     '全パターン削除のキー
     Private Const PTN_INIT_ALL As Integer = 13579
+    '工場出荷初期化・ユーザ初期化のキー
+    Private Const PARA_INIT_KEY As Integer = -12345 And &HFFFF
+    Private Const USER_INIT_KEY As Integer = 12345
     'PTN_USE1..7 の各ワードのビット数
     Private Shared ReadOnly PTN_USE_BITS() As Integer = {16, 14, 16, 16, 16, 16, 5}
 
@@ -26,6 +29,10 @@ Public Class Controller
     Private ReadOnly _idWord As Integer
     Private ReadOnly _headerWindow As Integer
     Private ReadOnly _segmentWindow As Integer
+    Private ReadOnly _parameters As List(Of ParameterTable.ParameterLine)
+    '初期値とユーザ初期値 (パラメータのレジスタ)
+    Private ReadOnly _initial() As Integer
+    Private ReadOnly _userDefault() As Integer
 
     Public Sub New(ByVal table As ParameterTable, ByVal version As ParameterTable.VersionLine)
         For Each p As ParameterTable.ParameterLine In table.Parameters
@@ -41,6 +48,18 @@ Public Class Controller
         End If
         _headerWindow = _dreg("PNO_PROG_PTNO_SEL")
         _segmentWindow = _dreg("PNO_SEG_TSP") - 2
+        _parameters = table.Parameters
+        _initial = CType(_regs.Clone(), Integer())
+        _userDefault = CType(_regs.Clone(), Integer())
+    End Sub
+
+    ''' <summary>
+    ''' Copies the registers of every parameter of the table.
+    ''' </summary>
+    Private Sub CopyParameters(ByVal source() As Integer, ByVal target() As Integer)
+        For Each p As ParameterTable.ParameterLine In _parameters
+            Array.Copy(source, p.DReg, target, p.DReg, Math.Max(p.Size, 1))
+        Next
     End Sub
 
     ''' <summary>
@@ -145,9 +164,19 @@ Public Class Controller
     End Sub
 
     ''' <summary>
-    ''' 書き込み後の処理: deletes, and the erase / initialize status back to 0.
+    ''' 書き込み後の処理: deletes, factory / user-default initialize, user-default setting, and the
+    ''' erase / initialize status back to 0.
     ''' </summary>
     Private Sub AfterWrite()
+        If Reg("PNO_PARA_INIT") = PARA_INIT_KEY Then
+            CopyParameters(_initial, _regs)
+        End If
+        If Reg("PNO_USER_INIT") = USER_INIT_KEY Then
+            CopyParameters(_userDefault, _regs)
+        End If
+        If Reg("PNO_USER_DEF_SET") = 1 Then
+            CopyParameters(_regs, _userDefault)
+        End If
         If Reg("PNO_PRG_PTN_INIT") = PTN_INIT_ALL Then
             _banks.Clear()
         End If
