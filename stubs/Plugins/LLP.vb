@@ -51,6 +51,8 @@ Public Class LLP
         Public Rows As New List(Of ParameterTable.Row)
     End Class
     Private _menus As List(Of Menu)
+    ' レジスタ領域のメニューの数 (その後ろは MENU 行の画面)
+    Private _areaCount As Integer
 
     Sub New()
         _table = ParameterTable.LoadBesideAssembly()
@@ -417,8 +419,8 @@ Public Class LLP
     End Function
 
     ''' <summary>
-    ''' Type 0: the register resources (one line per row, then one per menu), in the layout of
-    ''' NeptuneResource.Add. Type 1: the register map (one line per register area).
+    ''' Type 0: the register resources (one line per row, then one per register area menu), in the
+    ''' layout of NeptuneResource.Add. Type 1: the register map (one line per register area).
     ''' </summary>
     Public Function PAR_GetResorceInfo(ByVal ResorceType As Integer, ByVal resIndex As Integer, ByRef ResorceValue As String, ByVal DLLVersion As String, ByVal dllType As IL5A_Host.DLLType) As Boolean Implements IL5A_LLP.PAR_GetResorceInfo
         If resIndex < 0 Then Return False
@@ -429,14 +431,14 @@ Public Class LLP
                     Return True
                 End If
                 Dim menuIndex As Integer = resIndex - _table.Rows.Count
-                If menuIndex < _menus.Count Then
+                If menuIndex < _areaCount Then
                     ResorceValue = String.Join("|", New String() {resIndex.ToString(), _menus(menuIndex).Name, _menus(menuIndex).Name.Substring(MENU_PREFIX.Length), _
                                                                    _menus(menuIndex).Name.Substring(MENU_PREFIX.Length), "-1", "0", "-1", "0", "0", "0", "0", "0", "0", "0", "0", "0", "0", "0"})
                     Return True
                 End If
                 Return False
             Case 1
-                If resIndex < _menus.Count Then
+                If resIndex < _areaCount Then
                     Dim m As Menu = _menus(resIndex)
                     ' The map ranges count from 1 (the program looks up address - 1).
                     Dim first As Integer = m.Rows.Min(Function(r) r.DReg) + 1
@@ -801,7 +803,8 @@ Public Class LLP
     End Function
 
     ''' <summary>
-    ''' Plain menus: one per register area (blocks of 100 D registers), named PNO_MENU_D&lt;first&gt;.
+    ''' Plain menus: one per register area (blocks of 100 D registers), named PNO_MENU_D&lt;first&gt;,
+    ''' then one per screen of the table (MENU lines).
     ''' </summary>
     Private Function BuildMenus() As List(Of Menu)
         Dim menus As New List(Of Menu)
@@ -816,6 +819,15 @@ Public Class LLP
             byBlock(block).Rows.Add(r)
         Next
         menus.AddRange(byBlock.Values)
+        _areaCount = menus.Count
+        For Each screen As KeyValuePair(Of String, String()) In _table.Menus
+            Dim m As New Menu()
+            m.Name = screen.Key
+            For Each key As String In screen.Value
+                m.Rows.Add(_table.FindByKey(key))
+            Next
+            menus.Add(m)
+        Next
         Return menus
     End Function
 

@@ -34,6 +34,8 @@ Public Class PAR
     ' 画面の行と paramInfo の位置
     Private _rowIndexes As New List(Of Integer)
     Private _customRowIndexes As New List(Of Integer)
+    ' カスタム表示の画面に並ぶキー
+    Private _customKeys As New List(Of String)
 
 #Region "Property"
     Public ReadOnly Property PluginInfo() As IL5A_PAR.PluginInformation Implements IL5A_PAR.PluginInfo
@@ -177,7 +179,7 @@ Public Class PAR
     End Sub
 
     ''' <summary>
-    ''' Opens the list of the parameters marked for the custom display (index 0 to 4).
+    ''' Opens the list of the parameters of custom display screen index + 1 (index 0 to 4).
     ''' </summary>
     Public Sub ShowCustom(ByVal index As Integer) Implements IL5A_PAR.ShowCustom
         If IsOpen(_customForm) Then
@@ -185,16 +187,17 @@ Public Class PAR
         End If
         _customForm = New ValueListForm("Custom display " & (index + 1).ToString(), _host, False)
         _customForm.Name = "CustomDisp"
-        FillRows(_customForm, _customRowIndexes, True)
+        _customKeys = ScreenKeys("PNO_MENU_CUSTOM_DISPLAY" & (index + 1).ToString() & "_TOOL")
+        FillRows(_customForm, _customRowIndexes, _customKeys)
         _customForm.Show()
     End Sub
 
     Public Sub ReloadData() Implements IL5A_PAR.ReloadData
         If IsOpen(_form) Then
-            FillRows(_form, _rowIndexes, False)
+            FillRows(_form, _rowIndexes, Nothing)
         End If
         If IsOpen(_customForm) Then
-            FillRows(_customForm, _customRowIndexes, True)
+            FillRows(_customForm, _customRowIndexes, _customKeys)
         End If
     End Sub
 
@@ -254,7 +257,10 @@ Public Class PAR
         Return Not IsNothing(form) AndAlso Not form.IsDisposed
     End Function
 
-    Private Sub FillRows(ByVal form As ValueListForm, ByVal indexes As List(Of Integer), ByVal customOnly As Boolean)
+    ''' <summary>
+    ''' The rows of DataParameter; with screenKeys only those of the keys on the screen.
+    ''' </summary>
+    Private Sub FillRows(ByVal form As ValueListForm, ByVal indexes As List(Of Integer), ByVal screenKeys As List(Of String))
         Dim keys As New List(Of String)
         Dim values As New List(Of String)
         indexes.Clear()
@@ -262,7 +268,7 @@ Public Class PAR
             For i As Integer = 0 To _dataParameter.paramInfo.Length - 1
                 Dim info As IL5A_PAR.ParameterInfomation = _dataParameter.paramInfo(i)
                 If IsNothing(info) Then Continue For
-                If customOnly AndAlso Not info.IsCustomDispParameter Then Continue For
+                If Not IsNothing(screenKeys) AndAlso Not screenKeys.Contains(info.paraKeyName) Then Continue For
                 keys.Add(info.paraKeyName)
                 values.Add(info.ParaData)
                 indexes.Add(i)
@@ -270,6 +276,25 @@ Public Class PAR
         End If
         form.SetRows(keys, values)
     End Sub
+
+    ''' <summary>
+    ''' The keys the parameter DLL lists on the screen (every display level).
+    ''' </summary>
+    Private Function ScreenKeys(ByVal menuName As String) As List(Of String)
+        Dim keys As New List(Of String)
+        Dim sheetNo, menuIndex, paramNum, groupNum, paramNo, dispAtr As Integer
+        If IsNothing(_host) OrElse Not _host.PAR_GetMenuInfoByName(menuName, sheetNo, menuIndex, paramNum, groupNum, paramNo, dispAtr, _paraVer) Then Return keys
+        For group As Integer = 1 To groupNum
+            Dim pno, attr As Integer
+            Dim name As String = String.Empty
+            Dim count As Integer = 1
+            While _host.PAR_GetParaInfoByScreen(sheetNo, menuIndex, group, _levlPara, count, pno, name, attr, _paraVer, True)
+                keys.Add(name)
+                count += 1
+            End While
+        Next
+        Return keys
+    End Function
 
     Private Sub ChangeValue(ByVal indexes As List(Of Integer), ByVal row As Integer, ByVal value As String)
         If IsNothing(_dataParameter) OrElse row < 0 OrElse row >= indexes.Count Then Exit Sub
@@ -292,7 +317,7 @@ Public Class PAR
 
     Private Sub _customForm_ValueChanged(ByVal index As Integer, ByVal key As String, ByVal value As String) Handles _customForm.ValueChanged
         ChangeValue(_customRowIndexes, index, value)
-        If IsOpen(_form) Then FillRows(_form, _rowIndexes, False)
+        If IsOpen(_form) Then FillRows(_form, _rowIndexes, Nothing)
     End Sub
 
     Private Sub WizardSave_Click(ByVal sender As Object, ByVal e As EventArgs)

@@ -4,8 +4,8 @@
 Imports System.Globalization
 
 ''' <summary>
-''' The parameter table: the VERSION lines (DLL type and PARA_VER) and one row per key, which serves
-''' every version. Comment lines start with '#'; blank lines are ignored.
+''' The parameter table: the VERSION lines (DLL type and PARA_VER), the MENU lines (screens) and one
+''' row per key, which serves every version. Comment lines start with '#'; blank lines are ignored.
 ''' </summary>
 Friend Class ParameterTable
 
@@ -96,6 +96,10 @@ Friend Class ParameterTable
 
     Public Versions As New List(Of VersionLine)
     Public Rows As New List(Of Row)
+    ''' <summary>
+    ''' MENU,menu key,key|key|... : the keys each screen lists, in the order of the table.
+    ''' </summary>
+    Public Menus As New Dictionary(Of String, String())
 
     ''' <summary>
     ''' The table beside this assembly; an absent file gives an empty table.
@@ -127,6 +131,8 @@ Friend Class ParameterTable
                     Continue For
                 End Try
                 Versions.Add(v)
+            ElseIf f(0) = "MENU" Then
+                Menus(Field(f, 1)) = Field(f, 2).Split("|"c)
             ElseIf f(0) = "Key" Then
                 header = True
             ElseIf header AndAlso f.Length >= 9 Then
