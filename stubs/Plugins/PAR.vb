@@ -328,6 +328,8 @@ Public Class PAR
         Finally
             _wizardSave = False
         End Try
+        ' The wizard is over, unless the save failed and the program keeps it (WizardSaveResult).
+        If Not _wizardSaveResult AndAlso IsOpen(_form) Then _form.Close()
     End Sub
 
     Private Sub WizardCancel_Click(ByVal sender As Object, ByVal e As EventArgs)
