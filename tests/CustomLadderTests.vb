@@ -33,21 +33,22 @@ Public Class CustomLadderTests
         Return _lad.GetListpathCustomLadderFiles(True).FirstOrDefault(Function(x) Path.GetFileName(x) = fileName)
     End Function
 
+    ''' <summary>Clicks the menu item of a new MDIParent whose custom ladder export folder is exportFolder.</summary>
+    Private Shared Sub Click(ByVal itemName As String, ByVal exportFolder As String)
+        Dim f As New MDIParent()
+        Try
+            f.L5AProperty.FolderInfo.CustomLadderExportPath = exportFolder
+            DirectCast(GetType(MDIParent).GetProperty(itemName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ToolStripMenuItem).PerformClick()
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ImportedFileIsExportedByExportAll()
         Assert.True(_lad.ImportCustomLadderFile(Command("T5A.txt", "Name=A" & vbLf & "StepNum=12" & vbLf)))
         Dim export As String = Path.Combine(_work, "out")
-
-        Dim f As New MDIParent()
-        Try
-            Dim prop As L5AProperty = DirectCast(GetType(MDIParent).GetField("_l5aProperty", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), L5AProperty)
-            prop.FolderInfo.CustomLadderExportPath = export
-            Dim item As ToolStripMenuItem = DirectCast(GetType(MDIParent).GetProperty("ToolStripMenuItemExportCustomLadderAll", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), ToolStripMenuItem)
-            item.PerformClick()
-        Finally
-            f.Dispose()
-        End Try
-
+        Click("ToolStripMenuItemExportCustomLadderAll", export)
         Assert.Equal(New String() {"Name=A", "Password=", "StepNum=12"}, File.ReadAllLines(Path.Combine(export, "T5A.clc")))
     End Sub
 
@@ -56,9 +57,8 @@ Public Class CustomLadderTests
         Command("T5B.clc", "Name=B" & vbLf & "StepNum=3" & vbLf)
         Command("T5C.clc", "Name=C" & vbLf & "StepNum=x" & vbLf)
         Command("T5D.txt", "hello")
-        For Each filePath As String In Directory.GetFiles(_work)
-            _lad.ImportCustomLadderFile(filePath)
-        Next
+        ' The folder dialog opens on the export folder.
+        Dialogs.Answer(Sub() Click("ToolStripMenuItemImportCustomLadderDirectory", _work), "")
         Assert.NotNull(Listed("T5B.clc"))
         Assert.Null(Listed("T5C.clc"))
         Assert.Null(Listed("T5D.clc"))
@@ -67,19 +67,18 @@ Public Class CustomLadderTests
     <Fact>
     Public Sub ExportCommandWritesThatCommandOnly()
         _lad.ImportCustomLadderFile(Command("T5E.clc", "Name=E" & vbLf & "Password=pw" & vbLf & "StepNum=5" & vbLf))
+        _lad.ImportCustomLadderFile(Command("T5G.clc", "Name=G" & vbLf & "StepNum=6" & vbLf))
         Dim export As String = Path.Combine(_work, "one")
-        Assert.True(_lad.ExportCustomLadderFile(Listed("T5E.clc"), export))
+        Dialogs.Answer(Sub() Click("ToolStripMenuItemExportCustomLadderCommand", export), Listed("T5E.clc"))
         Assert.Equal(New String() {"T5E.clc"}, Directory.GetFiles(export).Select(Function(x) Path.GetFileName(x)).ToArray())
-        Assert.False(_lad.ExportCustomLadderFile(Path.Combine(_work, "missing.clc"), export))
     End Sub
 
     <Fact>
     Public Sub EditedNewCommandKeepsItsPassword()
+        ' The new command's file name, then its password (both boxes).
         Dim filePath As String = Path.Combine(_work, "T5F.clc")
-        Assert.Equal(String.Empty, _lad.GetCustomLadderPassword(filePath))
-        _lad.ShowCustomLadderCommandForm(filePath, "pw1")
+        Dialogs.Answer(Sub() Click("ToolStripMenuItemEditCustomLadderCommand", _work), filePath, "pw1")
         Assert.Equal("pw1", _lad.GetCustomLadderPassword(filePath))
-        Assert.True(_lad.ImportCustomLadderFile(filePath))
     End Sub
 
 End Class

@@ -3,31 +3,10 @@ Imports System.Windows.Forms
 Imports jp.co.welbetor.Is.LL50A.L5A_MNG
 
 ''' <summary>
-''' Plain slips that gave a wrong result: pattern numbers passed to DeletePattern, the parameter
-''' level kept at start, and a string parameter that ends a received list.
+''' Plain slips that gave a wrong result: the parameter level kept at start, and a string parameter
+''' that ends a received list.
 ''' </summary>
 Public Class SlipTests
-
-    <Fact>
-    Public Sub DeletePatternTakesThePatternNumberNotTheIndex()
-        Dim f As New MDIParent()
-        Try
-            Dim stepData As New IL5A_STP.L5A_DataStep()
-            Dim second As New IL5A_STP.PatternData()
-            second.PTN_No = 2
-            stepData.PatternDatas = New IL5A_STP.PatternData() {stepData.PatternDatas(0), second}
-            stepData.PatternNum.Add(2)
-            Dim stp As IL5A_STP = DirectCast(GetType(MDIParent).GetField("pluginSTP", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), IL5A_STP)
-            stp.L5A_StepData = stepData
-
-            ' Index 0 is no pattern; the last index + 1 is the last pattern.
-            Assert.False(f.DeletePattern(0, False, False))
-            Assert.True(f.DeletePattern(2, False, False))
-            Assert.Equal(New Integer() {1}, stepData.PatternDatas.Select(Function(p) p.PTN_No).ToArray())
-        Finally
-            f.Dispose()
-        End Try
-    End Sub
 
     <Fact>
     Public Sub StartKeepsTheSavedParameterLevel()

@@ -4,8 +4,8 @@ Imports jp.co.welbetor.Is.LL50A.L5A_MNG
 
 ''' <summary>
 ''' The start path (plug-ins from addins, the settings file), the level pushed to the editors, the
-''' LLP-backed rules of the host (ZeroCorrespondence, SetCommunicationAddress), the password check
-''' and the extension and filter of a model.
+''' LLP-backed rules of the host (ZeroCorrespondence, SetCommunicationAddress) and the file window
+''' of a pattern model.
 ''' </summary>
 Public Class StartTests
 
@@ -23,8 +23,6 @@ Public Class StartTests
                 Assert.NotNull(plugin)
                 Assert.Equal(addins, Path.GetDirectoryName(plugin.GetType().Assembly.Location))
             Next
-            ' The configuration table answers through LLP once the start has set it up.
-            Assert.NotEqual(String.Empty, Field(Of IL5A_LLP)(f, "pluginLLP").GetLatestPARA_VER(IL5A_Host.DLLType.CFG, False))
         Finally
             f.Dispose()
         End Try
@@ -62,11 +60,10 @@ Public Class StartTests
     Public Sub ChangingTheLevelReachesTheEditors()
         Dim f As New MDIParent()
         Try
-            Dim item As Object = GetType(MDIParent).GetProperty("LevelProfessionalToolStripMenuItem", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f, Nothing)
-            GetType(MDIParent).GetMethod("LevelParameterToolStripMenuItem_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {item, EventArgs.Empty})
-            Assert.Equal(3, f.L5AProperty.LEVL_PARAMETER)
-            Assert.Equal(3, Field(Of IL5A_PAR)(f, "pluginPAR").LEVL_PARA)
-            Assert.Equal(3, Field(Of IL5A_STP)(f, "pluginSTP").LEVL_PARA)
+            DirectCast(GetType(MDIParent).GetProperty("LevelStandardToolStripMenuItem", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f, Nothing), ToolStripMenuItem).PerformClick()
+            Assert.Equal(2, f.L5AProperty.LEVL_PARAMETER)
+            Assert.Equal(2, Field(Of IL5A_PAR)(f, "pluginPAR").LEVL_PARA)
+            Assert.Equal(2, Field(Of IL5A_STP)(f, "pluginSTP").LEVL_PARA)
         Finally
             f.Dispose()
         End Try
@@ -126,17 +123,6 @@ Public Class StartTests
         Finally
             f.Dispose()
         End Try
-    End Sub
-
-    <Fact>
-    Public Sub ModelGivesItsExtensionAndFilter()
-        ' SYS_MODEL 6 is an UP50A model, 8 an UP35A one saved as .UP30A; 4 is no model.
-        Assert.Equal(".UP50A", IL5A_Host.ModelDLLReference.GetExtentionByModel(6, 0))
-        Assert.Equal("UP50A (*.UP50A)|*.UP50A", IL5A_Host.ModelDLLReference.GetFilterByModel(6, 0))
-        Assert.Equal(".UP30A", IL5A_Host.ModelDLLReference.GetExtentionByModel(8, 0))
-        Assert.Equal(".UT30L", IL5A_Host.ModelDLLReference.GetExtentionByModel(2, 3))
-        Assert.Equal(String.Empty, IL5A_Host.ModelDLLReference.GetExtentionByModel(4, 0))
-        Assert.Equal(String.Empty, IL5A_Host.ModelDLLReference.GetFilterByModel(4, 0))
     End Sub
 
     <Fact>

@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports jp.co.welbetor.Is.LL50A.L5A_MNG
 
-''' <summary>The user file as File > Save As / Open / File password use it (L5AData, MD5).</summary>
+''' <summary>The user file as File > Save As / Open / File password use it (L5AData, FileRead).</summary>
 Public Class UserFileTests
 
     Private Shared Function NewPath(ByVal ext As String) As String
@@ -70,19 +70,26 @@ Public Class UserFileTests
 
     <Fact>
     Public Sub PasswordSetIsAskedForAndAWrongOneRefused()
-        ' File > password stores it in the system data; Open hands its hash to the password dialog,
-        ' which accepts only an entry with the same hash.
+        ' File > password stores it in the file; Open (FileRead) asks for it: the same one opens the
+        ' file, a wrong one gets a message and the dialog stays until it is cancelled.
         Dim p As String = NewPath(".UP50A")
         Dim data As L5AData = NewData()
         data.SystemData.Password = "abc1"
         Assert.True(data.Save(p))
 
-        Dim loaded As New L5AData()
-        Assert.True(loaded.Load(p, Nothing))
-        Dim stored As String = IL5A_Host.MD5.getMd5Hash(loaded.SystemData.Password)
-        Assert.True(IL5A_Host.MD5.verifyMd5Hash("abc1", stored))
-        Assert.False(IL5A_Host.MD5.verifyMd5Hash("zzz", stored))
-        Assert.False(IL5A_Host.MD5.verifyMd5Hash("ABC1", stored))
+        Dim f As New MDIParent()
+        Try
+            ' Load would create the status.
+            GetType(MDIParent).GetField("_l5aStatus", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, New IL5A_Host.L5AStatus())
+            Dim fileRead As MethodInfo = GetType(MDIParent).GetMethod("FileRead", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Dim opened As Boolean
+            Dialogs.Answer(Sub() opened = CBool(fileRead.Invoke(f, New Object() {p})), "abc1")
+            Assert.True(opened)
+            Dialogs.Answer(Sub() opened = CBool(fileRead.Invoke(f, New Object() {p})), "ABC1", "")
+            Assert.False(opened)
+        Finally
+            f.Dispose()
+        End Try
     End Sub
 
     <Fact>

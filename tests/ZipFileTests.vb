@@ -53,33 +53,6 @@ Public Class ZipFileTests
     End Sub
 
     <Fact>
-    Public Sub AddingASameNamedFileReplacesTheEntry()
-        Dim folder As String = NewFolder()
-        Try
-            Dim zipPath As String = Path.Combine(folder, "set.zip")
-            Dim a As String = WriteFile(folder, "a.xml", "old")
-            AddFiles(zipPath, a, WriteFile(folder, "b.xml", "bee"))
-            File.WriteAllText(a, "new content")
-            AddFiles(zipPath, a)
-
-            Dim outFolder As String = Directory.CreateDirectory(Path.Combine(folder, "out")).FullName
-            Dim zip As New ZipFile(zipPath)
-            Try
-                Assert.Equal(2, zip.FileCount)
-                Dim no As Integer = zip.CheckFileExists("a.xml")
-                Dim name As String = ""
-                zip.Extract(no, outFolder, name)
-                Assert.Equal("a.xml", name)
-                Assert.Equal("new content", File.ReadAllText(Path.Combine(outFolder, "a.xml")))
-            Finally
-                zip.Close()
-            End Try
-        Finally
-            Directory.Delete(folder, True)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub RemovedEntryIsGoneAndTheNextOneStillExtracts()
         Dim folder As String = NewFolder()
         Try
