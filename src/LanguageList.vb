@@ -7,6 +7,7 @@ Public Class LanguageList
     Private _CultureInfo As CultureInfo
     Private _Celsius As Boolean
     Private _Fahrenheit As Boolean
+    Private _IsExsit As Boolean
 
     Private Const COL_LCID As Integer = 0
     Private Const COL_Celsius As Integer = 1
@@ -27,14 +28,21 @@ Public Class LanguageList
             Return Me._Fahrenheit
         End Get
     End Property
+    Public ReadOnly Property IsExsit() As Boolean
+        Get
+            Return Me._IsExsit
+        End Get
+    End Property
 
     ''' <summary>
-    ''' Enableds(0) is the Celsius flag and Enableds(1) the Fahrenheit flag. The array needs at
-    ''' least two entries, and an unknown LCID makes the CultureInfo constructor throw.
+    ''' Enableds(0) is the Celsius flag, Enableds(1) the Fahrenheit flag and Enableds(2) the
+    ''' installed flag (IsExsit). The array needs at least three entries, and an unknown LCID makes
+    ''' the CultureInfo constructor throw.
     ''' </summary>
     Public Sub New(ByVal LCID As Integer, ByVal Enableds() As Boolean)
         Me._CultureInfo = New CultureInfo(LCID)
         Me._Celsius = Enableds(0)
         Me._Fahrenheit = Enableds(1)
+        Me._IsExsit = Enableds(2)
     End Sub
 End Class

@@ -538,7 +538,7 @@ Partial Public Class MDIParent
             Return -1
         End If
 
-        result = LangList.FindIndex(Function(l) l.CultureInfo.LCID = Globalization.CultureInfo.InstalledUICulture.LCID)
+        result = LangList.FindIndex(Function(l) l.IsExsit)
         Return result
 
     End Function
