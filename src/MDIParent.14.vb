@@ -384,7 +384,7 @@ Partial Public Class MDIParent
 	End Function
 
 	''' <summary>
-	''' Dレジスタ範囲の取得. A parameter held in one register gives DRegFrom = DRegTo.
+	''' Gets the D register range. A parameter held in one register gives DRegFrom = DRegTo.
 	''' </summary>
 	Public Function PAR_DRegNo(ByVal pno As Integer, ByRef DRegFrom As Integer, ByRef DRegTo As Integer, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As IL5A_Host.DLLType = IL5A_Host.DLLType.None) As Boolean
 		setDebugDllVer(DLLVersion, dllType)
@@ -407,7 +407,8 @@ Partial Public Class MDIParent
 	End Function
 
 	''' <summary>
-	''' 初期値の取得. initValue and length are left as they were when the plugin does not know pno.
+	''' Gets the initial value. initValue and length are left as they were when the plugin does not
+	''' know pno.
 	''' </summary>
 	Public Sub PAR_GetInitValue(ByVal pno As Integer, ByRef initValue As String, ByRef length As Integer, Optional ByVal DLLVersion As String = "") Implements IL5A_Host.PAR_GetInitValue
 		setDebugDllVer(DLLVersion, IL5A_Host.DLLType.None)

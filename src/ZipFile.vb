@@ -36,9 +36,9 @@ Public Class ZipFile
 
             Dim fileNameEndIndex As Integer = zipName.LastIndexOf(".")
             Dim fileNameStartIndex As Integer = zipName.LastIndexOf(IO.Path.DirectorySeparatorChar)
-            ' The name runs from the last backslash, which it includes, up to the last dot.
-            ' "C:\data\set.zip" gives start 7, end 11, so the name is "\set". A name with no
-            ' backslash, or a dot only before the last backslash, makes Substring throw.
+            ' The name runs from the last directory separator, which it includes, up to the last dot.
+            ' "/data/set.zip" gives start 5, end 9, so the name is "/set". A name with no
+            ' separator, or a dot only before the last separator, makes Substring throw.
             thisReader = New ZipReader(baseStream, zipName.Substring(fileNameStartIndex, (fileNameEndIndex - fileNameStartIndex)))
             zipEntries = thisReader.GetAllEntries()
         Catch ioex As IOException

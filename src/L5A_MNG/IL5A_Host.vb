@@ -3,7 +3,7 @@ Namespace L5A_MNG
     ''' <summary>
     ''' Host contract. MDIParent implements it; the plug-ins, the dialogs and the forms reach the
     ''' host through it. The enums, structures and small classes nested here are shared by the
-    ''' host and the plug-ins. (L5A_DataSystem is declared in IL5A_Host.L5A_DataSystem.vb.)
+    ''' host and the plug-ins. (L5A_DataSystem is one of them.)
     ''' </summary>
     Public Interface IL5A_Host
 
@@ -1035,7 +1035,7 @@ Namespace L5A_MNG
 
             'システムデータがあるか
             Public Property HasSystemdata() As Boolean
-            'ファイル名 (the name part of FilePath)
+            'ファイル名（FilePathの名前部分）
             Public ReadOnly Property FileName() As String
                 Get
                     Return System.IO.Path.GetFileName(FilePath)
