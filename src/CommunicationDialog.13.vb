@@ -1,5 +1,4 @@
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP
 Imports CommunicationTypes = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.CommunicationTypes
 
 Partial Public Class CommunicationDialog

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 Imports SegCheckType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP.SegCheckType
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
 
 Partial Public Class CommunicationDialog
     Inherits System.Windows.Forms.Form

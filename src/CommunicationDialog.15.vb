@@ -1,6 +1,5 @@
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
 Imports ErrListDataType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.ErrListDataType
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP
 
 Partial Public Class CommunicationDialog
     Inherits Form

@@ -1,5 +1,4 @@
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
 Imports L5A_DataLadder = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_LAD.L5A_DataLadder
 Partial Public Class CommunicationDialog
     Inherits System.Windows.Forms.Form

@@ -1,4 +1,3 @@
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
 
 ''' <summary>

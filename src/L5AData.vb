@@ -1,8 +1,4 @@
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_LAD
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_PAR
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP
 
 ''' <summary>
 ''' Project file: five XML parts written to the temp folder under each part's GetFileName and stored

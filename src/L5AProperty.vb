@@ -1,8 +1,5 @@
 Imports ModelDLLReference = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.ModelDLLReference, L5A_DataSystem = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5A_DataSystem
 Imports jp.co.welbetor.[is].LL50A.L5A_MNG
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_LAD
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_MNT
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP
 Imports System.Drawing
 Imports System.Xml
 Imports System.IO

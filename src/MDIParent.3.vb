@@ -2,7 +2,6 @@ Imports jp.co.welbetor.[is].LL50A.L5A_MNG
 Imports DLLType = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.DLLType, ErrorList = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.ErrorList, ModelDLLReference = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.ModelDLLReference, L5A_DataSystem = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_Host.L5A_DataSystem
 Imports PatternSelectData = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP.PatternSelectData, L5A_DataStep = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_STP.L5A_DataStep
 Imports ParameterInfomation = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_PAR.ParameterInfomation, SystemDataInformation = jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_PAR.SystemDataInformation
-'Imports jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_LAD
 
 Partial Public Class MDIParent
     Inherits System.Windows.Forms.Form
