@@ -102,7 +102,11 @@ Public Class L5AProperty
     <System.Xml.Serialization.XmlElement("FolderInfo", Order:=1)>
     Public Property FolderInfoElement() As XElement
         Get
-            Return New XElement("FolderInfo", From p In GetType(L5A_MNG.IL5A_Host.FolderInfo).GetProperties() Select New XElement(p.Name, p.GetValue(Me._folderInfo, Nothing)))
+            Dim result As New XElement("FolderInfo")
+            For Each p As Reflection.PropertyInfo In GetType(L5A_MNG.IL5A_Host.FolderInfo).GetProperties()
+                result.Add(New XElement(p.Name, p.GetValue(Me._folderInfo, Nothing)))
+            Next
+            Return result
         End Get
         Set
             For Each e As XElement In value.Elements()

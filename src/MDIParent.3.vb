@@ -180,21 +180,31 @@ Partial Public Class MDIParent
         Dim result As New List(Of SystemDataInformation)
 
         'ユニット種別
-        result.Add(New SystemDataInformation With {.Name = getRemovePrintHedderSpace(My.Resources.PRINT_HEADER_TYPE), .Data = GetMSCodeString(systemData)})
+        result.Add(newPrintSystemInfo(My.Resources.PRINT_HEADER_TYPE, GetMSCodeString(systemData)))
 
         '制御モジュール
         Dim isNotDisplayCTLMDList As Integer() = New Integer() {1, 4, 2, 5, 7, 8, 9}
         If Not isNotDisplayCTLMDList.Contains(_l5aProperty.SelectedDLLSeries) Then
-            result.Add(New SystemDataInformation With {.Name = getRemovePrintHedderSpace(My.Resources.PRINT_HEADER_MODE), .Data = GetCTLMDString(systemData)})
+            result.Add(newPrintSystemInfo(My.Resources.PRINT_HEADER_MODE, GetCTLMDString(systemData)))
         End If
 
         '本体ver
-        result.Add(New SystemDataInformation With {.Name = getRemovePrintHedderSpace(My.Resources.PRINT_HEADER_UNIT_VER), .Data = systemData.SYS_HVER})
+        result.Add(newPrintSystemInfo(My.Resources.PRINT_HEADER_UNIT_VER, systemData.SYS_HVER))
 
         'ソフトver
-        result.Add(New SystemDataInformation With {.Name = getRemovePrintHedderSpace(My.Resources.PRINT_HEADER_PARAM_VER), .Data = systemData.PARA_VER})
+        result.Add(newPrintSystemInfo(My.Resources.PRINT_HEADER_PARAM_VER, systemData.PARA_VER))
 
         Return result.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' 印刷用システム情報の1項目（項目名はヘッダー文字列の最初の空白の前まで）
+    ''' </summary>
+    Private Function newPrintSystemInfo(ByVal header As String, ByVal data As String) As SystemDataInformation
+        Dim info As New SystemDataInformation
+        info.Name = getRemovePrintHedderSpace(header)
+        info.Data = data
+        Return info
     End Function
 
     ''' <summary>

@@ -182,7 +182,7 @@ Partial Public Class MDIParent
             Else
                 strAry(0) = (errList.Items.Count + 1).ToString
             End If
-            strAry(1) = If(String.IsNullOrEmpty(work.ParaDispName), work.paraKeyName, work.ParaDispName)
+            strAry(1) = CStr(IIf(String.IsNullOrEmpty(work.ParaDispName), work.paraKeyName, work.ParaDispName))
             strAry(2) = work.ParaMark
             strAry(3) = workData
             strAry(4) = tempData

@@ -298,7 +298,7 @@ Partial Public Class SystemdataForm
             ' The full header is painted first and the asterisk is drawn over it. Handled = True
             ' stops the grid from painting the cell again over the asterisk.
             e.Paint(e.ClipBounds, DataGridViewPaintParts.All)
-            Dim stringSize As Size = TextRenderer.MeasureText("*", If(dgv.Columns.Item(e.ColumnIndex).HeaderCell.Style.Font, dgv.ColumnHeadersDefaultCellStyle.Font))
+            Dim stringSize As Size = TextRenderer.MeasureText("*", CType(IIf(IsNothing(dgv.Columns.Item(e.ColumnIndex).HeaderCell.Style.Font), dgv.ColumnHeadersDefaultCellStyle.Font, dgv.Columns.Item(e.ColumnIndex).HeaderCell.Style.Font), Font))
             ' This centres the asterisk vertically; a 30-pixel cell and a 14-pixel glyph give Y +
             ' 8.
             Dim posY As Single = e.CellBounds.Y + ((e.CellBounds.Height - stringSize.Height) / 2)

@@ -2054,7 +2054,7 @@ Namespace L5A_MNG
                         New XElement("SYS_HBA", SYSCODE_STD.SYS_HBA), _
                         New XElement("SYS_PROG", SYSCODE_STD.SYS_PROG), _
                         New XElement("SYS_CP", SYSCODE_STD.SYS_CP), _
-                        New XElement("SYS_TOKU", If(SYSCODE_STD.SYS_TOKU, String.Empty)), _
+                        New XElement("SYS_TOKU", SYSCODE_STD.SYS_TOKU), _
                         New XElement("DUMMY_UT35J", SYSCODE_STD.DUMMY_UT35J), _
                         New XElement("SYS_RET", SYSCODE_STD.SYS_RET), _
                         New XElement("SYS_REMOTE_AI", SYSCODE_STD.SYS_REMOTE_AI), _
@@ -2080,24 +2080,24 @@ Namespace L5A_MNG
                         New XElement("SYS_E3", SYSCODE_DTL.SYS_E3), _
                         New XElement("SYS_E4", SYSCODE_DTL.SYS_E4), _
                         New XElement("SYS_PROG", SYSCODE_DTL.SYS_PROG), _
-                        New XElement("SYS_TOKU", If(SYSCODE_DTL.SYS_TOKU, String.Empty)))
+                        New XElement("SYS_TOKU", SYSCODE_DTL.SYS_TOKU))
                     Dim doc As New XDocument(New XElement("L5A_DataSystem", _
                         New XElement("SYS_MSTYPE", SYS_MSTYPE), _
                         std, _
                         dtl, _
-                        New XElement("PARA_VER", If(PARA_VER, String.Empty)), _
+                        New XElement("PARA_VER", PARA_VER), _
                         New XElement("CTLMD", CTLMD), _
                         New XElement("SMP", SMP), _
                         New XElement("LADDER_USE", LADDER_USE), _
                         New XElement("LCID", LCID), _
-                        New XElement("Password", If(Password, String.Empty)), _
-                        New XElement("MCU_VER", If(MCU_VER, String.Empty)), _
-                        New XElement("DCU_VER", If(DCU_VER, String.Empty)), _
-                        New XElement("ECU_VER_E1", If(ECU_VER_E1, String.Empty)), _
-                        New XElement("ECU_VER_E2", If(ECU_VER_E2, String.Empty)), _
-                        New XElement("ECU_VER_E3", If(ECU_VER_E3, String.Empty)), _
-                        New XElement("ECU_VER_E4", If(ECU_VER_E4, String.Empty)), _
-                        New XElement("SYS_HVER", If(SYS_HVER, String.Empty))))
+                        New XElement("Password", Password), _
+                        New XElement("MCU_VER", MCU_VER), _
+                        New XElement("DCU_VER", DCU_VER), _
+                        New XElement("ECU_VER_E1", ECU_VER_E1), _
+                        New XElement("ECU_VER_E2", ECU_VER_E2), _
+                        New XElement("ECU_VER_E3", ECU_VER_E3), _
+                        New XElement("ECU_VER_E4", ECU_VER_E4), _
+                        New XElement("SYS_HVER", SYS_HVER)))
                     doc.Save(SystemPath)
                     Return True
                 Catch ex As Exception
@@ -2113,7 +2113,7 @@ Namespace L5A_MNG
                 Return CInt(element)
             End Function
 
-            Private Shared Function ReadString(ByVal parent As XElement, ByVal name As String, ByVal current As String) As String
+            Friend Shared Function ReadString(ByVal parent As XElement, ByVal name As String, ByVal current As String) As String
                 Dim element As XElement = parent.Element(name)
                 If IsNothing(element) Then
                     Return current

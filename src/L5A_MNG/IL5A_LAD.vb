@@ -429,7 +429,7 @@ Namespace L5A_MNG
                     Dim register As New List(Of ConstRegisterItem)
                     For Each element As XElement In root.Elements("ConstRegister").Elements("ConstRegisterItem")
                         Dim item As New ConstRegisterItem()
-                        item.Sign = If(CStr(element.Element("Sign")), String.Empty)
+                        item.Sign = IL5A_Host.L5A_DataSystem.ReadString(element, "Sign", String.Empty)
                         item.ParamNo = CType(element.Element("ParamNo"), Integer?).GetValueOrDefault(-1)
                         item.Data = CType(element.Element("Data"), Double?).GetValueOrDefault()
                         item.DecimalPlace = CType(element.Element("DecimalPlace"), Integer?).GetValueOrDefault()
@@ -437,7 +437,7 @@ Namespace L5A_MNG
                     Next
                     Dim compile As String = CStr(root.Element("CompileData"))
 
-                    ProgramName = If(CStr(root.Element("ProgramName")), String.Empty)
+                    ProgramName = IL5A_Host.L5A_DataSystem.ReadString(root, "ProgramName", String.Empty)
                     BurnOutData = burnOut.ToArray()
                     LadderCampasData = canvas.ToArray()
                     If String.IsNullOrEmpty(compile) Then

@@ -125,7 +125,9 @@ Namespace L5A_MNG
                 KeyNames = New String() {"PNO_SYS_MODEL", "PNO_SYS_TYPE1", "PNO_SYS_PROG", "PNO_PROG_SEGT", "PNO_PV_DP_L1", "PNO_PV_RH_L1", "PNO_PV_RL_L1", "PNO_PV_RH_L2", "PNO_PV_RL_L2"}
                 Parameter = New Dictionary(Of String, IL5A_PAR.ParameterInfomation)
                 For Each key As String In KeyNames
-                    Parameter(key) = New IL5A_PAR.ParameterInfomation() With {.paraKeyName = key, .ParaData = String.Empty}
+                    Parameter(key) = New IL5A_PAR.ParameterInfomation()
+                    Parameter(key).paraKeyName = key
+                    Parameter(key).ParaData = String.Empty
                 Next
             End Sub
 
@@ -179,8 +181,8 @@ Namespace L5A_MNG
             ''' their trimmed texts are equal (Nothing counts as empty).
             ''' </summary>
             Friend Shared Function IsEqualsData(ByVal data1 As String, ByVal data2 As String) As Boolean
-                Dim text1 As String = Trim(If(data1, String.Empty))
-                Dim text2 As String = Trim(If(data2, String.Empty))
+                Dim text1 As String = Trim(data1)
+                Dim text2 As String = Trim(data2)
                 Dim value1 As Double
                 Dim value2 As Double
                 If Double.TryParse(text1, value1) AndAlso Double.TryParse(text2, value2) Then
@@ -343,7 +345,7 @@ Namespace L5A_MNG
                 End If
                 Dim result As New XElement("PatternData", _
                     New XElement("PTN_No", PTN_No), _
-                    New XElement("PTN_PNAME", If(PTN_PNAME, String.Empty)), _
+                    New XElement("PTN_PNAME", PTN_PNAME), _
                     New XElement("LocaleID", LocaleID), _
                     stat, _
                     segs)
@@ -356,7 +358,7 @@ Namespace L5A_MNG
             Friend Shared Function FromXElement(ByVal element As XElement) As PatternData
                 Dim result As New PatternData()
                 result.PTN_No = CType(element.Element("PTN_No"), Integer?).GetValueOrDefault()
-                result.PTN_PNAME = If(CStr(element.Element("PTN_PNAME")), String.Empty)
+                result.PTN_PNAME = IL5A_Host.L5A_DataSystem.ReadString(element, "PTN_PNAME", String.Empty)
                 result.LocaleID = CType(element.Element("LocaleID"), Integer?).GetValueOrDefault(result.LocaleID)
                 Dim stat As XElement = element.Element("PROG_STAT")
                 If Not IsNothing(stat) Then
@@ -622,7 +624,7 @@ Namespace L5A_MNG
                     Dim ptn As PatternData = ReadPatternFile(Path(i), pMe)
                     If IsNothing(ptn) Then
                         Dim row(4) As String
-                        row(0) = (If(IsNothing(ErrList.Items), 0, ErrList.Items.Length) + 1).ToString
+                        row(0) = (ErrorCount(ErrList) + 1).ToString
                         row(1) = ptnNo(i).ToString
                         row(2) = String.Empty
                         row(3) = String.Empty
@@ -708,7 +710,7 @@ Namespace L5A_MNG
                     For Each ptn As PatternData In PatternDatas
                         If Not IsNothing(ptn) AndAlso ptn.PTN_No > 0 Then
                             result(ptn.PTN_No - 1).PatternName = ptn.PTN_PNAME
-                            result(ptn.PTN_No - 1).SegNum = If(IsNothing(ptn.PROG_SEG), 0, ptn.PROG_SEG.Length)
+                            result(ptn.PTN_No - 1).SegNum = SegmentCount(Nothing, ptn, 0)
                         End If
                     Next
                 End If
@@ -742,7 +744,7 @@ Namespace L5A_MNG
             ''' items of the segments both have. False when any difference was found.
             ''' </summary>
             Public Function Compare(ByVal tempData As L5A_DataStep, ByVal workPattern_commonPara As BaseParameter, ByVal tempPattern_commonPara As BaseParameter, ByVal workPattern_toolDatas() As PatternSelectData, ByVal tempPattern_toolDatas() As PatternSelectData, ByRef errList As IL5A_Host.ErrorList, ByVal pMe As IL5A_Host, ByVal DLLVersion As String, ByVal isNewPattern As Boolean, ByVal patternnum() As Integer, ByVal toolNum() As Integer, ByVal tempSystemData As IL5A_Host.L5A_DataSystem, ByVal pselect As PatternSelectType) As Boolean
-                Dim startCount As Integer = If(IsNothing(errList.Items), 0, errList.Items.Length)
+                Dim startCount As Integer = ErrorCount(errList)
 
                 ' 共通パラメータ
                 If Not IsNothing(workPattern_commonPara) AndAlso Not IsNothing(tempPattern_commonPara) Then
@@ -760,8 +762,8 @@ Namespace L5A_MNG
                     Next
                     numbers.Sort()
                     For Each no As Integer In numbers
-                        Dim workPtn As PatternData = If(Me.PatternNum.Contains(no), FindPattern(no), Nothing)
-                        Dim tempPtn As PatternData = If(tempData.PatternNum.Contains(no), tempData.FindPattern(no), Nothing)
+                        Dim workPtn As PatternData = IIf(Me.PatternNum.Contains(no), FindPattern(no), Nothing)
+                        Dim tempPtn As PatternData = IIf(tempData.PatternNum.Contains(no), tempData.FindPattern(no), Nothing)
                         Dim title As String = My.Resources.PTN_1 & no.ToString
                         Dim workSeg As Integer = SegmentCount(workPattern_toolDatas, workPtn, no)
                         Dim tempSeg As Integer = SegmentCount(tempPattern_toolDatas, tempPtn, no)
@@ -775,8 +777,8 @@ Namespace L5A_MNG
                         Dim workPtn As PatternData = FindPattern(patternnum(i))
                         Dim tempPtn As PatternData = tempData.FindPattern(toolNum(i))
                         Dim title As String = My.Resources.PTN_1 & patternnum(i).ToString
-                        Dim workSeg As Integer = If(IsNothing(workPtn) OrElse IsNothing(workPtn.PROG_SEG), 0, workPtn.PROG_SEG.Length)
-                        Dim tempSeg As Integer = If(IsNothing(tempPtn) OrElse IsNothing(tempPtn.PROG_SEG), 0, tempPtn.PROG_SEG.Length)
+                        Dim workSeg As Integer = SegmentCount(Nothing, workPtn, 0)
+                        Dim tempSeg As Integer = SegmentCount(Nothing, tempPtn, 0)
                         AddDifference(errList, title & " " & My.Resources.PTN_2, workSeg.ToString, tempSeg.ToString)
                         If Not IsNothing(workPtn) AndAlso Not IsNothing(tempPtn) Then
                             ComparePattern(errList, title, workPtn, tempPtn, Math.Min(workSeg, tempSeg))
@@ -784,7 +786,7 @@ Namespace L5A_MNG
                     Next
                 End If
 
-                Return If(IsNothing(errList.Items), 0, errList.Items.Length) = startCount
+                Return ErrorCount(errList) = startCount
             End Function
 
             ''' <summary>
@@ -816,7 +818,17 @@ Namespace L5A_MNG
                 If Not IsNothing(toolDatas) AndAlso no >= 1 AndAlso no <= toolDatas.Length Then
                     Return toolDatas(no - 1).SegNum
                 End If
-                Return If(IsNothing(ptn.PROG_SEG), 0, ptn.PROG_SEG.Length)
+                If IsNothing(ptn.PROG_SEG) Then
+                    Return 0
+                End If
+                Return ptn.PROG_SEG.Length
+            End Function
+
+            Private Shared Function ErrorCount(ByVal errList As IL5A_Host.ErrorList) As Integer
+                If IsNothing(errList.Items) Then
+                    Return 0
+                End If
+                Return errList.Items.Length
             End Function
 
             Private Shared Sub ComparePattern(ByRef errList As IL5A_Host.ErrorList, ByVal title As String, ByVal workPtn As PatternData, ByVal tempPtn As PatternData, ByVal segCount As Integer)
@@ -860,11 +872,11 @@ Namespace L5A_MNG
                     Exit Sub
                 End If
                 Dim row(4) As String
-                row(0) = (If(IsNothing(errList.Items), 0, errList.Items.Length) + 1).ToString
+                row(0) = (ErrorCount(errList) + 1).ToString
                 row(1) = item
                 row(2) = String.Empty
-                row(3) = If(workData, String.Empty)
-                row(4) = If(tempData, String.Empty)
+                row(3) = CStr(IIf(IsNothing(workData), String.Empty, workData))
+                row(4) = CStr(IIf(IsNothing(tempData), String.Empty, tempData))
                 errList.Add(row)
             End Sub
 #End Region
