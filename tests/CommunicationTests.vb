@@ -81,7 +81,10 @@ Public Class CommunicationTests
         Dim mode As New IL5A_Host.CommType()
         mode.CommFuncCode = code
         mode.TimeoutMilliSecond = 2000
-        mode.AdrList = New IL5A_Host.CommList() {New IL5A_Host.CommList() With {.KeyName = key, .Data = data}}
+        Dim item As New IL5A_Host.CommList()
+        item.KeyName = key
+        item.Data = data
+        mode.AdrList = New IL5A_Host.CommList() {item}
         Dim s As New IL5A_Host.CommExecType()
         s.Type = IL5A_Host.CommunicationTypes.Execute
         s._CommMode = New IL5A_Host.CommType() {mode}

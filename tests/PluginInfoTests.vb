@@ -8,7 +8,8 @@ Public Class PluginInfoTests
 
     ''' <summary>Writes addins\name.dll holding one public class that implements ITestAddin.</summary>
     Private Shared Sub WriteAddin(ByVal addinsFolder As String, ByVal name As String, ByVal version As Version)
-        Dim asmName As New AssemblyName(name) With {.Version = version}
+        Dim asmName As New AssemblyName(name)
+        asmName.Version = version
         Dim asm As AssemblyBuilder = AppDomain.CurrentDomain.DefineDynamicAssembly(asmName, AssemblyBuilderAccess.Save, addinsFolder)
         Dim modl As ModuleBuilder = asm.DefineDynamicModule(name, name & ".dll")
         Dim tb As TypeBuilder = modl.DefineType(name & ".Addin", TypeAttributes.Public Or TypeAttributes.Class)

@@ -95,7 +95,12 @@ Public Class StartTests
     Private Shared Function Script(ByVal code As IL5A_Host.CommFuncCode, ByVal ParamArray keys() As String) As IL5A_Host.CommExecType
         Dim mode As New IL5A_Host.CommType()
         mode.CommFuncCode = code
-        mode.AdrList = keys.Select(Function(k) New IL5A_Host.CommList() With {.KeyName = k, .Data = "AB"}).ToArray()
+        Dim list(keys.Length - 1) As IL5A_Host.CommList
+        For i As Integer = 0 To keys.Length - 1
+            list(i).KeyName = keys(i)
+            list(i).Data = "AB"
+        Next
+        mode.AdrList = list
         Dim s As New IL5A_Host.CommExecType()
         s._CommMode = New IL5A_Host.CommType() {mode}
         Return s

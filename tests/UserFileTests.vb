@@ -120,7 +120,10 @@ Public Class UserFileTests
         ptn.PTN_PNAME = "Ramp"
         ptn.BaseParameter.Parameter("PNO_SYS_MODEL").ParaData = model
         Dim seg As New IL5A_STP.DataSEG()
-        seg.paramInfo = New IL5A_PAR.ParameterInfomation() {New IL5A_PAR.ParameterInfomation() With {.paraKeyName = "PNO_SEG_TSP", .ParaData = "150"}}
+        Dim info As New IL5A_PAR.ParameterInfomation()
+        info.paraKeyName = "PNO_SEG_TSP"
+        info.ParaData = "150"
+        seg.paramInfo = New IL5A_PAR.ParameterInfomation() {info}
         ptn.PROG_SEG = New IL5A_STP.DataSEG() {seg}
         Return stepData
     End Function
