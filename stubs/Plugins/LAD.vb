@@ -190,7 +190,9 @@ Public Class LAD
             If Not IsNothing(_ladderSetting.LadderOption) Then _savedDoubleUT75A = _ladderSetting.LadderOption.DoubleUT75A
         End If
         If Not IsOpen(_form) Then
-            _form = New ValueListForm("Ladder " & If(IsNothing(_ladderData), String.Empty, _ladderData.ProgramName), _host, False)
+            Dim title As String = "Ladder "
+            If Not IsNothing(_ladderData) Then title &= _ladderData.ProgramName
+            _form = New ValueListForm(title, _host, False)
             _form.Name = "LadderForm"
         End If
         ReloadData()
@@ -230,7 +232,7 @@ Public Class LAD
     ''' </summary>
     Public Sub ShowLadderDebugForm() Implements IL5A_LAD.ShowLadderDebugForm
         If IsOpen(_debugForm) Then _debugForm.Close()
-        _debugForm = New ValueListForm("Ladder debug " & Path.GetFileName(If(_rvsNimoniccPath, String.Empty)), _host, True)
+        _debugForm = New ValueListForm("Ladder debug " & Path.GetFileName(_rvsNimoniccPath), _host, True)
         Dim keys As New List(Of String)
         Dim values As New List(Of String)
         AddLadderRows(_ladderMonitorData, keys, values)
@@ -403,7 +405,12 @@ Public Class LAD
                 For i As Integer = 0 To count - 1
                     Dim a As IL5A_LAD.ConstRegisterItem = ItemAt(work.ConstRegister, i)
                     Dim b As IL5A_LAD.ConstRegisterItem = ItemAt(temp.ConstRegister, i)
-                    Dim sign As String = If(IsNothing(a), If(IsNothing(b), "K" & (i + 1).ToString("00"), b.Sign), a.Sign)
+                    Dim sign As String = "K" & (i + 1).ToString("00")
+                    If Not IsNothing(a) Then
+                        sign = a.Sign
+                    ElseIf Not IsNothing(b) Then
+                        sign = b.Sign
+                    End If
                     AddDifference(errList, differences, sign, ConstText(a), ConstText(b))
                 Next
             Case Else
@@ -506,7 +513,7 @@ Public Class LAD
             values(KEY_NAME) = Path.GetFileNameWithoutExtension(customLadderPath)
             values(KEY_STEPNUM) = "0"
         End If
-        values(KEY_PASSWORD) = If(password, String.Empty)
+        values(KEY_PASSWORD) = CStr(IIf(IsNothing(password), String.Empty, password))
         WriteCustomLadder(customLadderPath, values)
         _customLadderPath = customLadderPath
         If IsOpen(_customForm) Then _customForm.Close()
@@ -543,7 +550,8 @@ Public Class LAD
     ''' The stand-in has no custom ladder commands, so any file can be used.
     ''' </summary>
     Public Function CanUseFileCheckByCustomLadder(ByVal ladderData As IL5A_LAD.L5A_DataLadder, ByVal dllType As IL5A_Host.DLLType, ByVal paraVer As String, ByVal latestParaVer As String) As Boolean Implements IL5A_LAD.CanUseFileCheckByCustomLadder
-        Return Not IncludeAutoCreateCustomLadderCommand(If(IsNothing(ladderData), Nothing, ladderData.LadderCampasData))
+        If IsNothing(ladderData) Then Return Not IncludeAutoCreateCustomLadderCommand(Nothing)
+        Return Not IncludeAutoCreateCustomLadderCommand(ladderData.LadderCampasData)
     End Function
 
     ''' <summary>
@@ -578,7 +586,7 @@ Public Class LAD
     Private Sub SetByName(ByVal key As String, ByVal value As String, ByVal paraVer As String)
         Dim pno As Integer
         If _host.PAR_GetParameterNoByName(key, pno, paraVer) Then
-            _host.PAR_SetParameter(pno, If(value, String.Empty), paraVer)
+            _host.PAR_SetParameter(pno, CStr(IIf(IsNothing(value), String.Empty, value)), paraVer)
         End If
     End Sub
 
@@ -747,9 +755,9 @@ Public Class LAD
     End Function
 
     Private Shared Sub AddDifference(ByVal errList As IL5A_Host.ErrorList, ByRef differences As Integer, ByVal item As String, ByVal workValue As String, ByVal tempValue As String)
-        If String.Equals(If(workValue, String.Empty), If(tempValue, String.Empty)) Then Exit Sub
+        If workValue = tempValue Then Exit Sub
         differences += 1
-        errList.Add(New String() {differences.ToString(), item, String.Empty, If(workValue, String.Empty), If(tempValue, String.Empty)})
+        errList.Add(New String() {differences.ToString(), item, String.Empty, CStr(IIf(IsNothing(workValue), String.Empty, workValue)), CStr(IIf(IsNothing(tempValue), String.Empty, tempValue))})
     End Sub
 
     Private Shared Function LengthOf(ByVal values As Array) As Integer

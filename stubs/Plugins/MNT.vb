@@ -332,7 +332,7 @@ Public Class MNT
         Dim m As Monitor = TryCast(CType(sender, Form).Tag, Monitor)
         If IsNothing(m) OrElse Not _monitors.ContainsKey(m.Type) Then Exit Sub
         _monitors.Remove(m.Type)
-        Dim status As Integer = If(m.Type = IL5A_MNT.MonitorType.Tuning, STATUS_TUNING, STATUS_REGISTER)
+        Dim status As Integer = IIf(m.Type = IL5A_MNT.MonitorType.Tuning, STATUS_TUNING, STATUS_REGISTER)
         RaiseEvent ClosedMonitor(CType(status, IL5A_Host.monitorStatus))
     End Sub
 

@@ -233,7 +233,7 @@ Public Class STP
             list.Dock = DockStyle.Fill
             list.CheckOnClick = True
             For i As Integer = 0 To source.Length - 1
-                Dim text As String = "PTN" & (i + 1).ToString("00") & " " & If(source(i).PatternName, String.Empty) & " (" & source(i).SegNum.ToString() & ")"
+                Dim text As String = "PTN" & (i + 1).ToString("00") & " " & source(i).PatternName & " (" & source(i).SegNum.ToString() & ")"
                 If Not IsNothing(PtnFileList) AndAlso PtnFileList.ContainsKey(i + 1) AndAlso Not IsNothing(PtnFileList(i + 1)) Then
                     text &= " " & PtnFileList(i + 1).ToString()
                 End If
@@ -288,7 +288,7 @@ Public Class STP
                 info.paramNo = pno
                 info.ParaID = info.paraKeyName
             End If
-            _host.PTN_SetParameter(pno, If(info.ParaData, String.Empty), DLLVersion, 0, PtnNo, SegNo)
+            _host.PTN_SetParameter(pno, CStr(IIf(IsNothing(info.ParaData), String.Empty, info.ParaData)), DLLVersion, 0, PtnNo, SegNo)
         Next
     End Sub
 
@@ -346,7 +346,7 @@ Public Class STP
             info.ParaID = pno.ToString()
             Dim data As String = String.Empty
             _host.PAR_GetParameter(pno, data, PARA_VER, dllType)
-            info.ParaData = If(data, String.Empty).Trim()
+            info.ParaData = CStr(IIf(IsNothing(data), String.Empty, data)).Trim()
             Dim type As Integer
             If _host.PAR_GetType(pno, type, PARA_VER, dllType) Then info.ParaType = CType(type, IL5A_Host.TE_PARA_TYPE)
             Dim dp As Integer
@@ -381,7 +381,7 @@ Public Class STP
             If Not used(i) Then Continue For
             Dim name As String = String.Empty
             If namePno >= 0 AndAlso _host.PTN_GetParameter(namePno, name, PARA_VER, dllType, i + 1, 1) Then
-                result(i).PatternName = If(name, String.Empty).Trim()
+                result(i).PatternName = CStr(IIf(IsNothing(name), String.Empty, name)).Trim()
             End If
             Try
                 result(i).SegNum = _host.GetPTN_USE_SEG(PARA_VER, i + 1)
@@ -432,11 +432,11 @@ Public Class STP
     Private Shared Function PatternLines(ByVal pattern As IL5A_STP.PatternData) As List(Of String)
         Dim lines As New List(Of String)
         lines.Add("PTN_No," & pattern.PTN_No.ToString(CultureInfo.InvariantCulture))
-        lines.Add("PTN_PNAME," & If(pattern.PTN_PNAME, String.Empty))
+        lines.Add("PTN_PNAME," & pattern.PTN_PNAME)
         If Not IsNothing(pattern.PROG_STAT) AndAlso Not IsNothing(pattern.PROG_STAT.paramInfo) Then
             For Each info As IL5A_PAR.ParameterInfomation In pattern.PROG_STAT.paramInfo
                 If IsNothing(info) Then Continue For
-                lines.Add(info.paraKeyName & "," & If(info.ParaData, String.Empty).Trim())
+                lines.Add(info.paraKeyName & "," & CStr(IIf(IsNothing(info.ParaData), String.Empty, info.ParaData)).Trim())
             Next
         End If
         If Not IsNothing(pattern.PROG_SEG) Then
@@ -445,7 +445,7 @@ Public Class STP
                 If IsNothing(pattern.PROG_SEG(s)) OrElse IsNothing(pattern.PROG_SEG(s).paramInfo) Then Continue For
                 For Each info As IL5A_PAR.ParameterInfomation In pattern.PROG_SEG(s).paramInfo
                     If IsNothing(info) Then Continue For
-                    lines.Add(info.paraKeyName & "," & If(info.ParaData, String.Empty).Trim())
+                    lines.Add(info.paraKeyName & "," & CStr(IIf(IsNothing(info.ParaData), String.Empty, info.ParaData)).Trim())
                 Next
             Next
         End If
@@ -465,7 +465,7 @@ Public Class STP
                 values.Add(pattern.PTN_PNAME)
                 _rows.Add(New Integer() {p, -2, -1})
                 keys.Add(head & " segments")
-                values.Add(If(IsNothing(pattern.PROG_SEG), 0, pattern.PROG_SEG.Length).ToString())
+                values.Add(SegmentCount(pattern).ToString())
                 _rows.Add(New Integer() {p, -3, -1})
                 If Not IsNothing(pattern.PROG_STAT) AndAlso Not IsNothing(pattern.PROG_STAT.paramInfo) Then
                     For i As Integer = 0 To pattern.PROG_STAT.paramInfo.Length - 1
@@ -490,6 +490,11 @@ Public Class STP
         _form.SetRows(keys, values)
     End Sub
 
+    Private Shared Function SegmentCount(ByVal pattern As IL5A_STP.PatternData) As Integer
+        If IsNothing(pattern.PROG_SEG) Then Return 0
+        Return pattern.PROG_SEG.Length
+    End Function
+
     ''' <summary>
     ''' Gives the pattern count segments: the pattern items and new segments get the items of the
     ''' parameter table with the values it holds, and the parameter DLL gets the count and the
@@ -500,7 +505,7 @@ Public Class STP
         If IsNothing(pattern.PROG_STAT.paramInfo) OrElse pattern.PROG_STAT.paramInfo.Length = 0 Then
             pattern.PROG_STAT.paramInfo = TableItems(STAT_DREG_FIRST, STAT_DREG_LAST, pattern.PTN_No, 1)
         End If
-        Dim old As Integer = If(IsNothing(pattern.PROG_SEG), 0, pattern.PROG_SEG.Length)
+        Dim old As Integer = SegmentCount(pattern)
         ReDim Preserve pattern.PROG_SEG(count - 1)
         For s As Integer = old To count - 1
             pattern.PROG_SEG(s) = New IL5A_STP.DataSEG
@@ -547,7 +552,7 @@ Public Class STP
             info.ParaMark = item.Mark
             Dim data As String = String.Empty
             _host.PTN_GetParameter(info.paramNo, data, _paraVer, , ptnNo, segNo)
-            info.ParaData = If(data, String.Empty).Trim()
+            info.ParaData = CStr(IIf(IsNothing(data), String.Empty, data)).Trim()
             Dim type As Integer
             If _host.PAR_GetType(info.paramNo, type, _paraVer) Then info.ParaType = CType(type, IL5A_Host.TE_PARA_TYPE)
             Dim dp As Integer
@@ -565,14 +570,16 @@ Public Class STP
         Select Case row(1)
             Case -3
                 Dim count As Integer
-                If Not Integer.TryParse(value, count) OrElse count < 0 OrElse count = If(IsNothing(pattern.PROG_SEG), 0, pattern.PROG_SEG.Length) Then Exit Sub
+                If Not Integer.TryParse(value, count) OrElse count < 0 OrElse count = SegmentCount(pattern) Then Exit Sub
                 SetSegmentCount(pattern, count)
                 ' The rows change: they are rebuilt after the edit has ended.
                 _form.BeginInvoke(New MethodInvoker(AddressOf FillRows))
             Case -2
                 If pattern.PTN_PNAME = value Then Exit Sub
                 pattern.PTN_PNAME = value
-                info = New IL5A_PAR.ParameterInfomation() With {.paraKeyName = KEY_PNAME, .ParaData = value}
+                info = New IL5A_PAR.ParameterInfomation()
+                info.paraKeyName = KEY_PNAME
+                info.ParaData = value
                 SetPtnParamInfoData(New IL5A_PAR.ParameterInfomation() {info}, pattern.PTN_No, 1, _paraVer)
             Case -1
                 info = pattern.PROG_STAT.paramInfo(row(2))
