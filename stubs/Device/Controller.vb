@@ -67,11 +67,9 @@ Public Class Controller
     ''' </summary>
     Private Sub SetValue(ByVal p As ParameterTable.ParameterLine, ByVal value As String)
         If ParameterTable.IsString(p.Type) Then
-            Dim b() As Byte = System.Text.Encoding.ASCII.GetBytes(value)
+            Dim b() As Byte = System.Text.Encoding.ASCII.GetBytes(value.PadRight(p.Size * 2, ChrW(0)))
             For i As Integer = 0 To p.Size - 1
-                Dim hi As Integer = If(i * 2 < b.Length, b(i * 2), 0)
-                Dim lo As Integer = If(i * 2 + 1 < b.Length, b(i * 2 + 1), 0)
-                _regs(p.DReg + i) = hi * 256 + lo
+                _regs(p.DReg + i) = b(i * 2) * 256 + b(i * 2 + 1)
             Next
         ElseIf ParameterTable.IsFloat(p.Type) Then
             Dim bits As Integer = BitConverter.ToInt32(BitConverter.GetBytes(CSng(Val(value))), 0)
@@ -122,12 +120,14 @@ Public Class Controller
         Dim words() As Integer
         If r >= _headerWindow + 2 AndAlso r < _headerWindow + WINDOW_SIZE Then
             words = Bank(SelectedPattern(), 0, False)
-            Return If(words Is Nothing, 0, words(r - _headerWindow))
+            If words Is Nothing Then Return 0
+            Return words(r - _headerWindow)
         End If
         If r >= _segmentWindow AndAlso r < _segmentWindow + WINDOW_SIZE Then
             If r < _segmentWindow + 2 Then Return _regs(_headerWindow + r - _segmentWindow)
             words = Bank(SelectedPattern(), SelectedSegment(), False)
-            Return If(words Is Nothing, 0, words(r - _segmentWindow))
+            If words Is Nothing Then Return 0
+            Return words(r - _segmentWindow)
         End If
         Dim ptn As Integer = 1
         For i As Integer = 0 To PTN_USE_BITS.Length - 1

@@ -14,8 +14,10 @@ Module Program
     Private _controller As Controller
 
     Sub Main(ByVal args() As String)
-        Dim port As Integer = If(args.Length > 0, CInt(args(0)), 502)
-        Dim tablePath As String = If(args.Length > 1 AndAlso args(1).Length > 0, args(1), FindTable())
+        Dim port As Integer = 502
+        If args.Length > 0 Then port = CInt(args(0))
+        Dim tablePath As String = FindTable()
+        If args.Length > 1 AndAlso args(1).Length > 0 Then tablePath = args(1)
         Dim table As New ParameterTable()
         table.Load(tablePath)
 

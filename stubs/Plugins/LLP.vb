@@ -258,14 +258,14 @@ Public Class LLP
         pLower = r.Lower
         Dim writable As Boolean = IsWritable(r)
         Dim inPattern As Boolean = IsPatternArea(r)
-        Flg_UpDate = If(writable, 1, 0)
-        Flg_Para = If(inPattern OrElse r.DReg <= STATUS_AREA_LAST, 0, 1)
-        Flg_LadLD = If(inPattern, 0, 1)
-        Flg_LadST = If(inPattern, 0, 1)
+        Flg_UpDate = IIf(writable, 1, 0)
+        Flg_Para = IIf(inPattern OrElse r.DReg <= STATUS_AREA_LAST, 0, 1)
+        Flg_LadLD = IIf(inPattern, 0, 1)
+        Flg_LadST = IIf(inPattern, 0, 1)
         Flg_dbf = 0
         Flg_Mnt = 1
         Flg_Profile = 0
-        CanWriteDreg = If(writable, 0, 1)
+        CanWriteDreg = IIf(writable, 0, 1)
         pAttr = AttributeOf(r)
         Return True
     End Function
@@ -290,8 +290,8 @@ Public Class LLP
         pno = r.PNo
         isCommVisible = 0
         canRead = 0
-        canWrite = If(IsWritable(r), 0, 1)
-        isFloat = If(r.IsFloat, 0, 1)
+        canWrite = IIf(IsWritable(r), 0, 1)
+        isFloat = IIf(r.IsFloat, 0, 1)
         Return True
     End Function
 
@@ -377,7 +377,7 @@ Public Class LLP
         If Not _values.ContainsKey(ver) Then
             _values(ver) = New Dictionary(Of Integer, String)
         End If
-        _values(ver)(pno) = If(pData, String.Empty)
+        _values(ver)(pno) = CStr(IIf(IsNothing(pData), String.Empty, pData))
         Return True
     End Function
 
@@ -618,7 +618,7 @@ Public Class LLP
         If Not _ptnValues.ContainsKey(key) Then
             _ptnValues(key) = New Dictionary(Of Integer, String)
         End If
-        _ptnValues(key)(pno) = If(pData, String.Empty)
+        _ptnValues(key)(pno) = CStr(IIf(IsNothing(pData), String.Empty, pData))
         ' A segment value makes the pattern one in use, as the controller counts it.
         If IsSegmentArea(r) Then SetPatternUsed(ResolveVersion(DLLVersion, IL5A_Host.DLLType.None), a_ptnno)
         Return True
@@ -740,7 +740,7 @@ Public Class LLP
 
     Private Shared Function IsInLimit(ByVal r As ParameterTable.Row, ByVal pData As String) As Boolean
         If IsNothing(r) Then Return False
-        Dim data As String = If(pData, String.Empty)
+        Dim data As String = CStr(IIf(IsNothing(pData), String.Empty, pData))
         If r.IsString Then
             Return data.TrimEnd().Length <= CInt(r.Upper)
         End If
@@ -796,9 +796,9 @@ Public Class LLP
         Dim inPattern As Boolean = IsPatternArea(r)
         Dim fields() As String = { _
             index.ToString(), r.Key, r.Sign, r.Sign, r.DReg.ToString(), Math.Max(r.Size, 1).ToString(), "-1", _
-            AttributeOf(r).ToString(), "0", If(IsWritable(r), "0", "1"), _
-            If(r.IsFloat, CInt(IL5A_Host.TE_ACC_TYPE.ACC_FLOAT).ToString(), "0"), low.ToString(), _
-            If(inPattern OrElse r.DReg <= STATUS_AREA_LAST, "0", "1"), If(inPattern, "0", "1"), If(inPattern, "0", "1"), "1", "1", "0"}
+            AttributeOf(r).ToString(), "0", IIf(IsWritable(r), "0", "1"), _
+            IIf(r.IsFloat, CInt(IL5A_Host.TE_ACC_TYPE.ACC_FLOAT).ToString(), "0"), low.ToString(), _
+            IIf(inPattern OrElse r.DReg <= STATUS_AREA_LAST, "0", "1"), IIf(inPattern, "0", "1"), IIf(inPattern, "0", "1"), "1", "1", "0"}
         Return String.Join("|", fields)
     End Function
 

@@ -246,7 +246,7 @@ Public Class PAR
         If IsNothing(data) OrElse IsNothing(data.paramInfo) Then Return result
         For Each info As IL5A_PAR.ParameterInfomation In data.paramInfo
             If IsNothing(info) Then Continue For
-            result.Add(info.paraKeyName & "," & If(info.ParaData, String.Empty).Trim())
+            result.Add(info.paraKeyName & "," & CStr(IIf(IsNothing(info.ParaData), String.Empty, info.ParaData)).Trim())
         Next
         Return result
     End Function
@@ -358,7 +358,7 @@ Public Class PAR
         If Not IsNothing(data) AndAlso Not IsNothing(data.paramInfo) Then
             For Each info As IL5A_PAR.ParameterInfomation In data.paramInfo
                 If IsNothing(info) Then Continue For
-                lines.Add(info.ParaMark & vbTab & info.paraKeyName & vbTab & If(info.ParaData, String.Empty).Trim())
+                lines.Add(info.ParaMark & vbTab & info.paraKeyName & vbTab & CStr(IIf(IsNothing(info.ParaData), String.Empty, info.ParaData)).Trim())
             Next
         End If
         Return lines

@@ -94,7 +94,7 @@ Friend Class ValueListForm
     Private Sub _grid_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles _grid.CellEndEdit
         If e.RowIndex < 0 OrElse e.ColumnIndex <> 1 Then Exit Sub
         Dim row As DataGridViewRow = _grid.Rows(e.RowIndex)
-        Dim value As String = If(row.Cells(1).Value, String.Empty).ToString()
+        Dim value As String = Convert.ToString(row.Cells(1).Value)
         RaiseEvent ValueChanged(e.RowIndex, CStr(row.Cells(0).Value), value)
     End Sub
 
