@@ -182,8 +182,9 @@ Public Class LLP
     ''' </summary>
     Public Function PAR_SetInitializeDLL(ByVal DLLVersion As String, ByVal DLLType As IL5A_Host.DLLType) As Boolean Implements IL5A_LLP.PAR_SetInitializeDLL
         Dim ver As String = ResolveVersion(DLLVersion, DLLType)
-        If Not _inUse.Contains(GetDLLType(DLLType).ToString() & "|" & ver) Then
-            _inUse.Add(GetDLLType(DLLType).ToString() & "|" & ver)
+        Dim useKey As String = GetDLLType(DLLType).ToString() & "|" & ver
+        If Not _inUse.Contains(useKey) Then
+            _inUse.Add(useKey)
             Return ExistPARA_VER(ver, DLLType, True)
         End If
         If _values.ContainsKey(ver) Then
@@ -198,9 +199,16 @@ Public Class LLP
     End Function
 
     ''' <summary>
-    ''' No custom parameter DLL can be imported by the stand-in: nothing is imported or reported.
+    ''' The stand-in reads its parameters from its table only: each DLL handed in is reported as
+    ''' not identified as a parameter DLL.
     ''' </summary>
     Public Sub ImportCustomParameterDLL(ByVal dllFiles As List(Of String), ByVal err1List As List(Of IL5A_LLP.ErrorImportDLL), ByVal err2List As List(Of IL5A_LLP.ErrorImportDLL)) Implements IL5A_LLP.ImportCustomParameterDLL
+        For Each file As String In dllFiles
+            Dim err As New IL5A_LLP.ErrorImportDLL()
+            err.Path = file
+            err.ErrorType = IL5A_LLP.DLLImportErrType.IDENTIFICATIONERROR
+            err1List.Add(err)
+        Next
     End Sub
 #End Region
 

@@ -18,6 +18,8 @@ Public Class MNT
     Private Const STATUS_REGISTER As Integer = 1
     Private Const STATUS_TUNING As Integer = 2
     Private Const RETRY_MAX As Integer = 1
+    ' 印刷の行の高さ
+    Private Const LINE_HEIGHT As Integer = 16
 
     ''' <summary>
     ''' One open monitor: its form and the registers of its rows.
@@ -230,9 +232,30 @@ Public Class MNT
     End Sub
 
     ''' <summary>
-    ''' [印刷] of the toolbar: the stand-in monitors print nothing.
+    ''' [印刷] of the toolbar while the tuning monitor runs: a print preview of its registers and
+    ''' the values last read, one line each, over as many pages as they need.
     ''' </summary>
     Public Sub ToolbarPrintAction() Implements IL5A_MNT.ToolbarPrintAction
+        If Not _monitors.ContainsKey(IL5A_MNT.MonitorType.Tuning) Then Exit Sub
+        Dim lines As List(Of String) = _monitors(IL5A_MNT.MonitorType.Tuning).Form.RowTexts()
+        Dim printLine As Integer = 0
+        Using doc As New System.Drawing.Printing.PrintDocument(), preview As New PrintPreviewDialog()
+            AddHandler doc.BeginPrint, Sub(sender As Object, e As System.Drawing.Printing.PrintEventArgs) printLine = 0
+            AddHandler doc.PrintPage,
+                Sub(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
+                    Dim y As Integer = e.MarginBounds.Top
+                    Using font As New Font("Arial", 9)
+                        While printLine < lines.Count AndAlso y + LINE_HEIGHT <= e.MarginBounds.Bottom
+                            e.Graphics.DrawString(lines(printLine), font, Brushes.Black, e.MarginBounds.Left, y)
+                            y += LINE_HEIGHT
+                            printLine += 1
+                        End While
+                    End Using
+                    e.HasMorePages = printLine < lines.Count
+                End Sub
+            preview.Document = doc
+            preview.ShowDialog()
+        End Using
     End Sub
 
     Public Sub ChangeImeMode() Implements IL5A_MNT.ChangeImeMode

@@ -82,14 +82,25 @@ Friend Class ValueListForm
     End Function
 
     ''' <summary>
-    ''' Read by name before the program uses the data (GridValueCommit): the stand-in's grid never
-    ''' cancels a validation.
+    ''' Read by name before the program uses the data (GridValueCommit, after EndEdit): True while
+    ''' the edited cell could not be committed and is still being edited.
     ''' </summary>
     Public ReadOnly Property ValidationCancel() As Boolean
         Get
-            Return False
+            Return _grid.IsCurrentCellInEditMode
         End Get
     End Property
+
+    ''' <summary>
+    ''' Key and value of each row, one text each (for printing).
+    ''' </summary>
+    Public Function RowTexts() As List(Of String)
+        Dim texts As New List(Of String)
+        For Each row As DataGridViewRow In _grid.Rows
+            texts.Add(CStr(row.Cells(0).Value) & vbTab & CStr(row.Cells(1).Value))
+        Next
+        Return texts
+    End Function
 
     Private Sub _grid_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles _grid.CellEndEdit
         If e.RowIndex < 0 OrElse e.ColumnIndex <> 1 Then Exit Sub
