@@ -178,6 +178,7 @@ Public Class Communication
     ''' Communication clears requests queued through any other instance.
     ''' </summary>
     Private Shared RSCommand As uRSCommand
+    Private Shared ReadOnly RSCommandLock As New Object
 
     ''' -----------------------------------------------
     ''' 通信シーケンス制御構造体定義
@@ -251,7 +252,7 @@ Public Class Communication
         ''' ******************************************
         ''' 単一スレッドからのアクセスとする
         ''' ******************************************
-        SyncLock New Object
+        SyncLock RSCommandLock
             ' Marks every occupied priority-0 slot with the same SourceId. It returns True even
             ' when nothing matched, and BuffSetPoint is then only the next free slot.
             If CommRequest.FuncCode = RSSEQ_REQ_REMOVE Then
@@ -289,7 +290,7 @@ Public Class Communication
                         End If
                     Next
                     If bSame = False Then
-                        Exit Function
+                        Return True
                     End If
                     Return False
                 End If
@@ -303,6 +304,7 @@ Public Class Communication
             RSCommand.Command(RSCommand.nSetIndex).FuncCode = CommRequest.FuncCode
             RSCommand.Command(RSCommand.nSetIndex).TimeOutVal = CommRequest.TimeOutVal
             RSCommand.Command(RSCommand.nSetIndex).removeRequest = CommRequest.removeRequest
+            RSCommand.Command(RSCommand.nSetIndex).priority = CommRequest.priority
 
             ''V 06.20 Change Start 2007.12.26
             If CommRequest.FuncCode = CommFuncCode.SGET_RANDOM Then
@@ -507,8 +509,8 @@ Public Class Communication
                             ' The pool slot is updated only when the reply passed the count check.
                             CommReceive_Pool(CommReceive_Pool_index) = CommReceive
                             receive = True
+                            Exit Do
                         End If
-                        Exit Do
                     End If
 
                 Loop
@@ -556,7 +558,7 @@ Public Class Communication
             CommReceive_Pool(CommReceive_Pool_index) = CommReceive
         End If
         RaiseEvent Com_End(CommReceive_Pool(CommReceive_Pool_index))
-        RSCommand.StopRequest(RSCommand.nSendIndex) = False
+        RSCommand.StopRequest((RSCommand.nSendIndex + RSSEQ_TIMEOUT) Mod RSREQUEST_MAX) = False
         CommReceive_Pool_index += 1
         ' The pool index wraps at 50, so a slot is reused after 50 more completed requests.
         If CommReceive_Pool_index >= COMMRECEIVE_POOL_MAX Then
@@ -781,7 +783,7 @@ Public Class Communication
 
         Do
             Try
-                RSData.lRecvByte = tSocket.Receive(RSData.byteRecvData, RSData.lRecvByte, tSocket.Available, SocketFlags.None)
+                RSData.lRecvByte += tSocket.Receive(RSData.byteRecvData, RSData.lRecvByte, tSocket.Available, SocketFlags.None)
             Catch se As SocketException
 
                 CommSeq.lErrCode = se.ErrorCode
@@ -807,7 +809,7 @@ Public Class Communication
                 Array.Reverse(EtherRecCount)
                 iError = BitConverter.ToInt16(EtherRecCount, 0)
                 ''受信データカウントのチェック
-                If (RSData.lRecvByte - Ether_MBPA_Byte_Count) <= iError Then
+                If (RSData.lRecvByte - Ether_MBPA_Byte_Count) >= iError Then
                     RSData.ReceivedTime = Now
                     TimeoutTimer_Stop()
                     Exit Do
@@ -877,6 +879,7 @@ Public Class Communication
     Private Sub SendEnd_Init()
         ' Frees the slot just processed and advances the send index, wrapping 99 to 0. nCount is
         ' reduced only here, so a request in progress still counts against the 100-slot limit.
+        SyncLock RSCommandLock
         Dim sendIndex As Integer = RSCommand.nSendIndex
         If RSCommand.nSendIndex + 1 <= RSSEQ_TIMEOUT Then
             RSCommand.nSendIndex = RSCommand.nSendIndex + 1
@@ -905,6 +908,7 @@ Public Class Communication
         CommSeq.CommRequest.removeRequest = False
         CommSeq.CommRequest.priority = 0
         '' V 08.00 End
+        End SyncLock
     End Sub
 
 
@@ -1112,7 +1116,7 @@ Public Class Communication
                     ReDim CommReceive.byteRecvData(0)
                     CommReceive.byteRecvData(0) = RSData.byteRecvData(Int16Len)
                     CommReceive.lDataCnt = CommReceive.lDataCnt + RSData.lReqDataCnt
-                    CommSeq.lSendTotalDataCnt = CommSeq.lSendTotalDataCnt + RSData.lReqDataCnt * 2
+                    CommSeq.lSendTotalDataCnt = CommSeq.lSendTotalDataCnt + RSData.lReqDataCnt
                     CommReceive.Errcd = RSSEQ_ERR.COMM_SUCCESS
                     CommReceive.sErrMsg = ""
                     bRSReceive = True
@@ -1133,7 +1137,7 @@ Public Class Communication
     Private Function mfnc_ModbusClose() As Boolean
 
         Try
-            tSocket.Shutdown(SocketShutdown.Both)
+            If tSocket.Connected Then tSocket.Shutdown(SocketShutdown.Both)
             tSocket.Close()
             If _IsWriteLog Then
                 mfnc_bPutCommunicationLog(COMMLOG_CLOSE_ET, "mfnc_ModbusClose")
@@ -2300,8 +2304,8 @@ ErrorHandle:
 
         Make_Header(byteData, byteDataCnt, SendCounte)
 
-        ' The address sent is one less than lStartAddress.
-        Dim lData As Integer = CommSeq.CommRequest.uDRWrite.lStartAddress - 1
+        ' The address sent is one less than lStartAddress, advanced by the items already sent.
+        Dim lData As Integer = CommSeq.CommRequest.uDRWrite.lStartAddress - 1 + CommSeq.lSendTotalDataCnt
 
         ''アドレス番号
         byteData(byteDataCnt) = mfnc_byteExchangeInt16ToByte(lData, True)
