@@ -133,6 +133,7 @@ Partial Public Class CommunicationDialog
                 ' A nonzero value in the last address entry stops the transfer by returning False.
                 If _CommExecType(CInt(IL5A_Host.EXECUTED_TYPE.UPLOAD_PATTERNDATA))._CommMode(index).AdrList(_CommExecType(CInt(IL5A_Host.EXECUTED_TYPE.UPLOAD_PATTERNDATA))._CommMode(index).AdrList.Length - 1).nData <> 0 Then
                     ErrorMsg = My.Resources.MSG_E_PTN_READ_NG
+                    _host.NeptuneMsgBox(ErrorMsg, MsgBoxStyle.Exclamation)
                     Return False
                 End If
 
@@ -180,6 +181,7 @@ Partial Public Class CommunicationDialog
 
                 If _CommExecType(CInt(IL5A_Host.EXECUTED_TYPE.UPLOAD_PATTERNDATA))._CommMode(index).AdrList(_CommExecType(CInt(IL5A_Host.EXECUTED_TYPE.UPLOAD_PATTERNDATA))._CommMode(index).AdrList.Length - 1).nData <> 0 Then
                     ErrorMsg2 = My.Resources.MSG_E_PTN_READ_NG
+                    _host.NeptuneMsgBox(ErrorMsg2, MsgBoxStyle.Exclamation)
                     Return False
                 End If
 
@@ -233,7 +235,7 @@ Partial Public Class CommunicationDialog
                             Dim time As Double = TimeList(1) / (10 ^ _L5ATempData.StepData.PatternDatas(PtnIndex).PROG_SEG(segmentIndex).paramInfo(0).ParaDecimalPoint)
                             Dim grad As Double = CDbl(_L5ATempData.StepData.PatternDatas(PtnIndex).PROG_SEG(segmentIndex).paramInfo(3).ParaData) / (10 ^ _L5ATempData.StepData.PatternDatas(PtnIndex).PROG_SEG(segmentIndex).paramInfo(3).ParaDecimalPoint)
                             '時間＝目標値－牽制値／勾配×60で逆算
-                            _L5ATempData.StepData.PatternDatas(PtnIndex).PROG_SEG(segmentIndex).paramInfo(2).ParaData = (Math.Abs(CDbl(TimeList(0)) - CDbl(TimeList(1))) / Math.Abs(CDbl(_L5ATempData.StepData.PatternDatas(PtnIndex).PROG_SEG(segmentIndex).paramInfo(3).ParaData)) * 60).ToString
+                            _L5ATempData.StepData.PatternDatas(PtnIndex).PROG_SEG(segmentIndex).paramInfo(2).ParaData = (Math.Abs(stpValue - time) / Math.Abs(grad) * 60).ToString
                             _L5ATempData.StepData.PatternDatas(PtnIndex).PROG_SEG(segmentIndex).paramInfo(2).ParaData = CDbl(_L5ATempData.StepData.PatternDatas(PtnIndex).PROG_SEG(segmentIndex).paramInfo(2).ParaData).ToString("F0")
                             ' The result is rounded to whole units by "F0" above, then capped at
                             ' 59999. Example: 100 to 400 at gradient 1 gives 18000, kept; 0 to
