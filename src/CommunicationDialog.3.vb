@@ -317,6 +317,7 @@ Partial Public Class CommunicationDialog
                         RefleshListView(My.Resources.COMMLIST_LINESTATUS, My.Resources.OFFLINE, True)
                         SetCommControlEnabled(False)
                         Me.Close()
+                        Return False
                     End If
                 End If
 
