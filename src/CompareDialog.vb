@@ -61,7 +61,7 @@ Public Class CompareDialog
     Private Sub VisibleSetting_Pattern()
         ' RadioButton2 shows only for the SPDC50 and SPDC20R3 series.
         Me.RadioButton2.Visible = _dlltype = L5A_MNG.IL5A_Host.DLLType.SPDC50 Or _dlltype = L5A_MNG.IL5A_Host.DLLType.SPDC20R3
-        If Me.RadioButton2.Visible = True Then
+        If _dlltype = L5A_MNG.IL5A_Host.DLLType.SPDC50 Or _dlltype = L5A_MNG.IL5A_Host.DLLType.SPDC20R3 Then
             Dim flg As Boolean = False
             Dim Rmodel As Integer
             Dim Rprog As Integer
