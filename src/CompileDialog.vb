@@ -92,7 +92,7 @@ Public Class CompileDialog
         If String.IsNullOrEmpty(ExtentionCompFile) Then
             Return CompileFilePath & EXTENTION_RESULTFILE
         End If
-        Return CompileFilePath.Replace(ExtentionCompFile, EXTENTION_RESULTFILE & ExtentionCompFile)
+        Return CompileFilePath.Substring(0, CompileFilePath.Length - ExtentionCompFile.Length) & EXTENTION_RESULTFILE & ExtentionCompFile
     End Function
 
 End Class
