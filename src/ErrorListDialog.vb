@@ -304,6 +304,7 @@ Public Class ErrorListDialog
             Return True
         Catch ex As Exception
             ' Any I/O error returns False. Rows written before the failure stay in the file.
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return False
         End Try
     End Function
@@ -336,8 +337,12 @@ Public Class ErrorListDialog
     Private Sub Init_Print(ByVal e As EventArgs)
 
         intWritedCnt = 0
+        blnLoopflg = False
 
         '初期のフォント
+        If Font_Header IsNot Nothing Then Font_Header.Dispose()
+        If Font_DataArea IsNot Nothing Then Font_DataArea.Dispose()
+        If Font_Footer IsNot Nothing Then Font_Footer.Dispose()
         Font_Header = New Drawing.Font(Me.Font.Name, HEADER_FONT_SIZE, FontStyle.Bold)
         Font_DataArea = New Drawing.Font(Me.Font.Name, DATA_AREA_FONT_SIZE, FontStyle.Regular)
         Font_Footer = New Drawing.Font(Me.Font.Name, FOOTER_FONT_SIZE, FontStyle.Regular)
@@ -536,7 +541,7 @@ Public Class ErrorListDialog
         '文字列２   ヘッダー部に印字される日付
         Dim strLine2 As String = "DATE : " & Date.Today.ToString("yy/MM/dd")
         '「DATE : 年/月/日」を表示。          
-        e.Graphics.DrawString(strLine2, Font_Header, Brushes.Black, X_End - GetHeaderStrWidth(strLine2, e), HeaderPoint, RightAlign)
+        e.Graphics.DrawString(strLine2, Font_Header, Brushes.Black, X_End - GetHeaderStrWidth(strLine2, e), HeaderPoint, LeftAlign)
 
         '「DATE : 年/月/日」の下部の横線描画   
         e.Graphics.DrawLine(YokosenPen, X_Start, HorizontalLineY, X_End, HorizontalLineY)
@@ -553,7 +558,11 @@ Public Class ErrorListDialog
         '文章の最終行と矩形下部の距離が5px以下にならないようにする。
         Y_End = ListDataEndY - Font_DataArea.Height - 5
 
+        YokosenPen.Dispose()
+
         '文字列 描画の初期設定
+        LeftAlign.Dispose()
+        RightAlign.Dispose()
         LeftAlign = New System.Drawing.StringFormat(Drawing.StringFormatFlags.NoClip)
         RightAlign = New System.Drawing.StringFormat(LeftAlign)
         RightAlign.Alignment = StringAlignment.Far
