@@ -123,9 +123,8 @@ Public Class ExceptionLog
             Me._message = _exception.Message
             Me._source = _exception.Source
             Me._stacktrace = _exception.StackTrace
-            ' If the exception has no TargetSite, the error is caught below and no file is
-            ' written.
-            Me._targetsite = _exception.TargetSite.ToString
+            ' If the exception has no TargetSite, an empty string is recorded.
+            Me._targetsite = If(_exception.TargetSite Is Nothing, String.Empty, _exception.TargetSite.ToString)
             Dim sr As New XmlSerializer(GetType(ExceptionLog))
 
             sw = New StreamWriter(_path)
