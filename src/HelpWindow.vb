@@ -7,13 +7,13 @@ Public Class HelpWindow
         End Get
         Set(ByVal value As String)
             _path = value
-            ' A failed load is swallowed and leaves _AcroPDFInstalled unchanged.
+            ' A failed load is swallowed and sets _AcroPDFInstalled to False.
             Try
                 AxAcroPDF1.LoadFile(Path)
                 Dim Filename As String = System.IO.Path.GetFileName(_path)
                 _AcroPDFInstalled = True
             Catch ex As Exception
-
+                _AcroPDFInstalled = False
             End Try
         End Set
     End Property
@@ -29,7 +29,7 @@ Public Class HelpWindow
             InitializeComponent()
             Dim Ver = AxAcroPDF1.GetVersions()
             ' Assigning the path runs the setter, and a LoadFile that does not throw is the only
-            ' place _AcroPDFInstalled becomes True, so Show displays the window only after this
+            ' place _AcroPDFInstalled becomes True, so Show displays the window only after a load
             ' succeeds.
             Path = String.Empty
         Catch ex As Exception
@@ -49,9 +49,9 @@ Public Class HelpWindow
 
     Public Overloads Sub Show(ByVal Path As String, ByVal DefaultPage As Integer)
         Cursor = Cursors.WaitCursor
+        ' Path must be set first, because setCurrentPage does nothing while Path is empty.
+        Me.Path = Path
         If _AcroPDFInstalled Then
-            ' Path must be set first, because setCurrentPage does nothing while Path is empty.
-            Me.Path = Path
             setCurrentPage(DefaultPage)
             Me.Show()
         Else
