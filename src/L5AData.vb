@@ -134,8 +134,9 @@ Public Class L5AData : Implements ICloneable
         Files.Add(LadderPath)
         Files.Add(StepPath)
 
-        Dim Zip As New ZipFile(Path)
+        Dim Zip As ZipFile = Nothing
         Try
+            Zip = New ZipFile(Path)
             Dim No As Integer
             For Each File As String In Files
                 ' 解凍先にファイルがある場合は削除
@@ -154,7 +155,9 @@ Public Class L5AData : Implements ICloneable
         Catch ex As Exception
             Return False
         Finally
-            Zip.Close()
+            If Zip IsNot Nothing Then
+                Zip.Close()
+            End If
         End Try
 
         ' 各XMLファイルからデータを展開
