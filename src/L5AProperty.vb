@@ -582,8 +582,8 @@ Public Class L5AProperty
             LadderDebugStep = OutputL5AProperty.LadderDebugStep
 
             SelectedDLLSeries = OutputL5AProperty.SelectedDLLSeries
-            If Not IsNothing(OutputL5AProperty.DLLSeries) AndAlso Not IsNothing(OutputL5AProperty.DLLSeries.DLLNameSeries) AndAlso Not OutputL5AProperty.LL50AVersion.Equals(New Version(0, 0, 0, 0)) Then
-                If Not OutputL5AProperty.LL50AVersion.Equals(LL50AVersion) Then
+            If Not IsNothing(OutputL5AProperty.DLLSeries) AndAlso Not IsNothing(OutputL5AProperty.DLLSeries.DLLNameSeries) AndAlso Not New Version(OutputL5AProperty.LL50AVersion).Equals(New Version(0, 0, 0, 0)) Then
+                If New Version(OutputL5AProperty.LL50AVersion).Equals(New Version(System.Windows.Forms.Application.ProductVersion)) Then
                     DLLSeries = OutputL5AProperty.DLLSeries
                 Else
                     DLLSeries.Initialize()
