@@ -502,6 +502,8 @@ Partial Public Class MDIParent
                 ppDialog.StartPosition = FormStartPosition.CenterScreen
                 ppDialog.Document = pdDocument
                 ppDialog.ShowDialog()
+                ppDialog.Dispose()
+                ppDialog = Nothing
             End If
 
             '印刷
@@ -782,7 +784,7 @@ Partial Public Class MDIParent
                 ' the step section.
                 page = page - 4
                 If page > 0 Then
-                    e.HasMorePages = True
+                    PrintPage(sender, e)
                 End If
                 If page = 0 Then
                     e.HasMorePages = False
