@@ -135,6 +135,10 @@ Partial Public Class MDIParent
         headerEnd = CInt(X2 + stFontType.Height)
         footerStart = CInt(nRightBottom - stFontTypeArrow.Height - 5)
 
+        Arrow.Dispose()
+        stFontType.Dispose()
+        stFontTypeArrow.Dispose()
+
     End Sub
 
     Private Sub PrintFileInfo(ByVal CloneWorkdata As jp.co.welbetor.[is].LL50A.L5A_FileInfo, ByRef e As System.Drawing.Printing.PrintPageEventArgs, ByVal headerEnd As Integer, ByVal footerStart As Integer)
@@ -306,13 +310,15 @@ Partial Public Class MDIParent
         toPrint = New StringBuilder
         ' Pages the wrapped memo from printLineIndex onward. Each line advances footerEnd by the
         ' font height, starting at the row below the table (or below the header on later pages).
-        For line As Integer = printLineIndex To stFontStrings.Count - 1
+        For line As Integer = Math.Max(printLineIndex, 0) To stFontStrings.Count - 1
             footerEnd = CInt(footerEnd + stFontType.Height)   'nLineHeigthではなく、フォントの長さを加算
             ' The line that would cross footerStart is not drawn. Its index is kept so the next
-            ' page starts with it, and HasMorePages asks the framework for another call.
+            ' page starts with it (line 0 is kept as -1 so the table is not drawn again), and
+            ' HasMorePages asks the framework for another call.
             If footerEnd > footerStart Then
                 e.HasMorePages = True
                 printLineIndex = line
+                If line = 0 Then printLineIndex = -1
                 Exit For
             Else
                 toPrint.Append(stFontStrings(line) & vbNewLine)
@@ -328,6 +334,9 @@ Partial Public Class MDIParent
         nY2 = nY1 + temp_length
 
         e.Graphics.DrawString(toPrint.ToString, stFontType, System.Drawing.Brushes.Black, nMargineX1, nY2)
+
+        pen.Dispose()
+        stFontType.Dispose()
 
     End Sub
 
@@ -400,6 +409,7 @@ Partial Public Class MDIParent
             ' The dialog is given the MD5 hash of the constant, not the constant itself.
             dialog.Password = L5A_MNG.IL5A_Host.MD5.getMd5Hash(NEPTUNE_INITIALIZED_SET_PASS)
             Dim result As DialogResult = dialog.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmUserDefault)
+            dialog.Dispose()
             If result = DialogResult.OK Then
                 ShowCommunicationDialog(CommunicationDialog.CommunicationDialogType.Download_UserDefault)
             End If
@@ -415,6 +425,7 @@ Partial Public Class MDIParent
             dialog.Host = Me
             dialog.Password = L5A_MNG.IL5A_Host.MD5.getMd5Hash(NEPTUNE_INITIALIZED_PASS)
             Dim result As DialogResult = dialog.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmInitializeFactory)
+            dialog.Dispose()
             If result = DialogResult.OK Then
                 ShowCommunicationDialog(CommunicationDialog.CommunicationDialogType.Download_INIT_FACTORY)
             End If
@@ -434,6 +445,7 @@ Partial Public Class MDIParent
             dialog.Host = Me
             dialog.Password = L5A_MNG.IL5A_Host.MD5.getMd5Hash(NEPTUNE_INITIALIZED_USER_PASS)
             Dim result As DialogResult = dialog.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmInitializeUserDefault)
+            dialog.Dispose()
             If result = DialogResult.OK Then
                 ShowCommunicationDialog(CommunicationDialog.CommunicationDialogType.Download_INIT_USERDEF)
             End If
@@ -457,6 +469,7 @@ Partial Public Class MDIParent
         aboutBox.pluginSTPInfo = pluginSTP.PluginInfo
         aboutBox.LL50ARev = LL50AVersion
         aboutBox.ShowDialog()
+        aboutBox.Dispose()
 
     End Sub
 #End Region
@@ -473,6 +486,7 @@ Partial Public Class MDIParent
     Private Sub TableListToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TableListToolStripMenuItem.Click
         Dim box As New TableListDialog
         box.ShowDialog()
+        box.Dispose()
     End Sub
 #End Region
 
@@ -671,6 +685,7 @@ Partial Public Class MDIParent
             dialog.Host = Me
             dialog.Password = L5A_MNG.IL5A_Host.MD5.getMd5Hash("Y")
             Dim result As DialogResult = dialog.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmDebugMode)
+            dialog.Dispose()
             If result = DialogResult.OK Then
                 DebugMenu.Visible = True
             End If
