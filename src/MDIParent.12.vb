@@ -114,6 +114,7 @@ Partial Public Class MDIParent
                     CommunicationDialog.CommunicationDialogType.Compare_LadderConst)
             End If
         End If
+        compare.Dispose()
     End Sub
 
     Private Sub TuningToolStripMenuItem_Click( _
@@ -664,6 +665,8 @@ Partial Public Class MDIParent
                     indexes(0) = regiMainNode.Nodes.Count() - 1
                     node_key = node_key + 1
                     classArray(0) = _visibleDRegMap(index).ClassName(0)
+                    classArray(1) = ""
+                    classArray(2) = ""
                 End If
 
                 If Not classArray(1).Equals(_visibleDRegMap(index).ClassName(1)) Then
@@ -671,6 +674,7 @@ Partial Public Class MDIParent
                     indexes(1) = regiMainNode.Nodes(indexes(0)).Nodes.Count() - 1
                     node_key = node_key + 1
                     classArray(1) = _visibleDRegMap(index).ClassName(1)
+                    classArray(2) = ""
                 End If
 
                 If Not classArray(2).Equals(_visibleDRegMap(index).ClassName(2)) Then
@@ -691,6 +695,9 @@ Partial Public Class MDIParent
 
         ' ByRef write-back: the caller's array is replaced by the visible entries only, and these
         ' carry the nGroup numbers set by SetDregiClassCount.
+        If IsNothing(_visibleDRegMap) Then
+            _visibleDRegMap = New IL5A_Host.DRegisterMapInfo() {}
+        End If
         _dRegiMapInfo = _visibleDRegMap.Clone()
         '------------------------------------------------------
         '  Return
