@@ -123,6 +123,7 @@ Partial Public Class MDIParent
                     Next
                     ' Segments are only visited when the pattern's status block has parameters.
                     For j As Integer = 0 To PatternDatas(i).PROG_SEG.Length - 1
+                        If IsNothing(PatternDatas(i).PROG_SEG(j).paramInfo) Then Continue For
                         For k As Integer = 0 To PatternDatas(i).PROG_SEG(j).paramInfo.Length - 1
                             If PAR_GetDp(PatternDatas(i).PROG_SEG(j).paramInfo(k).paramNo, dp_name, DLLVersion) Then
                                 For m As Integer = 0 To dplist.Length - 1
@@ -443,7 +444,7 @@ Partial Public Class MDIParent
     ''' <remarks></remarks>
     Private Sub WriteParaDataDLL(ByVal PARA_VER As String, ByRef paraData As jp.co.welbetor.[is].LL50A.L5A_MNG.IL5A_PAR.L5A_DataParameter, Optional ByVal CancelErrMsg As Boolean = False)
 
-        ' Any exception ends the remaining writes without report; writes already made stay, and
+        ' Any exception ends the remaining writes with a message; writes already made stay, and
         ' paraData is not replaced by the GetParaDataDLL result.
         Try
             '本処理で使用するRDV, PYS, Alarm設定に関するリストの生成
@@ -587,6 +588,7 @@ Partial Public Class MDIParent
             paraData = GetParaDataDLL(PARA_VER, True, True, False)
 
         Catch ex As Exception
+            NeptuneMsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
@@ -644,6 +646,7 @@ Partial Public Class MDIParent
             Next
 
         Catch ex As Exception
+            NeptuneMsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
