@@ -444,9 +444,8 @@ Partial Public Class MDIParent
 				' call itself succeeded.
 				Return False
 			End If
-			' The part is picked by Index counted from 0, so Index 2 gives the third part. The Low
-			' argument is not used here.
-			dispselection = GetDispSelection(dispselection, Index, 0)
+			' The part is picked by Index counted from Low, so Index Low + 2 gives the third part.
+			dispselection = GetDispSelection(dispselection, Index, Low)
 			result = True
 		End If
 		setDebugDllVer(DLLVersion, IL5A_Host.DLLType.None)
@@ -480,7 +479,7 @@ Partial Public Class MDIParent
 		' text is treated as selected. notSelText is then empty, so the checks below see no
 		' existing minus or separator. Only this local copy of the length changes; the text box
 		' itself is not touched.
-		If sControlText <> "" AndAlso sControlText.Trim()(0) = "-"c And lControlSelStart = 0 And lControlSelLength = 0 Then
+		If Trim(sControlText) <> "" AndAlso sControlText.Trim()(0) = "-"c And lControlSelStart = 0 And lControlSelLength = 0 Then
 			lControlSelLength = sControlText.Length
 		End If
 		selEnd = lControlSelStart + lControlSelLength
