@@ -230,7 +230,8 @@ Partial Public Class MDIParent
             While (PTN_GetParaInfoByScreen(ScreenNo, ptnno, i, DisplayLevel, cnt, PNoOnScreen, ParaName, PAttr, DLLVersion, cancel_skipcheck))
 
                 If (IsDisplayToolParameter(PAttr) = False) Then
-                    Continue For
+                    cnt = cnt + 1
+                    Continue While
                 End If
 
                 ReDim Preserve pInfo(j)
@@ -305,7 +306,7 @@ Partial Public Class MDIParent
     Public Function PTN_GetUnitReal(ByVal pno As Integer, ByRef pUnit As String, Optional ByVal DLLVersion As String = "", _
                                     Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean Implements IL5A_Host.PTN_GetUnitReal
         setDebugDllVer(DLLVersion)
-        Return pluginLLP.PTN_GetUnitReal(pno, pUnit, DLLVersion, 1, 1)
+        Return pluginLLP.PTN_GetUnitReal(pno, pUnit, DLLVersion, a_ptnno, a_segno)
     End Function
 
     Public Function PTN_GetParameter(ByVal pno As Integer, ByRef pData As String, Optional ByVal DLLVersion As String = "", Optional ByVal dllType As IL5A_Host.DLLType = CType(-1, IL5A_Host.DLLType), Optional ByVal a_ptnno As Integer = 1, Optional ByVal a_segno As Integer = 1) As Boolean Implements IL5A_Host.PTN_GetParameter
@@ -481,13 +482,14 @@ Partial Public Class MDIParent
         If msgres = MsgBoxResult.Yes Then
 
             'パスワード確認
-            Dim passDlg As New PasswordDialog
-            passDlg.Host = Me
-            passDlg.Password = L5A_MNG.IL5A_Host.MD5.getMd5Hash(NEPTUNE_INITIALIZED_PATTERN)
-            If passDlg.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmProgramPattern) = Windows.Forms.DialogResult.OK Then
+            Using passDlg As New PasswordDialog
+                passDlg.Host = Me
+                passDlg.Password = L5A_MNG.IL5A_Host.MD5.getMd5Hash(NEPTUNE_INITIALIZED_PATTERN)
+                If passDlg.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmProgramPattern) = Windows.Forms.DialogResult.OK Then
 
-                ShowCommunicationDialog(CommunicationDialog.CommunicationDialogType.Delete_Pattern)
-            End If
+                    ShowCommunicationDialog(CommunicationDialog.CommunicationDialogType.Delete_Pattern)
+                End If
+            End Using
         End If
 
     End Sub
@@ -548,7 +550,7 @@ Partial Public Class MDIParent
             End If
 
         Catch ex As Exception
-
+            NeptuneMsgBox(ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
@@ -607,7 +609,7 @@ Partial Public Class MDIParent
             End If
 
         Catch ex As Exception
-
+            NeptuneMsgBox(ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
