@@ -277,6 +277,7 @@ Partial Public Class MDIParent
         pluginSTP.PRINT_LEVL_PARA = _l5aProperty.LEVL_PARAMETER
 
         Dim sb As System.Text.StringBuilder
+        If ptn_no Is Nothing Then Exit Sub
         For i As Integer = 0 To ptn_no.Length - 1
             sb = pluginSTP.GetPatternCSVData(ptn_no(i), _L5AWorkData.StepData.Clone, tempVer)
             ' False overwrites the file; Encoding.Default writes in the system ANSI code page.
@@ -600,6 +601,7 @@ Partial Public Class MDIParent
             End If
 
         Catch ex As Exception
+            Me.NeptuneMsgBox(ex.Message, MsgBoxStyle.Exclamation)
         Finally
 
             'パターン読込処理の進捗表示
