@@ -184,6 +184,7 @@ Partial Public Class MDIParent
 
             Exit Sub
         Catch ex As Exception
+            Me.NeptuneMsgBox(My.Resources.MSG_E_PTN_READ, MsgBoxStyle.Exclamation)
             Exit Sub
         Finally
             ProgressBar_End()
@@ -368,6 +369,7 @@ Partial Public Class MDIParent
                 'DeleteListに列挙する
                 For Each PatNo As Integer In tmpOpenErrPatList
                     DeleteList.Add(PatNo)
+                    _L5ATempData.StepData.PatternNum.Remove(PatNo)
                 Next
             End If
         End If
