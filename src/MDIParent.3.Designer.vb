@@ -71,7 +71,7 @@ Partial Class MDIParent
             ToolBarToolStripMenuItem.Checked = Value
         End Set
         Get
-            Return Me.ToolStripPanelTop.Visible
+            Return Me.ToolStrip.Visible
         End Get
     End Property
 
