@@ -141,6 +141,7 @@ Partial Public Class MDIParent
             ' active ANSI code page.
             My.Computer.FileSystem.WriteAllText(dataEimpleFilePath, writePrintText, False, System.Text.Encoding.Default)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "LL50A")
         End Try
     End Sub
 #End Region
