@@ -43,7 +43,7 @@ Partial Public Class MDIParent
         If IsNothing(Me.pluginLAD) = True Then Exit Sub
 
         'データの解放
-        Me.DataClose(True)
+        If Not Me.DataClose(True) Then Exit Sub
 
 
         '逆ﾆﾓﾆｯｸﾌｧｲﾙが存在するならば展開する
@@ -530,7 +530,7 @@ Partial Public Class MDIParent
 
 
         ' Ladder data is converted only when the ladder plugin is running.
-        If Me.pluginLAD.IsExecute Then
+        If Not IsNothing(Me.pluginLAD) AndAlso Me.pluginLAD.IsExecute Then
             ' ラダーダイアグラムデータを保存方式に変換してコピーする
             Dim ladderting As Boolean = IsDataSave
             ' 現在のラダーデータを比較記号に変換してコピーする
