@@ -54,7 +54,7 @@ Partial Public Class MDIParent
                 Else
                     errMsg = ReplaceCRLF(My.Resources.MSG_N_CHECKSERIAS_COMPARE)
 
-                    If MsgBox(errMsg, MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+                    If MsgBox(errMsg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                         ' Clearing the message lets the compare continue past the check below.
                         errMsg = String.Empty 'クリア
                         compareComplete = True
