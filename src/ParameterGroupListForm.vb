@@ -104,13 +104,12 @@ Public Class ParameterGroupListForm
         For Each item As ListViewItem In ListViewMenuList.Items
             If item.Checked = True Then
                 ' チェックマークつきで追加する
-                _printList.Add(_AllmenuList(CInt(item.SubItems(4).Text)))
+                If Not _printList.Contains(_AllmenuList(CInt(item.SubItems(4).Text))) Then _printList.Add(_AllmenuList(CInt(item.SubItems(4).Text)))
 
                 If item.SubItems(2).Text = "PNO_MENU_PROG" Then
                     ' PNO_MENU_PROG の場合には１より大きいすべての値を追加する
                     For i As Integer = 0 To _AllmenuList.Count - 1
-                        Dim val As Integer = CInt(_AllmenuList(i).ParaData)
-                        If _AllmenuList(i).paraKeyName = "PNO_MENU_PROG" And val > 1 Then
+                        If _AllmenuList(i).paraKeyName = "PNO_MENU_PROG" AndAlso CInt(_AllmenuList(i).ParaData) > 1 AndAlso Not _printList.Contains(_AllmenuList(i)) Then
                             _printList.Add(_AllmenuList(i))
                         End If
                     Next
