@@ -21,7 +21,7 @@ Public Class PasswordDialog
     ' パスワードダイアログのタイプ
     Private _passwordWindowType As PasswordWindowType
 
-    Private Const _rure As String = "[a-zA-Z0-9]"
+    Private Const _rure As String = "^[a-zA-Z0-9]+$"
     Private Const _customladder_rule As String = "^[\x21-\x7E]+$"
 
     Private _host As IL5A_Host
