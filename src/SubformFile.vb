@@ -167,7 +167,7 @@ Public Class SubformFile
     Private Sub RefleshFileName()
         ' Before the tree is built there is no root to rename.
         If Me.TreeView1.Nodes.Count <= 0 Then Return
-        Dim name As String = _l5aStatus.FileName
+        Dim name As String = CStr(IIf(String.IsNullOrEmpty(_l5aStatus.FileName), My.Resources.SUBWIN_FILE_FOLDER_DEFAULT_NAME, _l5aStatus.FileName))
         Me.TreeView1.Nodes(0).Text = name
     End Sub
 
