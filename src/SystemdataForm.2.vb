@@ -254,7 +254,7 @@ Partial Public Class SystemdataForm
             MSCode.sys_type2 = IIf(Integer.TryParse(_mscodeSTD(3).Data, t), t, MSCode.sys_type2)
             MSCode.sys_type3 = IIf(Integer.TryParse(_mscodeSTD(4).Data, t), t, MSCode.sys_type3)
             MSCode.sys_guide = IIf(Integer.TryParse(_mscodeDTL(5).Data, t), t, MSCode.sys_guide)
-            MSCode.sys_fixed = IIf(Integer.TryParse(_mscodeDTL(2).Data, t), t, MSCode.sys_fixed)
+            MSCode.sys_fixed = IIf(Integer.TryParse(_mscodeDTL(6).Data, t), t, MSCode.sys_fixed)
             MSCode.sys_output1 = IIf(Integer.TryParse(_mscodeDTL(7).Data, t), t, MSCode.sys_output1)   ' //MOD No.A001
             MSCode.sys_output2 = IIf(Integer.TryParse(_mscodeDTL(8).Data, t), t, MSCode.sys_output2)   ' //MOD No.A001
             MSCode.sys_ret = IIf(Integer.TryParse(_mscodeDTL(12).Data, t), t, MSCode.sys_ret)
