@@ -304,6 +304,7 @@ Partial Public Class SystemdataForm
             Dim posY As Single = e.CellBounds.Y + ((e.CellBounds.Height - stringSize.Height) / 2)
             Dim rectPos As RectangleF = New RectangleF(e.CellBounds.X, posY, e.CellBounds.Width, posY + stringSize.Height)
             e.Graphics.DrawString("*", e.CellStyle.Font, brush, rectPos, StringFormat.GenericDefault)
+            brush.Dispose()
 
             e.Handled = True
         End If
