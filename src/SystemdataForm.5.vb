@@ -303,7 +303,7 @@ Partial Public Class SystemdataForm
     Private Shared Function ctlmdcheck_3_4_5_5_7(ByVal CTLMD As Integer, ByVal checkSeries As DLLType, ByVal SYS_TYPE1 As Integer, ByVal SYS_TYPE2 As Integer, ByVal check_sys_type2 As Integer()) As Boolean
         Dim result As Boolean = False
         Dim ch_obj As Integer()
-        Dim check_sys_type As Integer() = {3, 4, 5, 6, 7}
+        Dim check_sys_type As Integer() = {3, 4, 5, 6, 7, 9}
         Dim check_sys_type_F4M As Integer()
         Dim select_check_sys_type2 As Integer()
 
