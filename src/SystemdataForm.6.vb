@@ -151,12 +151,14 @@ Partial Public Class SystemdataForm
             c = Char.Parse(inputText.Substring(i, 1))
             If Me.CheckVersionInput(c) Then
                 outputText += c
+            ElseIf i < textBox.SelectionStart Then
+                selectionStart -= 1
             End If
         Next
         ' Assigning Text can raise TextChanged again. The filtered text passes every check, so
         ' that second pass removes nothing. For example, "1.0#" becomes "1.0".
         textBox.Text = outputText
-        ' This puts the caret back where it was before the text was replaced, so typing continues
+        ' This puts the caret back at its place in the filtered text, so typing continues
         ' in place.
         textBox.SelectionStart = selectionStart
     End Sub
