@@ -23,10 +23,9 @@ Partial Public Class SystemdataForm
             _mscodeDTL(6).Data = tbl(0).SelectionItems(0).Value.ToString
             _mscodeDTL(6).Enabled = False
 
-            ' Needs at least two selection items when upper is 0, because index 1 is read here.
-            ' The STD grid shows the text of item 1, while both code arrays store the value of
-            ' item 0.
-            DataGridViewSTD.Item(6, 0).Value = tbl(0).SelectionItems(1).Item
+            ' Both grids show the text of item 0, matching the value of item 0 stored in both
+            ' code arrays.
+            DataGridViewSTD.Item(6, 0).Value = tbl(0).SelectionItems(0).Item
             DataGridViewDTL.Item(6, 0).Value = tbl(0).SelectionItems(0).Item
             ' The grid column index matches the code array index, and row 0 is the only row
             ' touched.
