@@ -29,6 +29,9 @@ Public Class TableListDialog
                                ByVal cbFileInfo As Integer, _
                                ByVal uFlags As Integer) As IntPtr
 
+    Private Declare Function DestroyIcon _
+        Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
 #Region "外部制御関数"
     ''' <summary>
     ''' 「OK」ボタンイベント
@@ -118,6 +121,7 @@ Public Class TableListDialog
                 Me.ListViewTableInfo.Items(index).ImageIndex = index
                 index += 1
                 icon.Dispose()
+                DestroyIcon(fi.hIcon)
                 img.Dispose()
             End If
         Next
