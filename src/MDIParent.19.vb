@@ -553,15 +553,15 @@ Partial Public Class MDIParent
         Dim fopinfo As New L5A_MNG.IL5A_Host.FolderInfo
         ret = False
         Dim tempfolder As String = fopinfo.TempFolder
-        ' The archive is opened outside the Try, so an error while opening it reaches the caller
-        ' instead of returning False.
-        Dim _archive As New ZipFile(Path)
+        ' An archive that cannot be opened returns False, as any other failure does.
+        Dim _archive As ZipFile = Nothing
 
         ' ArchiveList is always replaced. After a failure it may hold only the names collected so
         ' far.
         ArchiveList = New List(Of String)
 
         Try
+            _archive = New ZipFile(Path)
             Dim i As Integer
             For i = 0 To _archive.FileCount - 1
                 ArchiveList.Add(_archive.GetExtractFilename(i, tempfolder))
@@ -571,7 +571,7 @@ Partial Public Class MDIParent
         Catch ex As Exception
             ret = False
         Finally
-            _archive.Close()
+            If Not _archive Is Nothing Then _archive.Close()
         End Try
 
         Return ret

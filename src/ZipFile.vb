@@ -26,8 +26,7 @@ Public Class ZipFile
         Try
             zipName = name
 
-            ' An IOException here is swallowed and leaves zipEntries Nothing. Only CheckFileExists
-            ' tolerates that; the other members throw.
+            ' An IOException here closes the stream and is passed on to the caller.
             baseStream = New FileStream(zipName, mode)
             thisWriter = New ZipWriter(baseStream)
             ' Unlike the single-argument constructor, this one writes a header before the entries
@@ -42,6 +41,11 @@ Public Class ZipFile
             thisReader = New ZipReader(baseStream, zipName.Substring(fileNameStartIndex, (fileNameEndIndex - fileNameStartIndex)))
             zipEntries = thisReader.GetAllEntries()
         Catch ioex As IOException
+            Close()
+            Throw
+        Catch ex As ArgumentOutOfRangeException
+            Close()
+            Throw
         End Try
     End Sub
 
@@ -64,9 +68,11 @@ Public Class ZipFile
             zipEntries = thisReader.GetAllEntries()
 
         Catch ioex As IOException
-
+            Close()
+            Throw
         Catch ex As ArgumentOutOfRangeException
-
+            Close()
+            Throw
         End Try
     End Sub
 
@@ -209,7 +215,10 @@ Public Class ZipFile
 
         thisReader.Extract(zipEntries(index), offset, path)
 
-        ' With an empty path the returned name starts with the separator, e.g. "\set.tbl".
+        ' With an empty path the returned name is the bare file name, e.g. "set.tbl".
+        If String.IsNullOrEmpty(path) Then
+            Return IO.Path.GetFileName(zipEntries(index).Name)
+        End If
         Return path & IO.Path.DirectorySeparatorChar & IO.Path.GetFileName(zipEntries(index).Name)
 
     End Function
