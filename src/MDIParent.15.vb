@@ -213,7 +213,7 @@ Partial Public Class MDIParent
                 msg = msg.Replace("@PARA_VER@", destinationPARA_VER)
 
                 If Not String.IsNullOrEmpty(msg) Then
-                    If Me.NeptuneMsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Critical) = MsgBoxResult.No Then
+                    If Me.NeptuneMsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then
                         Return False
                     End If
                 End If
@@ -266,7 +266,7 @@ Partial Public Class MDIParent
             If Not IsFileOpen Then
                 CautionLocale = My.Resources.MSG_N_DIFF_LCID_UPLOAD
             End If
-            If Me.NeptuneMsgBox(CautionLocale, MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Critical) = MsgBoxResult.Yes Then
+            If Me.NeptuneMsgBox(CautionLocale, MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
                 result = True
             Else
                 result = False
