@@ -154,7 +154,9 @@ Partial Public Class CommunicationDialog
                 ' The dialog is given the MD5 hash of the stored password, so what the user types
                 ' is compared as a hash, not as plain text.
                 Passwarddialog.Password = IL5A_Host.MD5.getMd5Hash(_ladder_pass)
-                If Passwarddialog.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmPassLadderProgram) <> System.Windows.Forms.DialogResult.OK Then
+                Dim result As DialogResult = Passwarddialog.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmPassLadderProgram)
+                Passwarddialog.Dispose()
+                If result <> System.Windows.Forms.DialogResult.OK Then
                     Return False
                 End If
             End If
@@ -165,7 +167,9 @@ Partial Public Class CommunicationDialog
             Dim Passwarddialog = New PasswordDialog
             Passwarddialog.Host = Host
             ' ''▼PX_1100修正項目 9
-            If Passwarddialog.ShowDialog(PasswordDialog.PasswordWindowType.SettingPassLadderProgram) <> System.Windows.Forms.DialogResult.OK Then
+            Dim result As DialogResult = Passwarddialog.ShowDialog(PasswordDialog.PasswordWindowType.SettingPassLadderProgram)
+            Passwarddialog.Dispose()
+            If result <> System.Windows.Forms.DialogResult.OK Then
                 ''▲PX_1100修正項目 9
                 _host.NeptuneMsgBox(My.Resources.MSG_N_CANCEL_LADDER_PASS, MsgBoxStyle.Information)
             Else

@@ -385,7 +385,9 @@ Partial Public Class MDIParent
 
             PasswordDialogForm.Host = Me
             PasswordDialogForm.Password = L5A_MNG.IL5A_Host.MD5.getMd5Hash(Password)
-            If PasswordDialogForm.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmPassUserFile) = DialogResult.Cancel Then
+            Dim result As DialogResult = PasswordDialogForm.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmPassUserFile)
+            PasswordDialogForm.Dispose()
+            If result = DialogResult.Cancel Then
                 Return False
             End If
 
@@ -396,7 +398,9 @@ Partial Public Class MDIParent
     Private Function PasswordSet(Path As String) As Boolean
         Dim PasswordDialogForm As New PasswordDialog
         PasswordDialogForm.Host = Me
-        If PasswordDialogForm.ShowDialog(PasswordDialog.PasswordWindowType.SettingPassUserFile) = DialogResult.OK Then
+        Dim result As DialogResult = PasswordDialogForm.ShowDialog(PasswordDialog.PasswordWindowType.SettingPassUserFile)
+        PasswordDialogForm.Dispose()
+        If result = DialogResult.OK Then
             _L5ATempData.SystemData.Password = PasswordDialogForm.Password
 
             If Not _L5ATempData.Save(Path) Then

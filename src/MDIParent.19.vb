@@ -472,15 +472,16 @@ Partial Public Class MDIParent
         If String.IsNullOrEmpty(commandPath) Then Return
 
         Dim password As String = Me.pluginLAD.GetCustomLadderPassword(commandPath)
-        Dim dialog As New PasswordDialog
-        dialog.Host = Me
-        If String.IsNullOrEmpty(password) Then
-            If dialog.ShowDialog(PasswordDialog.PasswordWindowType.SettingCustomLadderCommand) <> DialogResult.OK Then Return
-            password = dialog.Password
-        Else
-            dialog.Password = L5A_MNG.IL5A_Host.MD5.getMd5Hash(password)
-            If dialog.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmCustomLadderCommand) <> DialogResult.OK Then Return
-        End If
+        Using dialog As New PasswordDialog
+            dialog.Host = Me
+            If String.IsNullOrEmpty(password) Then
+                If dialog.ShowDialog(PasswordDialog.PasswordWindowType.SettingCustomLadderCommand) <> DialogResult.OK Then Return
+                password = dialog.Password
+            Else
+                dialog.Password = L5A_MNG.IL5A_Host.MD5.getMd5Hash(password)
+                If dialog.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmCustomLadderCommand) <> DialogResult.OK Then Return
+            End If
+        End Using
 
         Me.pluginLAD.ShowCustomLadderCommandForm(commandPath, password)
     End Sub

@@ -287,7 +287,9 @@ Public Class OptionDialog
             ' The password dialog is given the output of getMd5Hash rather than the plain string.
             pwdDialog.Password = L5A_MNG.IL5A_Host.MD5.getMd5Hash("Setjc35")
 
-            If pwdDialog.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmJCI) = Windows.Forms.DialogResult.OK Then
+            Dim result As DialogResult = pwdDialog.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmJCI)
+            pwdDialog.Dispose()
+            If result = Windows.Forms.DialogResult.OK Then
                 Me.CheckBoxUT35J.Visible = True
             End If
         End If
