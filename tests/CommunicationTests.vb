@@ -7,7 +7,8 @@ Imports jp.co.welbetor.Is.LL50A.L5A_MNG
 
 ''' <summary>
 ''' Communication over Ethernet: a download then upload through the host's command building and
-''' the controller stand-in, the Ethernet frame, a reply with the wrong count, and the serial CRC.
+''' the controller stand-in, the Ethernet frame, a reply with the wrong count or in two pieces, a
+''' long register write, and the serial CRC.
 ''' </summary>
 Public Class CommunicationTests
 
@@ -126,11 +127,12 @@ Public Class CommunicationTests
 
     ''' <summary>
     ''' A device on a free port that records each request and answers with the next scripted reply
-    ''' data (after the 8-byte header), all on one connection.
+    ''' data (after the 8-byte header), all on one connection; with SplitAt, in two pieces.
     ''' </summary>
     Private Class FakeDevice
         Public ReadOnly Port As Integer
         Public ReadOnly Requests As New List(Of Byte())
+        Public SplitAt As Integer = 0
         Private ReadOnly _listener As TcpListener
 
         Public Sub New(ByVal ParamArray replies()() As Byte)
@@ -150,7 +152,9 @@ Public Class CommunicationTests
                                             End SyncLock
                                             Dim reply As New List(Of Byte)(New Byte() {req(0), req(1), 0, 0, 0, CByte(2 + data.Length), req(6), req(7)})
                                             reply.AddRange(data)
-                                            s.Write(reply.ToArray(), 0, reply.Count)
+                                            s.Write(reply.ToArray(), 0, SplitAt)
+                                            Thread.Sleep(100)
+                                            s.Write(reply.ToArray(), SplitAt, reply.Count - SplitAt)
                                         Next
                                         Thread.Sleep(200)
                                     End Using
@@ -188,6 +192,36 @@ Public Class CommunicationTests
         Assert.Equal(device.Requests(0).Skip(2).ToArray(), device.Requests(1).Skip(2).ToArray())
         Assert.Equal(IL5A_Host.RSSEQ_ERR.COMM_SUCCESS, reply.Errcd)
         Assert.Equal(New Byte() {0, 5, &HFF, &HFB}, reply.byteRecvData)
+    End Sub
+
+    <Fact>
+    Public Sub ReplyInTwoPiecesIsReadWhole()
+        Dim device As New FakeDevice(New Byte() {4, 0, 5, &HFF, &HFB})
+        device.SplitAt = 10
+        Dim reply As IL5A_Host.uCommReceive = Send(NewCommunication(device.Port), ReadRequest(2001, 2002))
+        Assert.Equal(IL5A_Host.RSSEQ_ERR.COMM_SUCCESS, reply.Errcd)
+        Assert.Equal(New Byte() {0, 5, &HFF, &HFB}, reply.byteRecvData)
+    End Sub
+
+    <Fact>
+    Public Sub WriteOfMoreThan80RegistersGoesOnFromWhereTheFirstFrameEnded()
+        Dim device As New FakeDevice(New Byte() {0}, New Byte() {0})
+        Dim req As New IL5A_Host.uCommRequest()
+        req.FuncCode = IL5A_Host.CommFuncCode.SSET_FUNC70
+        req.TimeOutVal = 2000
+        req.uDRWrite.lDataCnt = 100
+        req.uDRWrite.lStartAddress = 8001
+        ReDim req.uDRWrite.lDRNo(99)
+        ReDim req.uDRWrite.byteDRData(199)
+        For k As Integer = 0 To 99
+            req.uDRWrite.lDRNo(k) = 8001 + k
+            req.uDRWrite.byteDRData(k * 2) = CByte(k)
+        Next
+        Assert.Equal(IL5A_Host.RSSEQ_ERR.COMM_SUCCESS, Send(NewCommunication(device.Port), req).Errcd)
+        ' Address (sent one less), word count, then the first word of each frame.
+        Assert.Equal(New Byte() {&H1F, &H40, 0, 80}, device.Requests(0).Skip(8).Take(4).ToArray())
+        Assert.Equal(New Byte() {&H1F, &H90, 0, 20}, device.Requests(1).Skip(8).Take(4).ToArray())
+        Assert.Equal(80, device.Requests(1)(14))
     End Sub
 
     <Fact>
