@@ -166,11 +166,9 @@ Partial Public Class CommunicationDialog
             'パスワード設定ダイアログを起動する
             Dim Passwarddialog = New PasswordDialog
             Passwarddialog.Host = Host
-            ' ''▼PX_1100修正項目 9
             Dim result As DialogResult = Passwarddialog.ShowDialog(PasswordDialog.PasswordWindowType.SettingPassLadderProgram)
             Passwarddialog.Dispose()
             If result <> System.Windows.Forms.DialogResult.OK Then
-                ''▲PX_1100修正項目 9
                 _host.NeptuneMsgBox(My.Resources.MSG_N_CANCEL_LADDER_PASS, MsgBoxStyle.Information)
             Else
                 _download_ladder_pass = Passwarddialog.Password
@@ -247,13 +245,11 @@ Partial Public Class CommunicationDialog
     Private Function Check_LadderSelect_Upload() As Boolean
         Dim result As Boolean = True
 
-        ''▼PX_1100修正項目 28
         If Me._dialogType = CommunicationDialogType.Monitor_Ladder AndAlso _
            Me._NPTl5adatasystem.LADDER_USE = 0 Then
             'ラダーを使用していないためモニターできない
             _host.NeptuneMsgBox(My.Resources.MSG_N_ERR_LADDER_DONTMONITOR, MsgBoxStyle.Exclamation)
             result = False
-            ''▲PX_1100修正項目 28
         End If
 
         Return result
@@ -266,7 +262,6 @@ Partial Public Class CommunicationDialog
     ''' <remarks></remarks>
     Private Function Check_LadderSelect_Download() As Boolean
         'ネプチューンに存在しない場合は警告を出す
-        ''▼PX_1100修正項目 29
         If Me._dialogType <> CommunicationDialogType.Download_Ladder Then
             ' Any dialog type other than Download_Ladder returns False without touching
             ' LADDER_USE.
@@ -274,7 +269,6 @@ Partial Public Class CommunicationDialog
         End If
         ''LADDER使用品への差分ダウンロード
         Me._L5ATempData.SystemData.LADDER_USE = Me._NPTl5adatasystem.LADDER_USE
-        ''▲PX_1100修正項目 29
 
         If Me._NPTl5adatasystem.LADDER_USE = 0 Then
             '質問を出す
@@ -310,9 +304,7 @@ Partial Public Class CommunicationDialog
 
             Dim Compile As Boolean = False
 
-            ' ''▼PX_1100修正項目 30
             _mdi.LadderProgramCheck(L5A_TempData.LadderData, check_systemdata, Compile)
-            ''▲PX_1100修正項目 30
 
 
             If IsNothing(_L5ATempData.LadderData.CompileData) Then
@@ -341,13 +333,11 @@ Partial Public Class CommunicationDialog
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function Check_SMP() As Boolean
-        ''▼PX_1100修正項目 31
         Dim result As Boolean = True
         If Me._dialogType <> CommunicationDialogType.Download_Parameter Then
             Return result
         End If
 
-        ''▲PX_1100修正項目 31
         'CTLMDが異なる場合はチェックしない
         If Not _L5ATempData.SystemData.CTLMD.Equals(_NPTl5adatasystem.CTLMD) Then
             Return result
@@ -395,7 +385,6 @@ Partial Public Class CommunicationDialog
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function Check_Download() As ExecResult
-        ''▼PX_1100修正項目 84
 
         'COMWRチェック
         If Not Check_COMWR() Then
@@ -483,7 +472,6 @@ Partial Public Class CommunicationDialog
             End If
         End If
 
-        '''▲PX_1100修正項目 84
         Return ExecResult.ContinueProcessing
     End Function
 
@@ -532,11 +520,9 @@ Partial Public Class CommunicationDialog
         If Not Check_SEGT_Upload() Then
             Return ExecResult.CloseWindow
         End If
-        ' ''▼PX_1100修正項目 39
         If Not Check_LCID() Then
             Return ExecResult.CloseWindow
         End If
-        ' ''▲PX_1100修正項目 39
         Return ExecResult.ContinueProcessing
     End Function
 
