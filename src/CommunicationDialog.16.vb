@@ -474,8 +474,6 @@ Partial Public Class CommunicationDialog
                 For Each Iic_const In _L5ATempData.LadderData.ConstRegister
                     ' K01 to K20 are never compared.
                     If Iic_Signs.Contains(Iic_const.Sign) Then Continue For
-                    Dim aa = "PNO_" + Iic_const.Sign + "D"
-
                     Dim wInitValue As String = String.Empty
                     Dim leng As Integer = 0
                     _host.PAR_GetInitValue(Iic_const.ParamNo, wInitValue, leng, _L5ATempData.SystemData.PARA_VER)

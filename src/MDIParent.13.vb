@@ -604,10 +604,8 @@ Partial Public Class MDIParent
 
         Try
 
-            '二重Write禁止の判定
-            Dim Do_write As New DoubleWriteParamList
             Dim PatternNoParaNO As Integer      'パターンNo
-            Dim i, j, c As Integer
+            Dim i, c As Integer
             Dim iPtnNo As Integer
 
             'パターン名称のパラメータ№を先に取得

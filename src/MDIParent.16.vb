@@ -214,7 +214,7 @@ Partial Public Class MDIParent
         Dim pInfo(0) As IL5A_PAR.ParameterInfomation
         Dim ptnno As Integer = -1
         Dim segment As Integer = 1
-        Dim ScreenNo As Integer, Pcount As Integer, PNameOnScreen As String, PNoOnScreen As Integer
+        Dim ScreenNo As Integer, Pcount As Integer, PNoOnScreen As Integer
         Dim SystemPtn As Integer, ScreenDispNo As Integer
         Dim PAttr As Integer
 
