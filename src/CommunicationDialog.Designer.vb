@@ -19,7 +19,7 @@ Partial Class CommunicationDialog
     'メモ: 以下のプロシージャは Windows フォーム デザイナで必要です。
     'Windows フォーム デザイナを使用して変更できます。  
     'コード エディタを使って変更しないでください。
-    'コントロールの宣言は CommunicationDialog.vb、CommunicationDialog.2.vb、CommunicationDialog.4.vb にあります。
+    'コントロールの宣言は CommunicationDialog.vb、CommunicationDialog.CommSequence.vb、CommunicationDialog.DialogSetup.vb にあります。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
