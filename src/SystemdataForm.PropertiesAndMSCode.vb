@@ -61,7 +61,7 @@ Partial Public Class SystemdataForm
     End Property
 
     ''' <summary>
-    ''' プロパティ(保存パス) //MOD No.A002 ADD
+    ''' プロパティ(保存パス)
     ''' </summary>
     Public ReadOnly Property SavePath() As String
         Get
@@ -146,8 +146,8 @@ Partial Public Class SystemdataForm
             ctlmdRet = CTLMDCheckSTD(MSCode.sys_msmodel, yyyy, MSCode.sys_type1, MSCode.sys_type2)
         Else
             Dim platform As String = GetSelectionString(_mscodeDTL(14))
-            Dim output1 As String = GetSelectionString(_mscodeDTL(7))   ' //MOD No.A001
-            Dim output2 As String = GetSelectionString(_mscodeDTL(8))   ' //MOD No.A001
+            Dim output1 As String = GetSelectionString(_mscodeDTL(7))
+            Dim output2 As String = GetSelectionString(_mscodeDTL(8))
             ctlmdRet = CTLMDCheck(MSCode.sys_msmodel, yyyy, platform, output1, output2, MSCode.sys_type1)
         End If
         If Not ctlmdRet Then
@@ -183,8 +183,8 @@ Partial Public Class SystemdataForm
             MSCode.sys_guide = IIf(Integer.TryParse(_mscodeSTD(5).Data, t), t, MSCode.sys_guide)
             MSCode.sys_fixed = IIf(Integer.TryParse(_mscodeSTD(6).Data, t), t, MSCode.sys_fixed)
             ' The output and E fields are read from the detailed grid in both modes.
-            MSCode.sys_output1 = IIf(Integer.TryParse(_mscodeDTL(7).Data, t), t, MSCode.sys_output1)   ' //MOD No.A001
-            MSCode.sys_output2 = IIf(Integer.TryParse(_mscodeDTL(8).Data, t), t, MSCode.sys_output2)   ' //MOD No.A001
+            MSCode.sys_output1 = IIf(Integer.TryParse(_mscodeDTL(7).Data, t), t, MSCode.sys_output1)
+            MSCode.sys_output2 = IIf(Integer.TryParse(_mscodeDTL(8).Data, t), t, MSCode.sys_output2)
             MSCode.sys_ret = IIf(Integer.TryParse(_mscodeSTD(21).Data, t), t, MSCode.sys_ret)
             MSCode.sys_rspdi = IIf(Integer.TryParse(_mscodeSTD(9).Data, t), t, MSCode.sys_rspdi)
             MSCode.sys_lps = IIf(Integer.TryParse(_mscodeSTD(10).Data, t), t, MSCode.sys_lps)
@@ -194,7 +194,7 @@ Partial Public Class SystemdataForm
             MSCode.sys_e3 = IIf(Integer.TryParse(_mscodeDTL(16).Data, t), t, MSCode.sys_e3)
             MSCode.sys_e4 = IIf(Integer.TryParse(_mscodeDTL(17).Data, t), t, MSCode.sys_e4)
             MSCode.sys_pwr = IIf(Integer.TryParse(_mscodeSTD(13).Data, t), t, MSCode.sys_pwr)
-            MSCode.sys_prog = IIf(Integer.TryParse(_mscodeSTD(17).Data, t), t, MSCode.sys_prog)        ' //MOD No.A001
+            MSCode.sys_prog = IIf(Integer.TryParse(_mscodeSTD(17).Data, t), t, MSCode.sys_prog)
             MSCode.sys_treat = IIf(Integer.TryParse(_mscodeSTD(14).Data, t), t, MSCode.sys_treat)
 
             ' The series-specific fields are zeroed first, so only the selected series' Select
@@ -255,8 +255,8 @@ Partial Public Class SystemdataForm
             MSCode.sys_type3 = IIf(Integer.TryParse(_mscodeSTD(4).Data, t), t, MSCode.sys_type3)
             MSCode.sys_guide = IIf(Integer.TryParse(_mscodeDTL(5).Data, t), t, MSCode.sys_guide)
             MSCode.sys_fixed = IIf(Integer.TryParse(_mscodeDTL(6).Data, t), t, MSCode.sys_fixed)
-            MSCode.sys_output1 = IIf(Integer.TryParse(_mscodeDTL(7).Data, t), t, MSCode.sys_output1)   ' //MOD No.A001
-            MSCode.sys_output2 = IIf(Integer.TryParse(_mscodeDTL(8).Data, t), t, MSCode.sys_output2)   ' //MOD No.A001
+            MSCode.sys_output1 = IIf(Integer.TryParse(_mscodeDTL(7).Data, t), t, MSCode.sys_output1)
+            MSCode.sys_output2 = IIf(Integer.TryParse(_mscodeDTL(8).Data, t), t, MSCode.sys_output2)
             MSCode.sys_ret = IIf(Integer.TryParse(_mscodeDTL(12).Data, t), t, MSCode.sys_ret)
             MSCode.sys_rspdi = IIf(Integer.TryParse(_mscodeSTD(9).Data, t), t, MSCode.sys_rspdi)
             MSCode.sys_lps = IIf(Integer.TryParse(_mscodeSTD(10).Data, t), t, MSCode.sys_lps)
@@ -279,7 +279,7 @@ Partial Public Class SystemdataForm
     ''------------------------------------------------------------------------------
     Public Function UpdateData(ByVal IsCommunication As Boolean, ByVal IsDataSave As Boolean, ByRef Path As String) As Boolean
 
-        'システムデータ画面データ格納処理まで完了したか  //MOD No.A003 ADD
+        'システムデータ画面データ格納処理まで完了したか
         Path = String.Empty
         ' Path is cleared before the check, so the caller gets an empty string when the check
         ' fails.
