@@ -450,7 +450,7 @@ Partial Public Class SystemdataForm
             txtEditBox.ContextMenuStrip = New ContextMenuStrip()
 
             '入力数を制限する
-            txtEditBox.MaxLength = 5 '2010-11-04 改善対応 1.0.1.1 課題管理表[No.12]
+            txtEditBox.MaxLength = 5
         End If
     End Sub
 
@@ -720,7 +720,6 @@ Partial Public Class SystemdataForm
         End If
         ReDim Me.NotMustInputCoulum_DTL(4)
         'DTL基本配置
-        '//2010-11-15 改善対応 1.0.1.1 課題管理表[No.13]
         Me.NotMustInputCoulum_DTL(0) = 2  'MSMP
         Me.NotMustInputCoulum_DTL(1) = 3  'TSMP
         Me.NotMustInputCoulum_DTL(2) = 4  'SMP
