@@ -403,9 +403,9 @@ Partial Public Class SystemdataForm
                 Case "PNO_SYS_FIXED"
                     ' Writes fixed indexes 6-8, not za, so the table must hold FIXED1, FIXED2 and
                     ' FIXED3 at those positions.
-                    _mscodeSTD(6).Data = _neptune_l5adatasystem.SYSCODE_STD.SYS_FIXED1.ToString
-                    _mscodeSTD(7).Data = _neptune_l5adatasystem.SYSCODE_STD.SYS_FIXED2.ToString
-                    _mscodeSTD(8).Data = _neptune_l5adatasystem.SYSCODE_STD.SYS_FIXED3.ToString
+                    _mscodeSTD(mscodeIndexSTD.SYS_FIXED1).Data = _neptune_l5adatasystem.SYSCODE_STD.SYS_FIXED1.ToString
+                    _mscodeSTD(mscodeIndexSTD.SYS_FIXED2).Data = _neptune_l5adatasystem.SYSCODE_STD.SYS_FIXED2.ToString
+                    _mscodeSTD(mscodeIndexSTD.SYS_FIXED3).Data = _neptune_l5adatasystem.SYSCODE_STD.SYS_FIXED3.ToString
                 Case "PNO_SYS_RSPDI"
                     _mscodeSTD(za).Data = _neptune_l5adatasystem.SYSCODE_STD.SYS_RSPDI.ToString
                 Case "PNO_SYS_LPS"

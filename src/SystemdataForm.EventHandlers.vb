@@ -90,13 +90,13 @@ Partial Public Class SystemdataForm
         'フォームからモデルコード情報を設定
         Me._mdi = CType(Me.Host, MDIParent)
         ' The MDI fills the three tables here. This must happen before updateSystemFormItem and
-        ' set_SYS_FIXED, which read _sysParam(6).
+        ' set_SYS_FIXED, which read _sysParam(paramIndex.PARA_VER).
         Me._mdi.SetSystemData_ParaInfo(Me._mscodeSTD, Me._mscodeDTL, Me._sysParam)
 
         '項目のインデックス値を解決
         Me.updateSystemFormItem()
         '表示変更
-        Me.set_SYS_FIXED(Me._sysParam(6).Data)
+        Me.set_SYS_FIXED(Me._sysParam(paramIndex.PARA_VER).Data)
     End Sub
 
     ''' <summary>
@@ -193,15 +193,15 @@ Partial Public Class SystemdataForm
             ' PARA_VER must be taken from the combo at this point, because Set_TS_PARAMETER_TABLEs
             ' below receives _l5a_datasystem.PARA_VER.
             .PARA_VER = NeptuneComboBoxPARA_VER.Text
-            .CTLMD = _sysParam(7).Data
+            .CTLMD = _sysParam(paramIndex.CTLMD).Data
             .DCU_VER = TxtDCU.Text
             .ECU_VER_E1 = TxtECU1.Text
             .ECU_VER_E2 = TxtECU2.Text
             .ECU_VER_E3 = TxtECU3.Text
             .ECU_VER_E4 = TxtECU4.Text
-            .LADDER_USE = _sysParam(9).Data
+            .LADDER_USE = _sysParam(paramIndex.LADDER_SELECT).Data
             .MCU_VER = TxtMCU.Text
-            .SMP = _sysParam(8).Data
+            .SMP = _sysParam(paramIndex.SMP).Data
             .SYS_HVER = TextBoxHVER.Text
         End With
 
@@ -214,9 +214,9 @@ Partial Public Class SystemdataForm
         '品目コード：-1
         'レンジ指定：0
         'タグ入力数：0
-        Me._mscodeSTD(7).Data = "0"
-        Me._mscodeSTD(8).Data = "0"
-        Me._mscodeSTD(12).Data = "-1"
+        Me._mscodeSTD(mscodeIndexSTD.SYS_FIXED2).Data = "0"
+        Me._mscodeSTD(mscodeIndexSTD.SYS_FIXED3).Data = "0"
+        Me._mscodeSTD(mscodeIndexSTD.DUMMY_UT35J).Data = "-1"
         'SYS_MS_TYPE
         Host.Set_TS_PARAMETER_TABLEs(Me._mscodeDTL, _l5a_datasystem.PARA_VER, True)
         'UT30Dの追加パラメータ
@@ -234,20 +234,20 @@ Partial Public Class SystemdataForm
         End If
 
         ' This block runs last, so its values win over the control values written earlier.
-        ' Versions are trimmed, and PARA_VER comes from _sysParam(6) rather than from the combo
+        ' Versions are trimmed, and PARA_VER comes from _sysParam(paramIndex.PARA_VER) rather than from the combo
         ' text.
         With _l5a_datasystem
-            .PARA_VER = _sysParam(6).Data
-            .CTLMD = _sysParam(7).Data
-            .DCU_VER = _sysParam(1).Data.Trim
-            .ECU_VER_E1 = _sysParam(2).Data.Trim
-            .ECU_VER_E2 = _sysParam(3).Data.Trim
-            .ECU_VER_E3 = _sysParam(4).Data.Trim
-            .ECU_VER_E4 = _sysParam(5).Data.Trim
-            .LADDER_USE = _sysParam(9).Data
-            .MCU_VER = _sysParam(0).Data.Trim
-            .SMP = _sysParam(8).Data
-            .SYS_HVER = _sysParam(10).Data.Trim
+            .PARA_VER = _sysParam(paramIndex.PARA_VER).Data
+            .CTLMD = _sysParam(paramIndex.CTLMD).Data
+            .DCU_VER = _sysParam(paramIndex.DCU_VER).Data.Trim
+            .ECU_VER_E1 = _sysParam(paramIndex.ECU_VER_E1).Data.Trim
+            .ECU_VER_E2 = _sysParam(paramIndex.ECU_VER_E2).Data.Trim
+            .ECU_VER_E3 = _sysParam(paramIndex.ECU_VER_E3).Data.Trim
+            .ECU_VER_E4 = _sysParam(paramIndex.ECU_VER_E4).Data.Trim
+            .LADDER_USE = _sysParam(paramIndex.LADDER_SELECT).Data
+            .MCU_VER = _sysParam(paramIndex.MCU_VER).Data.Trim
+            .SMP = _sysParam(paramIndex.SMP).Data
+            .SYS_HVER = _sysParam(paramIndex.SYS_HVER).Data.Trim
         End With
 
         Return True
@@ -353,12 +353,12 @@ Partial Public Class SystemdataForm
 
         'Compoboxから選択された値を取得し，Data(Value値)を更新する
 
-        Me._sysParam(8).Data = Me._sysParam(8).GetSelectionValue(NeptuneComboBoxSMP.Text).ToString()
+        Me._sysParam(paramIndex.SMP).Data = Me._sysParam(paramIndex.SMP).GetSelectionValue(NeptuneComboBoxSMP.Text).ToString()
 
     End Sub
 
     Private Sub NeptuneComboBoxLADDER_SELECT_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles NeptuneComboBoxLADDER_SELECT.SelectionChangeCommitted
-        Me._sysParam(9).Data = Me._sysParam(9).GetSelectionValue(NeptuneComboBoxLADDER_SELECT.Text).ToString()
+        Me._sysParam(paramIndex.LADDER_SELECT).Data = Me._sysParam(paramIndex.LADDER_SELECT).GetSelectionValue(NeptuneComboBoxLADDER_SELECT.Text).ToString()
     End Sub
 
     Private Sub NeptuneComboBoxCTLMD_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles NeptuneComboBoxCTLMD.SelectionChangeCommitted
@@ -368,17 +368,17 @@ Partial Public Class SystemdataForm
                 ' Choosing the value held in _tmp_sysParam(7) needs no confirmation. Return still
                 ' runs the Finally block, so UT75A_SMP_Special runs on every path, including a
                 ' refusal.
-                If Me._tmp_sysParam(7).Data.Equals(Me._sysParam(7).GetSelectionValue(Me.NeptuneComboBoxCTLMD.Text).ToString()) = True Then
-                    Me._sysParam(7).Data = Me._sysParam(7).GetSelectionValue(Me.NeptuneComboBoxCTLMD.Text).ToString()
+                If Me._tmp_sysParam(7).Data.Equals(Me._sysParam(paramIndex.CTLMD).GetSelectionValue(Me.NeptuneComboBoxCTLMD.Text).ToString()) = True Then
+                    Me._sysParam(paramIndex.CTLMD).Data = Me._sysParam(paramIndex.CTLMD).GetSelectionValue(Me.NeptuneComboBoxCTLMD.Text).ToString()
                     Return
                 ElseIf Me._host.NeptuneMsgBox(My.Resources.Resources.MSG_N_CHANGE_CTLMD, MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.No Then
-                    ' On No, the combo is reverted and _sysParam(7) keeps its previous value.
+                    ' On No, the combo is reverted and _sysParam(paramIndex.CTLMD) keeps its previous value.
                     Me.NeptuneComboBoxCTLMD.CancelSelectionChangeCommitted()
                     Exit Sub
                 End If
             End If
             '制御モードの選択によって, SMPと制御モードの制御を行う
-            Me._sysParam(7).Data = Me._sysParam(7).GetSelectionValue(Me.NeptuneComboBoxCTLMD.Text).ToString()
+            Me._sysParam(paramIndex.CTLMD).Data = Me._sysParam(paramIndex.CTLMD).GetSelectionValue(Me.NeptuneComboBoxCTLMD.Text).ToString()
         Finally
             Me.UT75A_SMP_Special()
         End Try
@@ -397,8 +397,8 @@ Partial Public Class SystemdataForm
             Me._mdi.SetPARDLL_LangguageID(eDLLType, targetPara)
 
             'SYS_FIXED設定
-            Me._sysParam(6).Data = Me.NeptuneComboBoxPARA_VER.Text
-            Me.set_SYS_FIXED(Me._sysParam(6).Data)
+            Me._sysParam(paramIndex.PARA_VER).Data = Me.NeptuneComboBoxPARA_VER.Text
+            Me.set_SYS_FIXED(Me._sysParam(paramIndex.PARA_VER).Data)
 
             Me._l5a_datasystem.PARA_VER = Me.NeptuneComboBoxPARA_VER.Text
 
@@ -462,15 +462,15 @@ Partial Public Class SystemdataForm
     ''' <remarks></remarks>
     Private Sub cboSeries_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboSeries.SelectedIndexChanged
         'program changed
-        Me._mscodeSTD(6).Enabled = True
-        Me._mscodeDTL(6).Enabled = True
+        Me._mscodeSTD(mscodeIndexSTD.SYS_FIXED1).Enabled = True
+        Me._mscodeDTL(mscodeIndexDTL.SYS_FIXED).Enabled = True
 
         Dim modelDLLType As IL5A_Host.DLLType = Me.convertSeriesToDLLType(Me.cboSeries.Text)
         Dim PARA_VER As String = Me.Host.GetLatestPARA_VER(modelDLLType)
         Me._mdi.SetPARDLL_LangguageID(modelDLLType, PARA_VER)
 
         Me.updateSystemFormItem()
-        Me.set_SYS_FIXED(Me._sysParam(6).Data)
+        Me.set_SYS_FIXED(Me._sysParam(paramIndex.PARA_VER).Data)
 
         'SystemdataGrid_NotMustInputCoulmは，シリーズごとに相違する設定を対象とする
         Me.resetNotMustInputColumn()
@@ -552,17 +552,17 @@ Partial Public Class SystemdataForm
         'NeptuneComboBox SelectedIndex 設定に変更
         If Me.NeptuneComboBoxCTLMD.Items.Contains(Control_Table(Me.NeptuneComboBoxCTLMD.Name)) Then
             Me.NeptuneComboBoxCTLMD.Text = Control_Table(Me.NeptuneComboBoxCTLMD.Name).ToString()
-            Me._sysParam(7).Data = Me._sysParam(7).GetSelectionValue(NeptuneComboBoxCTLMD.Text).ToString()
+            Me._sysParam(paramIndex.CTLMD).Data = Me._sysParam(paramIndex.CTLMD).GetSelectionValue(NeptuneComboBoxCTLMD.Text).ToString()
         End If
 
         If Me.NeptuneComboBoxSMP.Items.Contains(Control_Table(Me.NeptuneComboBoxSMP.Name)) Then
             Me.NeptuneComboBoxSMP.Text = Control_Table(Me.NeptuneComboBoxSMP.Name).ToString()
-            Me._sysParam(8).Data = Me._sysParam(8).GetSelectionValue(NeptuneComboBoxSMP.Text).ToString()
+            Me._sysParam(paramIndex.SMP).Data = Me._sysParam(paramIndex.SMP).GetSelectionValue(NeptuneComboBoxSMP.Text).ToString()
         End If
 
         If Me.NeptuneComboBoxLADDER_SELECT.Items.Contains(Control_Table(Me.NeptuneComboBoxLADDER_SELECT.Name)) Then
             Me.NeptuneComboBoxLADDER_SELECT.Text = Control_Table(Me.NeptuneComboBoxLADDER_SELECT.Name).ToString()
-            Me._sysParam(9).Data = Me._sysParam(9).GetSelectionValue(NeptuneComboBoxLADDER_SELECT.Text).ToString()
+            Me._sysParam(paramIndex.LADDER_SELECT).Data = Me._sysParam(paramIndex.LADDER_SELECT).GetSelectionValue(NeptuneComboBoxLADDER_SELECT.Text).ToString()
         End If
     End Sub
 
@@ -623,7 +623,7 @@ Partial Public Class SystemdataForm
             ' The first character is dropped before parsing. For example, "R1.02.03" becomes
             ' "1.02.03", which parses as 1.2.3 and counts as reached. A string that does not parse
             ' as a version throws here.
-            Dim ver As New System.Version(_sysParam(6).Data.Substring(1))  '制御モード行対象パラメータ
+            Dim ver As New System.Version(_sysParam(paramIndex.PARA_VER).Data.Substring(1))  '制御モード行対象パラメータ
             If ver.CompareTo(New System.Version(1, 2, 3)) >= 0 Then
                 ' 値判定　標準仕様(0)時のみ変更の是非を問う
                 If (BeforeValue = 0) And (AfterValue <> 0) Then
@@ -644,8 +644,8 @@ Partial Public Class SystemdataForm
         Dim isAdd As Boolean = False
         ' On UT75A with control mode 4 or 11, the first SMP item is hidden. If that item is
         ' currently selected, the user is told first.
-        If (Me.SMP_50ms_IsNone(_sysParam(7).GetSelectionValue(Me.NeptuneComboBoxCTLMD.Text))) Then
-            If (_sysParam(8).GetSelectionValue(Me.NeptuneComboBoxSMP.Text) = 0) Then
+        If (Me.SMP_50ms_IsNone(_sysParam(paramIndex.CTLMD).GetSelectionValue(Me.NeptuneComboBoxCTLMD.Text))) Then
+            If (_sysParam(paramIndex.SMP).GetSelectionValue(Me.NeptuneComboBoxSMP.Text) = 0) Then
                 Me._host.NeptuneMsgBox(My.Resources.Resources.MSG_I_CHANGE_SMP_UT75A, MsgBoxStyle.Information)
             End If
             isAdd = False
@@ -675,8 +675,8 @@ Partial Public Class SystemdataForm
     Private Sub addremoveSMP50ms_UT75A(ByVal IsAdd As Boolean)
         ' The index is read before the item is removed. If the removed item was selected, the new
         ' first item is selected so the combo never shows a missing value.
-        Dim BeforeIndex As Integer = _sysParam(8).GetSelectionIndex(Me.NeptuneComboBoxSMP.Text)
-        Dim ItemName As String = _sysParam(8).SelectionItems(0).Item
+        Dim BeforeIndex As Integer = _sysParam(paramIndex.SMP).GetSelectionIndex(Me.NeptuneComboBoxSMP.Text)
+        Dim ItemName As String = _sysParam(paramIndex.SMP).SelectionItems(0).Item
         If IsAdd Then
             If Me.NeptuneComboBoxSMP.Items.Contains(ItemName) = False Then
                 ' Inserting at 0 puts the item back in its original first position.

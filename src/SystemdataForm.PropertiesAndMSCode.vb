@@ -138,16 +138,16 @@ Partial Public Class SystemdataForm
         End If
 
         'CTLMDのチェック
-        Dim yyyy As Integer = CInt(_sysParam(7).Data)
+        Dim yyyy As Integer = CInt(_sysParam(paramIndex.CTLMD).Data)
         Dim ctlmdRet As Boolean = False
         ' A sys_mstype of 0 marks a code built from the standard grid, which is checked with
         ' type2. Any other value uses the platform and output selections from the detailed grid.
         If MSCode.sys_mstype = 0 Then
             ctlmdRet = CTLMDCheckSTD(MSCode.sys_msmodel, yyyy, MSCode.sys_type1, MSCode.sys_type2)
         Else
-            Dim platform As String = GetSelectionString(_mscodeDTL(14))
-            Dim output1 As String = GetSelectionString(_mscodeDTL(7))
-            Dim output2 As String = GetSelectionString(_mscodeDTL(8))
+            Dim platform As String = GetSelectionString(_mscodeDTL(mscodeIndexDTL.SYS_E1))
+            Dim output1 As String = GetSelectionString(_mscodeDTL(mscodeIndexDTL.SYS_OUTPUT1))
+            Dim output2 As String = GetSelectionString(_mscodeDTL(mscodeIndexDTL.SYS_OUTPUT2))
             ctlmdRet = CTLMDCheck(MSCode.sys_msmodel, yyyy, platform, output1, output2, MSCode.sys_type1)
         End If
         If Not ctlmdRet Then
@@ -176,26 +176,26 @@ Partial Public Class SystemdataForm
             ' If a cell does not parse as an integer, the field keeps its current value. For
             ' example, if the cell holds "" and sys_msmodel is 3, it stays 3. Both IIf branches
             ' are evaluated, and t is reused across lines.
-            MSCode.sys_msmodel = IIf(Integer.TryParse(_mscodeSTD(1).Data, t), t, MSCode.sys_msmodel)
-            MSCode.sys_type1 = IIf(Integer.TryParse(_mscodeSTD(2).Data, t), t, MSCode.sys_type1)
-            MSCode.sys_type2 = IIf(Integer.TryParse(_mscodeSTD(3).Data, t), t, MSCode.sys_type2)
-            MSCode.sys_type3 = IIf(Integer.TryParse(_mscodeSTD(4).Data, t), t, MSCode.sys_type3)
-            MSCode.sys_guide = IIf(Integer.TryParse(_mscodeSTD(5).Data, t), t, MSCode.sys_guide)
-            MSCode.sys_fixed = IIf(Integer.TryParse(_mscodeSTD(6).Data, t), t, MSCode.sys_fixed)
+            MSCode.sys_msmodel = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_MODEL).Data, t), t, MSCode.sys_msmodel)
+            MSCode.sys_type1 = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_TYPE1).Data, t), t, MSCode.sys_type1)
+            MSCode.sys_type2 = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_TYPE2).Data, t), t, MSCode.sys_type2)
+            MSCode.sys_type3 = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_TYPE3).Data, t), t, MSCode.sys_type3)
+            MSCode.sys_guide = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_GUIDE).Data, t), t, MSCode.sys_guide)
+            MSCode.sys_fixed = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_FIXED1).Data, t), t, MSCode.sys_fixed)
             ' The output and E fields are read from the detailed grid in both modes.
-            MSCode.sys_output1 = IIf(Integer.TryParse(_mscodeDTL(7).Data, t), t, MSCode.sys_output1)
-            MSCode.sys_output2 = IIf(Integer.TryParse(_mscodeDTL(8).Data, t), t, MSCode.sys_output2)
-            MSCode.sys_ret = IIf(Integer.TryParse(_mscodeSTD(21).Data, t), t, MSCode.sys_ret)
-            MSCode.sys_rspdi = IIf(Integer.TryParse(_mscodeSTD(9).Data, t), t, MSCode.sys_rspdi)
-            MSCode.sys_lps = IIf(Integer.TryParse(_mscodeSTD(10).Data, t), t, MSCode.sys_lps)
-            MSCode.sys_hba = IIf(Integer.TryParse(_mscodeSTD(15).Data, t), t, MSCode.sys_hba)
-            MSCode.sys_e1 = IIf(Integer.TryParse(_mscodeDTL(14).Data, t), t, MSCode.sys_e1)
-            MSCode.sys_e2 = IIf(Integer.TryParse(_mscodeDTL(15).Data, t), t, MSCode.sys_e2)
-            MSCode.sys_e3 = IIf(Integer.TryParse(_mscodeDTL(16).Data, t), t, MSCode.sys_e3)
-            MSCode.sys_e4 = IIf(Integer.TryParse(_mscodeDTL(17).Data, t), t, MSCode.sys_e4)
-            MSCode.sys_pwr = IIf(Integer.TryParse(_mscodeSTD(13).Data, t), t, MSCode.sys_pwr)
-            MSCode.sys_prog = IIf(Integer.TryParse(_mscodeSTD(17).Data, t), t, MSCode.sys_prog)
-            MSCode.sys_treat = IIf(Integer.TryParse(_mscodeSTD(14).Data, t), t, MSCode.sys_treat)
+            MSCode.sys_output1 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_OUTPUT1).Data, t), t, MSCode.sys_output1)
+            MSCode.sys_output2 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_OUTPUT2).Data, t), t, MSCode.sys_output2)
+            MSCode.sys_ret = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_RET).Data, t), t, MSCode.sys_ret)
+            MSCode.sys_rspdi = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_RSPDI).Data, t), t, MSCode.sys_rspdi)
+            MSCode.sys_lps = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_LPS).Data, t), t, MSCode.sys_lps)
+            MSCode.sys_hba = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_HBA).Data, t), t, MSCode.sys_hba)
+            MSCode.sys_e1 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_E1).Data, t), t, MSCode.sys_e1)
+            MSCode.sys_e2 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_E2).Data, t), t, MSCode.sys_e2)
+            MSCode.sys_e3 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_E3).Data, t), t, MSCode.sys_e3)
+            MSCode.sys_e4 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_E4).Data, t), t, MSCode.sys_e4)
+            MSCode.sys_pwr = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_PWR).Data, t), t, MSCode.sys_pwr)
+            MSCode.sys_prog = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_PROG).Data, t), t, MSCode.sys_prog)
+            MSCode.sys_treat = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_TREAT).Data, t), t, MSCode.sys_treat)
 
             ' The series-specific fields are zeroed first, so only the selected series' Select
             ' Case branch can give them a value. The detailed branch below does not reset them.
@@ -211,21 +211,21 @@ Partial Public Class SystemdataForm
             Dim dtype As IL5A_Host.DLLType = convertSeriesToDLLType(Me.cboSeries.Text)
             Select Case (dtype)
                 Case IL5A_Host.DLLType.R6
-                    MSCode.sys_cp = IIf(Integer.TryParse(_mscodeSTD(16).Data, t), t, MSCode.sys_cp)            'CP
+                    MSCode.sys_cp = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_CP).Data, t), t, MSCode.sys_cp)            'CP
 
                 Case IL5A_Host.DLLType.R7
-                    MSCode.sys_remote_ai = IIf(Integer.TryParse(_mscodeSTD(11).Data, t), t, MSCode.sys_remote_ai)   'リモートAI
-                    MSCode.sys_al = IIf(Integer.TryParse(_mscodeSTD(22).Data, t), t, MSCode.sys_al)     'AL
-                    MSCode.sys_pt = IIf(Integer.TryParse(_mscodeSTD(23).Data, t), t, MSCode.sys_pt)     'PT
+                    MSCode.sys_remote_ai = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_REMOTE_AI).Data, t), t, MSCode.sys_remote_ai)   'リモートAI
+                    MSCode.sys_al = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_AL).Data, t), t, MSCode.sys_al)     'AL
+                    MSCode.sys_pt = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_PT).Data, t), t, MSCode.sys_pt)     'PT
 
                 Case IL5A_Host.DLLType.R8
-                    MSCode.sys_mdl = IIf(Integer.TryParse(_mscodeSTD(18).Data, t), t, MSCode.sys_mdl)   'Modbus sWb(★)
+                    MSCode.sys_mdl = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_MDL).Data, t), t, MSCode.sys_mdl)   'Modbus sWb(★)
 
                 Case IL5A_Host.DLLType.X1
                     ' CompareVersion must be strictly greater than "R1.02.03". At that version or
                     ' below, sys_mdl stays 0.
                     If (LL50ACommon.CompareVersion(DLLVersion, "R1.02.03") > 0) Then
-                        MSCode.sys_mdl = IIf(Integer.TryParse(_mscodeSTD(18).Data, t), t, MSCode.sys_mdl)   'Modbus sWb(★)
+                        MSCode.sys_mdl = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_MDL).Data, t), t, MSCode.sys_mdl)   'Modbus sWb(★)
                     Else
                         'X1.01.05の場合、Modbus sWbが無く、X1.02.03ではある。
                         'なのだが、3つコントロールの中に入っていなく、隠しコントロールがある。
@@ -237,8 +237,8 @@ Partial Public Class SystemdataForm
                     ' sys_rsp and sys_mdl are read only when the version is strictly above
                     ' "R1.03.01". Otherwise both stay 0.
                     If (LL50ACommon.CompareVersion(DLLVersion, "R1.03.01") > 0) Then
-                        MSCode.sys_rsp = IIf(Integer.TryParse(_mscodeSTD(19).Data, t), t, MSCode.sys_rsp)   'RSP
-                        MSCode.sys_mdl = IIf(Integer.TryParse(_mscodeSTD(18).Data, t), t, MSCode.sys_mdl)   'Modbus sWb(★)
+                        MSCode.sys_rsp = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_RSP).Data, t), t, MSCode.sys_rsp)   'RSP
+                        MSCode.sys_mdl = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_MDL).Data, t), t, MSCode.sys_mdl)   'Modbus sWb(★)
                     End If
 
                 ' For these series no series-specific field is read, so all six stay 0.
@@ -249,25 +249,25 @@ Partial Public Class SystemdataForm
             ' In detailed mode, type1 to type3, rspdi and lps still come from the standard grid.
             ' The other fields come from the detailed grid.
             MSCode.sys_mstype = 1
-            MSCode.sys_msmodel = IIf(Integer.TryParse(_mscodeDTL(1).Data, t), t, MSCode.sys_msmodel)
-            MSCode.sys_type1 = IIf(Integer.TryParse(_mscodeSTD(2).Data, t), t, MSCode.sys_type1)
-            MSCode.sys_type2 = IIf(Integer.TryParse(_mscodeSTD(3).Data, t), t, MSCode.sys_type2)
-            MSCode.sys_type3 = IIf(Integer.TryParse(_mscodeSTD(4).Data, t), t, MSCode.sys_type3)
-            MSCode.sys_guide = IIf(Integer.TryParse(_mscodeDTL(5).Data, t), t, MSCode.sys_guide)
-            MSCode.sys_fixed = IIf(Integer.TryParse(_mscodeDTL(6).Data, t), t, MSCode.sys_fixed)
-            MSCode.sys_output1 = IIf(Integer.TryParse(_mscodeDTL(7).Data, t), t, MSCode.sys_output1)
-            MSCode.sys_output2 = IIf(Integer.TryParse(_mscodeDTL(8).Data, t), t, MSCode.sys_output2)
-            MSCode.sys_ret = IIf(Integer.TryParse(_mscodeDTL(12).Data, t), t, MSCode.sys_ret)
-            MSCode.sys_rspdi = IIf(Integer.TryParse(_mscodeSTD(9).Data, t), t, MSCode.sys_rspdi)
-            MSCode.sys_lps = IIf(Integer.TryParse(_mscodeSTD(10).Data, t), t, MSCode.sys_lps)
-            MSCode.sys_hba = IIf(Integer.TryParse(_mscodeDTL(11).Data, t), t, MSCode.sys_hba)
-            MSCode.sys_e1 = IIf(Integer.TryParse(_mscodeDTL(14).Data, t), t, MSCode.sys_e1)
-            MSCode.sys_e2 = IIf(Integer.TryParse(_mscodeDTL(15).Data, t), t, MSCode.sys_e2)
-            MSCode.sys_e3 = IIf(Integer.TryParse(_mscodeDTL(16).Data, t), t, MSCode.sys_e3)
-            MSCode.sys_e4 = IIf(Integer.TryParse(_mscodeDTL(17).Data, t), t, MSCode.sys_e4)
-            MSCode.sys_pwr = IIf(Integer.TryParse(_mscodeDTL(9).Data, t), t, MSCode.sys_pwr)
-            MSCode.sys_prog = IIf(Integer.TryParse(_mscodeDTL(13).Data, t), t, MSCode.sys_prog)     'Note:B#8465 - Integerパース失敗時に値保持するよう変更
-            MSCode.sys_treat = IIf(Integer.TryParse(_mscodeDTL(10).Data, t), t, MSCode.sys_treat)
+            MSCode.sys_msmodel = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_MODEL).Data, t), t, MSCode.sys_msmodel)
+            MSCode.sys_type1 = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_TYPE1).Data, t), t, MSCode.sys_type1)
+            MSCode.sys_type2 = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_TYPE2).Data, t), t, MSCode.sys_type2)
+            MSCode.sys_type3 = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_TYPE3).Data, t), t, MSCode.sys_type3)
+            MSCode.sys_guide = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_GUIDE).Data, t), t, MSCode.sys_guide)
+            MSCode.sys_fixed = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_FIXED).Data, t), t, MSCode.sys_fixed)
+            MSCode.sys_output1 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_OUTPUT1).Data, t), t, MSCode.sys_output1)
+            MSCode.sys_output2 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_OUTPUT2).Data, t), t, MSCode.sys_output2)
+            MSCode.sys_ret = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_RET).Data, t), t, MSCode.sys_ret)
+            MSCode.sys_rspdi = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_RSPDI).Data, t), t, MSCode.sys_rspdi)
+            MSCode.sys_lps = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_LPS).Data, t), t, MSCode.sys_lps)
+            MSCode.sys_hba = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_HBA).Data, t), t, MSCode.sys_hba)
+            MSCode.sys_e1 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_E1).Data, t), t, MSCode.sys_e1)
+            MSCode.sys_e2 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_E2).Data, t), t, MSCode.sys_e2)
+            MSCode.sys_e3 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_E3).Data, t), t, MSCode.sys_e3)
+            MSCode.sys_e4 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_E4).Data, t), t, MSCode.sys_e4)
+            MSCode.sys_pwr = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_PWR).Data, t), t, MSCode.sys_pwr)
+            MSCode.sys_prog = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_PROG).Data, t), t, MSCode.sys_prog)     'Note:B#8465 - Integerパース失敗時に値保持するよう変更
+            MSCode.sys_treat = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_TREAT).Data, t), t, MSCode.sys_treat)
         End If
 
     End Sub

@@ -23,10 +23,10 @@ Partial Public Class SystemdataForm
                     ' These four writes go to fixed slots 2, 3, 4 and 6, not to slot i. The table
                     ' order must keep TYPE1 to TYPE3 and FIXED at those positions, or the wrong
                     ' rows get written.
-                    _mscodeDTL(2).Data = _neptune_l5adatasystem.SYSCODE_DTL.SYS_TYPE1.ToString()
-                    _mscodeDTL(3).Data = _neptune_l5adatasystem.SYSCODE_DTL.SYS_TYPE2.ToString()
-                    _mscodeDTL(4).Data = _neptune_l5adatasystem.SYSCODE_DTL.SYS_TYPE3.ToString()
-                    _mscodeDTL(6).Data = _neptune_l5adatasystem.SYSCODE_DTL.SYS_FIXED.ToString()
+                    _mscodeDTL(mscodeIndexDTL.SYS_TYPE1).Data = _neptune_l5adatasystem.SYSCODE_DTL.SYS_TYPE1.ToString()
+                    _mscodeDTL(mscodeIndexDTL.SYS_TYPE2).Data = _neptune_l5adatasystem.SYSCODE_DTL.SYS_TYPE2.ToString()
+                    _mscodeDTL(mscodeIndexDTL.SYS_TYPE3).Data = _neptune_l5adatasystem.SYSCODE_DTL.SYS_TYPE3.ToString()
+                    _mscodeDTL(mscodeIndexDTL.SYS_FIXED).Data = _neptune_l5adatasystem.SYSCODE_DTL.SYS_FIXED.ToString()
                 Case "PNO_SYS_GUIDE" : _mscodeDTL(i).Data = _neptune_l5adatasystem.SYSCODE_DTL.SYS_GUIDE.ToString()
                 Case "PNO_SYS_OUTPUT1" : _mscodeDTL(i).Data = _neptune_l5adatasystem.SYSCODE_DTL.SYS_OUTPUT1.ToString()
                 Case "PNO_SYS_OUTPUT2" : _mscodeDTL(i).Data = _neptune_l5adatasystem.SYSCODE_DTL.SYS_OUTPUT2.ToString()
@@ -214,13 +214,13 @@ Partial Public Class SystemdataForm
     Public Function IsModified() As Boolean
 
         ' システムパラメータの書き込み
-        _sysParam(0).Data = LL50ACommon.ResizeStringdata(TxtMCU.Text, _sysParam(0).DataSize)
-        _sysParam(1).Data = LL50ACommon.ResizeStringdata(TxtDCU.Text, _sysParam(1).DataSize)
-        _sysParam(2).Data = LL50ACommon.ResizeStringdata(TxtECU1.Text, _sysParam(2).DataSize)
-        _sysParam(3).Data = LL50ACommon.ResizeStringdata(TxtECU2.Text, _sysParam(3).DataSize)
-        _sysParam(4).Data = LL50ACommon.ResizeStringdata(TxtECU3.Text, _sysParam(4).DataSize)
-        _sysParam(5).Data = LL50ACommon.ResizeStringdata(TxtECU4.Text, _sysParam(5).DataSize)
-        _sysParam(10).Data = LL50ACommon.ResizeStringdata(TextBoxHVER.Text, _sysParam(10).DataSize)
+        _sysParam(paramIndex.MCU_VER).Data = LL50ACommon.ResizeStringdata(TxtMCU.Text, _sysParam(paramIndex.MCU_VER).DataSize)
+        _sysParam(paramIndex.DCU_VER).Data = LL50ACommon.ResizeStringdata(TxtDCU.Text, _sysParam(paramIndex.DCU_VER).DataSize)
+        _sysParam(paramIndex.ECU_VER_E1).Data = LL50ACommon.ResizeStringdata(TxtECU1.Text, _sysParam(paramIndex.ECU_VER_E1).DataSize)
+        _sysParam(paramIndex.ECU_VER_E2).Data = LL50ACommon.ResizeStringdata(TxtECU2.Text, _sysParam(paramIndex.ECU_VER_E2).DataSize)
+        _sysParam(paramIndex.ECU_VER_E3).Data = LL50ACommon.ResizeStringdata(TxtECU3.Text, _sysParam(paramIndex.ECU_VER_E3).DataSize)
+        _sysParam(paramIndex.ECU_VER_E4).Data = LL50ACommon.ResizeStringdata(TxtECU4.Text, _sysParam(paramIndex.ECU_VER_E4).DataSize)
+        _sysParam(paramIndex.SYS_HVER).Data = LL50ACommon.ResizeStringdata(TextBoxHVER.Text, _sysParam(paramIndex.SYS_HVER).DataSize)
 
         '_mscodeSTDとtmp_mscodeSTDに差異がないかチェックする。
         If RadioButtonSTD.Checked Then
@@ -294,22 +294,22 @@ Partial Public Class SystemdataForm
         End If
 
         ' A_SYSとB_SYSはサポート外のため固定で"0"
-        _mscodeSTD(7).Data = "0"
+        _mscodeSTD(mscodeIndexSTD.SYS_FIXED2).Data = "0"
 
         ' MSプロトコルはE_NETのみ使用のため固定で"0"をセットする
         Dim selectDllSeries As DLLType = convertSeriesToDLLType(cboSeries.Text)
 
         ' Only IO_V6 keeps the loaded value in slot 8. Every other series forces it to "0".
         If (selectDllSeries <> DLLType.IO_V6) Then
-            _mscodeSTD(8).Data = "0"
+            _mscodeSTD(mscodeIndexSTD.SYS_FIXED3).Data = "0"
         End If
 
         ' VPU Unit No.は「-1」固定
-        _mscodeSTD(12).Data = "-1"
+        _mscodeSTD(mscodeIndexSTD.DUMMY_UT35J).Data = "-1"
 
         'システムの読込でフォームの値書き換え
-        _mscodeSTD(20).Data = LL50ACommon.ResizeStringdata(_mscodeSTD(20).Data, _mscodeSTD(20).DataSize)
-        _mscodeDTL(18).Data = LL50ACommon.ResizeStringdata(_mscodeDTL(18).Data, _mscodeDTL(18).DataSize)
+        _mscodeSTD(mscodeIndexSTD.SYS_TOKU).Data = LL50ACommon.ResizeStringdata(_mscodeSTD(mscodeIndexSTD.SYS_TOKU).Data, _mscodeSTD(mscodeIndexSTD.SYS_TOKU).DataSize)
+        _mscodeDTL(mscodeIndexDTL.SYS_TOKU).Data = LL50ACommon.ResizeStringdata(_mscodeDTL(mscodeIndexDTL.SYS_TOKU).Data, _mscodeDTL(mscodeIndexDTL.SYS_TOKU).DataSize)
 
         ' フォームの値をテーブルに反映 (読込時の値を保存)
         _tmp_mscodeSTD = DirectCast(_mscodeSTD.Clone, L5A_MNG.IL5A_Host.TS_PARAMETER_TABLE())

@@ -23,79 +23,79 @@ Partial Public Class SystemdataForm
 
         With _l5a_datasystem.SYSCODE_STD
             'set syscode_std
-            .SYS_MODEL = IIf(Integer.TryParse(_mscodeSTD(1).Data, intDataTypeIP), intDataTypeIP, .SYS_MODEL)
-            .SYS_TYPE1 = IIf(Integer.TryParse(_mscodeSTD(2).Data, intDataTypeIP), intDataTypeIP, .SYS_TYPE1)
-            .SYS_TYPE2 = IIf(Integer.TryParse(_mscodeSTD(3).Data, intDataTypeIP), intDataTypeIP, .SYS_TYPE2)
-            .SYS_TYPE3 = IIf(Integer.TryParse(_mscodeSTD(4).Data, intDataTypeIP), intDataTypeIP, .SYS_TYPE3)
-            .SYS_GUIDE = IIf(Integer.TryParse(_mscodeSTD(5).Data, intDataTypeIP), intDataTypeIP, .SYS_GUIDE)
-            .SYS_FIXED1 = IIf(Integer.TryParse(_mscodeSTD(6).Data, intDataTypeIP), intDataTypeIP, .SYS_FIXED1)
-            .SYS_FIXED2 = IIf(Integer.TryParse(_mscodeSTD(7).Data, intDataTypeIP), intDataTypeIP, .SYS_FIXED2)
-            .SYS_FIXED3 = IIf(Integer.TryParse(_mscodeSTD(8).Data, intDataTypeIP), intDataTypeIP, .SYS_FIXED3)
-            .SYS_RSPDI = IIf(Integer.TryParse(_mscodeSTD(9).Data, intDataTypeIP), intDataTypeIP, .SYS_RSPDI)
-            .SYS_LPS = IIf(Integer.TryParse(_mscodeSTD(10).Data, intDataTypeIP), intDataTypeIP, .SYS_LPS)
-            .SYS_PWR = IIf(Integer.TryParse(_mscodeSTD(13).Data, intDataTypeIP), intDataTypeIP, .SYS_PWR)
-            .SYS_TREAT = IIf(Integer.TryParse(_mscodeSTD(14).Data, intDataTypeIP), intDataTypeIP, .SYS_TREAT)
-            .SYS_HBA = IIf(Integer.TryParse(_mscodeSTD(15).Data, intDataTypeIP), intDataTypeIP, .SYS_HBA)
+            .SYS_MODEL = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_MODEL).Data, intDataTypeIP), intDataTypeIP, .SYS_MODEL)
+            .SYS_TYPE1 = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_TYPE1).Data, intDataTypeIP), intDataTypeIP, .SYS_TYPE1)
+            .SYS_TYPE2 = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_TYPE2).Data, intDataTypeIP), intDataTypeIP, .SYS_TYPE2)
+            .SYS_TYPE3 = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_TYPE3).Data, intDataTypeIP), intDataTypeIP, .SYS_TYPE3)
+            .SYS_GUIDE = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_GUIDE).Data, intDataTypeIP), intDataTypeIP, .SYS_GUIDE)
+            .SYS_FIXED1 = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_FIXED1).Data, intDataTypeIP), intDataTypeIP, .SYS_FIXED1)
+            .SYS_FIXED2 = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_FIXED2).Data, intDataTypeIP), intDataTypeIP, .SYS_FIXED2)
+            .SYS_FIXED3 = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_FIXED3).Data, intDataTypeIP), intDataTypeIP, .SYS_FIXED3)
+            .SYS_RSPDI = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_RSPDI).Data, intDataTypeIP), intDataTypeIP, .SYS_RSPDI)
+            .SYS_LPS = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_LPS).Data, intDataTypeIP), intDataTypeIP, .SYS_LPS)
+            .SYS_PWR = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_PWR).Data, intDataTypeIP), intDataTypeIP, .SYS_PWR)
+            .SYS_TREAT = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_TREAT).Data, intDataTypeIP), intDataTypeIP, .SYS_TREAT)
+            .SYS_HBA = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_HBA).Data, intDataTypeIP), intDataTypeIP, .SYS_HBA)
 
-            .SYS_PROG = IIf(Integer.TryParse(_mscodeSTD(17).Data, intDataTypeIP), intDataTypeIP, .SYS_PROG)
+            .SYS_PROG = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_PROG).Data, intDataTypeIP), intDataTypeIP, .SYS_PROG)
 
             ' SYS_MODEL was just set from row 1 above, so row 16 is applied only when the new
             ' model is 10. Otherwise the previous SYS_CP stays.
             If (.SYS_MODEL = 10) Then
-                .SYS_CP = IIf(Integer.TryParse(_mscodeSTD(16).Data, intDataTypeIP), intDataTypeIP, .SYS_CP)
+                .SYS_CP = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_CP).Data, intDataTypeIP), intDataTypeIP, .SYS_CP)
             End If
 
             ' The special code is kept as text with trailing padding removed, not parsed as a
             ' number.
-            .SYS_TOKU = _mscodeSTD(20).Data.TrimEnd
-            .DUMMY_UT35J = IIf(Integer.TryParse(_mscodeSTD(12).Data, intDataTypeIP), intDataTypeIP, .DUMMY_UT35J)
-            .SYS_RET = IIf(Integer.TryParse(_mscodeSTD(21).Data, intDataTypeIP), intDataTypeIP, .SYS_RET)
+            .SYS_TOKU = _mscodeSTD(mscodeIndexSTD.SYS_TOKU).Data.TrimEnd
+            .DUMMY_UT35J = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.DUMMY_UT35J).Data, intDataTypeIP), intDataTypeIP, .DUMMY_UT35J)
+            .SYS_RET = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_RET).Data, intDataTypeIP), intDataTypeIP, .SYS_RET)
 
             ' Rows 11, 18, 19, 22 and 23 are applied only for the series types listed below. For
             ' any other series they are ignored and those fields keep their values.
             Dim currentDLLType As IL5A_Host.DLLType = convertSeriesToDLLType(cboSeries.Text)
             Select Case currentDLLType
                 Case IL5A_Host.DLLType.UT55A
-                    .SYS_REMOTE_AI = IIf(Integer.TryParse(_mscodeSTD(11).Data, intDataTypeIP), intDataTypeIP, .SYS_REMOTE_AI)
-                    .SYS_AL = IIf(Integer.TryParse(_mscodeSTD(22).Data, intDataTypeIP), intDataTypeIP, .SYS_AL)
-                    .SYS_PT = IIf(Integer.TryParse(_mscodeSTD(23).Data, intDataTypeIP), intDataTypeIP, .SYS_PT)
+                    .SYS_REMOTE_AI = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_REMOTE_AI).Data, intDataTypeIP), intDataTypeIP, .SYS_REMOTE_AI)
+                    .SYS_AL = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_AL).Data, intDataTypeIP), intDataTypeIP, .SYS_AL)
+                    .SYS_PT = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_PT).Data, intDataTypeIP), intDataTypeIP, .SYS_PT)
                     Exit Select
                 Case IL5A_Host.DLLType.UT5x0
-                    .SYS_MDL = IIf(Integer.TryParse(_mscodeSTD(18).Data, intDataTypeIP), intDataTypeIP, .SYS_MDL)
+                    .SYS_MDL = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_MDL).Data, intDataTypeIP), intDataTypeIP, .SYS_MDL)
                     Exit Select
                 Case IL5A_Host.DLLType.UT35A
-                    .SYS_MDL = IIf(Integer.TryParse(_mscodeSTD(18).Data, intDataTypeIP), intDataTypeIP, .SYS_MDL)
-                    .SYS_RSP = IIf(Integer.TryParse(_mscodeSTD(19).Data, intDataTypeIP), intDataTypeIP, .SYS_RSP)
+                    .SYS_MDL = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_MDL).Data, intDataTypeIP), intDataTypeIP, .SYS_MDL)
+                    .SYS_RSP = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_RSP).Data, intDataTypeIP), intDataTypeIP, .SYS_RSP)
                     Exit Select
                 Case IL5A_Host.DLLType.UT3x0
-                    .SYS_PROG = IIf(Integer.TryParse(_mscodeSTD(17).Data, intDataTypeIP), intDataTypeIP, .SYS_PROG)
+                    .SYS_PROG = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_PROG).Data, intDataTypeIP), intDataTypeIP, .SYS_PROG)
                     Exit Select
                 Case IL5A_Host.DLLType.UTAdjust
-                    .SYS_MDL = IIf(Integer.TryParse(_mscodeSTD(18).Data, intDataTypeIP), intDataTypeIP, .SYS_MDL)
+                    .SYS_MDL = IIf(Integer.TryParse(_mscodeSTD(mscodeIndexSTD.SYS_MDL).Data, intDataTypeIP), intDataTypeIP, .SYS_MDL)
                     Exit Select
             End Select
         End With
 
         With _l5a_datasystem.SYSCODE_DTL
             'set syscode_DTL
-            .SYS_MODEL = IIf(Integer.TryParse(_mscodeDTL(1).Data, intDataTypeIP), intDataTypeIP, .SYS_MODEL)
-            .SYS_TYPE1 = IIf(Integer.TryParse(_mscodeDTL(2).Data, intDataTypeIP), intDataTypeIP, .SYS_TYPE1)
-            .SYS_TYPE2 = IIf(Integer.TryParse(_mscodeDTL(3).Data, intDataTypeIP), intDataTypeIP, .SYS_TYPE2)
-            .SYS_TYPE3 = IIf(Integer.TryParse(_mscodeDTL(4).Data, intDataTypeIP), intDataTypeIP, .SYS_TYPE3)
-            .SYS_GUIDE = IIf(Integer.TryParse(_mscodeDTL(5).Data, intDataTypeIP), intDataTypeIP, .SYS_GUIDE)
-            .SYS_FIXED = IIf(Integer.TryParse(_mscodeDTL(6).Data, intDataTypeIP), intDataTypeIP, .SYS_FIXED)
-            .SYS_OUTPUT1 = IIf(Integer.TryParse(_mscodeDTL(7).Data, intDataTypeIP), intDataTypeIP, .SYS_OUTPUT1)
-            .SYS_OUTPUT2 = IIf(Integer.TryParse(_mscodeDTL(8).Data, intDataTypeIP), intDataTypeIP, .SYS_OUTPUT2)
-            .SYS_PWR = IIf(Integer.TryParse(_mscodeDTL(9).Data, intDataTypeIP), intDataTypeIP, .SYS_PWR)
-            .SYS_TREAT = IIf(Integer.TryParse(_mscodeDTL(10).Data, intDataTypeIP), intDataTypeIP, .SYS_TREAT)
-            .SYS_HBA = IIf(Integer.TryParse(_mscodeDTL(11).Data, intDataTypeIP), intDataTypeIP, .SYS_HBA)
-            .SYS_RET = IIf(Integer.TryParse(_mscodeDTL(12).Data, intDataTypeIP), intDataTypeIP, .SYS_RET)
-            .SYS_E1 = IIf(Integer.TryParse(_mscodeDTL(14).Data, intDataTypeIP), intDataTypeIP, .SYS_E1)
-            .SYS_E2 = IIf(Integer.TryParse(_mscodeDTL(15).Data, intDataTypeIP), intDataTypeIP, .SYS_E2)
-            .SYS_E3 = IIf(Integer.TryParse(_mscodeDTL(16).Data, intDataTypeIP), intDataTypeIP, .SYS_E3)
-            .SYS_E4 = IIf(Integer.TryParse(_mscodeDTL(17).Data, intDataTypeIP), intDataTypeIP, .SYS_E4)
-            .SYS_PROG = IIf(Integer.TryParse(_mscodeDTL(13).Data, intDataTypeIP), intDataTypeIP, .SYS_PROG)
-            .SYS_TOKU = _mscodeDTL(18).Data.TrimEnd
+            .SYS_MODEL = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_MODEL).Data, intDataTypeIP), intDataTypeIP, .SYS_MODEL)
+            .SYS_TYPE1 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_TYPE1).Data, intDataTypeIP), intDataTypeIP, .SYS_TYPE1)
+            .SYS_TYPE2 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_TYPE2).Data, intDataTypeIP), intDataTypeIP, .SYS_TYPE2)
+            .SYS_TYPE3 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_TYPE3).Data, intDataTypeIP), intDataTypeIP, .SYS_TYPE3)
+            .SYS_GUIDE = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_GUIDE).Data, intDataTypeIP), intDataTypeIP, .SYS_GUIDE)
+            .SYS_FIXED = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_FIXED).Data, intDataTypeIP), intDataTypeIP, .SYS_FIXED)
+            .SYS_OUTPUT1 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_OUTPUT1).Data, intDataTypeIP), intDataTypeIP, .SYS_OUTPUT1)
+            .SYS_OUTPUT2 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_OUTPUT2).Data, intDataTypeIP), intDataTypeIP, .SYS_OUTPUT2)
+            .SYS_PWR = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_PWR).Data, intDataTypeIP), intDataTypeIP, .SYS_PWR)
+            .SYS_TREAT = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_TREAT).Data, intDataTypeIP), intDataTypeIP, .SYS_TREAT)
+            .SYS_HBA = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_HBA).Data, intDataTypeIP), intDataTypeIP, .SYS_HBA)
+            .SYS_RET = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_RET).Data, intDataTypeIP), intDataTypeIP, .SYS_RET)
+            .SYS_E1 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_E1).Data, intDataTypeIP), intDataTypeIP, .SYS_E1)
+            .SYS_E2 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_E2).Data, intDataTypeIP), intDataTypeIP, .SYS_E2)
+            .SYS_E3 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_E3).Data, intDataTypeIP), intDataTypeIP, .SYS_E3)
+            .SYS_E4 = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_E4).Data, intDataTypeIP), intDataTypeIP, .SYS_E4)
+            .SYS_PROG = IIf(Integer.TryParse(_mscodeDTL(mscodeIndexDTL.SYS_PROG).Data, intDataTypeIP), intDataTypeIP, .SYS_PROG)
+            .SYS_TOKU = _mscodeDTL(mscodeIndexDTL.SYS_TOKU).Data.TrimEnd
         End With
     End Sub
     '---------------------------------------------------------------------------------------
@@ -109,14 +109,14 @@ Partial Public Class SystemdataForm
             ' The program function row (STD 17, DTL 13) is compared as text with its _tmp_ copy.
             ' Patterns are cleared only when the value changed and is now "0", and this happens
             ' before any parameter is written.
-            If _mscodeSTD(17).Data.Equals(_tmp_mscodeSTD(17).Data) = False Then
+            If _mscodeSTD(mscodeIndexSTD.SYS_PROG).Data.Equals(_tmp_mscodeSTD(17).Data) = False Then
                 'Delete Program Pattern
-                If _mscodeSTD(17).Data.Equals(0.ToString) Then
+                If _mscodeSTD(mscodeIndexSTD.SYS_PROG).Data.Equals(0.ToString) Then
                     DeleteUP_Pattern()
                 End If
             End If
             ' Row 0 carries the code type: "0" for standard, matching SYS_MSTYPE 0 in SetSysCode.
-            _host.PAR_SetParameter(_mscodeSTD(0).No, 0.ToString, _l5a_datasystem.PARA_VER)
+            _host.PAR_SetParameter(_mscodeSTD(mscodeIndexSTD.SYS_MSTYPE).No, 0.ToString, _l5a_datasystem.PARA_VER)
             Dim systemfixedflg As Boolean = False
             ' Several STD rows can carry the key PNO_SYS_FIXED, but only the first one is sent, so
             ' that parameter is written once per call. The DTL loop below has no such filter.
@@ -130,14 +130,14 @@ Partial Public Class SystemdataForm
                 _host.PAR_SetParameter(_mscodeSTD(index).No, _mscodeSTD(index).Data, _l5a_datasystem.PARA_VER)
             Next
         Else
-            If _mscodeDTL(13).Data.Equals(_tmp_mscodeDTL(13).Data) = False Then
+            If _mscodeDTL(mscodeIndexDTL.SYS_PROG).Data.Equals(_tmp_mscodeDTL(13).Data) = False Then
                 'Delete Program Pattern
-                If _mscodeDTL(13).Data.Equals(0.ToString) Then
+                If _mscodeDTL(mscodeIndexDTL.SYS_PROG).Data.Equals(0.ToString) Then
                     DeleteUP_Pattern()
                 End If
             End If
             ' "1" for detailed, matching SYS_MSTYPE 1 in SetSysCode.
-            _host.PAR_SetParameter(_mscodeDTL(0).No, 1.ToString, _l5a_datasystem.PARA_VER)
+            _host.PAR_SetParameter(_mscodeDTL(mscodeIndexDTL.SYS_MSTYPE).No, 1.ToString, _l5a_datasystem.PARA_VER)
             For index As Integer = 1 To _mscodeDTL.Length - 1
                 _host.PAR_SetParameter(_mscodeDTL(index).No, _mscodeDTL(index).Data, _l5a_datasystem.PARA_VER)
             Next
@@ -152,32 +152,32 @@ Partial Public Class SystemdataForm
         ' While CTL_MD (system row 7) changes, system row 9 is held at 0. Its real value is
         ' written last, after all other system rows. ChangeCTLMD is raised only when row 7 differs
         ' from its _tmp_ copy.
-        If _sysParam(7).Data.Equals(_tmp_sysParam(7).Data) = False Then
+        If _sysParam(paramIndex.CTLMD).Data.Equals(_tmp_sysParam(7).Data) = False Then
             'Set CTL_MD
-            _host.PAR_SetParameter(_sysParam(9).No, 0.ToString, _l5a_datasystem.PARA_VER)
-            _host.PAR_SetParameter(_sysParam(7).No, _sysParam(7).Data, _l5a_datasystem.PARA_VER)
+            _host.PAR_SetParameter(_sysParam(paramIndex.LADDER_SELECT).No, 0.ToString, _l5a_datasystem.PARA_VER)
+            _host.PAR_SetParameter(_sysParam(paramIndex.CTLMD).No, _sysParam(paramIndex.CTLMD).Data, _l5a_datasystem.PARA_VER)
             'Set CTL_MD = ON
-            RaiseEvent ChangeCTLMD(_sysParam(7).Data, _
+            RaiseEvent ChangeCTLMD(_sysParam(paramIndex.CTLMD).Data, _
                                 ModelDLLReference.GetSeriesByModel(_l5a_datasystem.GetModel, _
                                                                    _l5a_datasystem.GetSYS_TYPE1 _
                                                                    ), _
                                                                _l5a_datasystem.PARA_VER)
         End If
         ' Row 8 is sent only when it changed. Row 6 is never sent here.
-        If _sysParam(8).Data.Equals(_tmp_sysParam(8).Data) = False Then
-            _host.PAR_SetParameter(_sysParam(8).No, _sysParam(8).Data, _l5a_datasystem.PARA_VER)
+        If _sysParam(paramIndex.SMP).Data.Equals(_tmp_sysParam(8).Data) = False Then
+            _host.PAR_SetParameter(_sysParam(paramIndex.SMP).No, _sysParam(paramIndex.SMP).Data, _l5a_datasystem.PARA_VER)
         End If
-        _host.PAR_SetParameter(_sysParam(0).No, _sysParam(0).Data, _l5a_datasystem.PARA_VER)
-        _host.PAR_SetParameter(_sysParam(1).No, _sysParam(1).Data, _l5a_datasystem.PARA_VER)
-        _host.PAR_SetParameter(_sysParam(2).No, _sysParam(2).Data, _l5a_datasystem.PARA_VER)
-        _host.PAR_SetParameter(_sysParam(3).No, _sysParam(3).Data, _l5a_datasystem.PARA_VER)
-        _host.PAR_SetParameter(_sysParam(4).No, _sysParam(4).Data, _l5a_datasystem.PARA_VER)
-        _host.PAR_SetParameter(_sysParam(5).No, _sysParam(5).Data, _l5a_datasystem.PARA_VER)
+        _host.PAR_SetParameter(_sysParam(paramIndex.MCU_VER).No, _sysParam(paramIndex.MCU_VER).Data, _l5a_datasystem.PARA_VER)
+        _host.PAR_SetParameter(_sysParam(paramIndex.DCU_VER).No, _sysParam(paramIndex.DCU_VER).Data, _l5a_datasystem.PARA_VER)
+        _host.PAR_SetParameter(_sysParam(paramIndex.ECU_VER_E1).No, _sysParam(paramIndex.ECU_VER_E1).Data, _l5a_datasystem.PARA_VER)
+        _host.PAR_SetParameter(_sysParam(paramIndex.ECU_VER_E2).No, _sysParam(paramIndex.ECU_VER_E2).Data, _l5a_datasystem.PARA_VER)
+        _host.PAR_SetParameter(_sysParam(paramIndex.ECU_VER_E3).No, _sysParam(paramIndex.ECU_VER_E3).Data, _l5a_datasystem.PARA_VER)
+        _host.PAR_SetParameter(_sysParam(paramIndex.ECU_VER_E4).No, _sysParam(paramIndex.ECU_VER_E4).Data, _l5a_datasystem.PARA_VER)
 
-        _host.PAR_SetParameter(_sysParam(10).No, _sysParam(10).Data, _l5a_datasystem.PARA_VER)
+        _host.PAR_SetParameter(_sysParam(paramIndex.SYS_HVER).No, _sysParam(paramIndex.SYS_HVER).Data, _l5a_datasystem.PARA_VER)
 
 
-        _host.PAR_SetParameter(_sysParam(9).No, _sysParam(9).Data, _l5a_datasystem.PARA_VER)
+        _host.PAR_SetParameter(_sysParam(paramIndex.LADDER_SELECT).No, _sysParam(paramIndex.LADDER_SELECT).Data, _l5a_datasystem.PARA_VER)
     End Sub
 
 

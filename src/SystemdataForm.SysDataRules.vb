@@ -18,10 +18,10 @@ Partial Public Class SystemdataForm
         '固定部の状態で制御
         If tbl(0).upper = 0 Then
             '0固定の場合
-            _mscodeSTD(6).Data = tbl(0).SelectionItems(0).Value.ToString
-            _mscodeSTD(6).Enabled = False
-            _mscodeDTL(6).Data = tbl(0).SelectionItems(0).Value.ToString
-            _mscodeDTL(6).Enabled = False
+            _mscodeSTD(mscodeIndexSTD.SYS_FIXED1).Data = tbl(0).SelectionItems(0).Value.ToString
+            _mscodeSTD(mscodeIndexSTD.SYS_FIXED1).Enabled = False
+            _mscodeDTL(mscodeIndexDTL.SYS_FIXED).Data = tbl(0).SelectionItems(0).Value.ToString
+            _mscodeDTL(mscodeIndexDTL.SYS_FIXED).Enabled = False
 
             ' Both grids show the text of item 0, matching the value of item 0 stored in both
             ' code arrays.
@@ -32,8 +32,8 @@ Partial Public Class SystemdataForm
             DataGridViewSTD.Item(6, 0).ReadOnly = True
             DataGridViewDTL.Item(6, 0).ReadOnly = True
         Else
-            _mscodeSTD(6).Enabled = True
-            _mscodeDTL(6).Enabled = True
+            _mscodeSTD(mscodeIndexSTD.SYS_FIXED1).Enabled = True
+            _mscodeDTL(mscodeIndexDTL.SYS_FIXED).Enabled = True
             DataGridViewSTD.Item(6, 0).ReadOnly = False
             DataGridViewDTL.Item(6, 0).ReadOnly = False
         End If
@@ -44,10 +44,10 @@ Partial Public Class SystemdataForm
 
         ' All three flags are True, so positions 2, 4 and 5 stay editable on STD. Position 12 is
         ' always locked there. The DTL code and grid are not touched by this block.
-        _mscodeSTD(2).Enabled = is_2124_enabled
-        _mscodeSTD(4).Enabled = is_2126_enabled
-        _mscodeSTD(5).Enabled = is_2128_enabled
-        _mscodeSTD(12).Enabled = False
+        _mscodeSTD(mscodeIndexSTD.SYS_TYPE1).Enabled = is_2124_enabled
+        _mscodeSTD(mscodeIndexSTD.SYS_TYPE3).Enabled = is_2126_enabled
+        _mscodeSTD(mscodeIndexSTD.SYS_GUIDE).Enabled = is_2128_enabled
+        _mscodeSTD(mscodeIndexSTD.DUMMY_UT35J).Enabled = False
         DataGridViewSTD.Item(2, 0).ReadOnly = Not is_2124_enabled
         DataGridViewSTD.Item(4, 0).ReadOnly = Not is_2126_enabled
         DataGridViewSTD.Item(5, 0).ReadOnly = Not is_2128_enabled

@@ -14,8 +14,8 @@ Partial Public Class SystemdataForm
     Private Sub InitializeTS_PARAMETER_TABLE()
 
         ' モデルコード（標準）データ割り当て（業務機能共通 No.058）
-        _mscodeSTD(0).Data = 0.ToString
-        _mscodeDTL(0).Data = 0.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_MSTYPE).Data = 0.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_MSTYPE).Data = 0.ToString
 
         Dim dllType As L5A_MNG.IL5A_Host.DLLType = convertSeriesToDLLType(Me.cboSeries.Text)
 
@@ -24,69 +24,69 @@ Partial Public Class SystemdataForm
         _l5a_datasystem.Initialize(dllType)
 
         ' モデルコード(標準)テーブルにインポート
-        _mscodeSTD(1).Data = _l5a_datasystem.SYSCODE_STD.SYS_MODEL.ToString
-        _mscodeSTD(2).Data = _l5a_datasystem.SYSCODE_STD.SYS_TYPE1.ToString
-        _mscodeSTD(3).Data = _l5a_datasystem.SYSCODE_STD.SYS_TYPE2.ToString
-        _mscodeSTD(4).Data = _l5a_datasystem.SYSCODE_STD.SYS_TYPE3.ToString
-        _mscodeSTD(5).Data = _l5a_datasystem.SYSCODE_STD.SYS_GUIDE.ToString
-        _mscodeSTD(6).Data = _l5a_datasystem.SYSCODE_STD.SYS_FIXED1.ToString
-        _mscodeSTD(7).Data = _l5a_datasystem.SYSCODE_STD.SYS_FIXED2.ToString
-        _mscodeSTD(8).Data = _l5a_datasystem.SYSCODE_STD.SYS_FIXED3.ToString
-        _mscodeSTD(9).Data = _l5a_datasystem.SYSCODE_STD.SYS_RSPDI.ToString
-        _mscodeSTD(10).Data = _l5a_datasystem.SYSCODE_STD.SYS_LPS.ToString
-        _mscodeSTD(13).Data = _l5a_datasystem.SYSCODE_STD.SYS_PWR.ToString
-        _mscodeSTD(14).Data = _l5a_datasystem.SYSCODE_STD.SYS_TREAT.ToString
-        _mscodeSTD(15).Data = _l5a_datasystem.SYSCODE_STD.SYS_HBA.ToString
-        _mscodeSTD(17).Data = _l5a_datasystem.SYSCODE_STD.SYS_PROG.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_MODEL).Data = _l5a_datasystem.SYSCODE_STD.SYS_MODEL.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_TYPE1).Data = _l5a_datasystem.SYSCODE_STD.SYS_TYPE1.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_TYPE2).Data = _l5a_datasystem.SYSCODE_STD.SYS_TYPE2.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_TYPE3).Data = _l5a_datasystem.SYSCODE_STD.SYS_TYPE3.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_GUIDE).Data = _l5a_datasystem.SYSCODE_STD.SYS_GUIDE.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_FIXED1).Data = _l5a_datasystem.SYSCODE_STD.SYS_FIXED1.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_FIXED2).Data = _l5a_datasystem.SYSCODE_STD.SYS_FIXED2.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_FIXED3).Data = _l5a_datasystem.SYSCODE_STD.SYS_FIXED3.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_RSPDI).Data = _l5a_datasystem.SYSCODE_STD.SYS_RSPDI.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_LPS).Data = _l5a_datasystem.SYSCODE_STD.SYS_LPS.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_PWR).Data = _l5a_datasystem.SYSCODE_STD.SYS_PWR.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_TREAT).Data = _l5a_datasystem.SYSCODE_STD.SYS_TREAT.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_HBA).Data = _l5a_datasystem.SYSCODE_STD.SYS_HBA.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_PROG).Data = _l5a_datasystem.SYSCODE_STD.SYS_PROG.ToString
 
-        _mscodeSTD(16).Data = _l5a_datasystem.SYSCODE_STD.SYS_CP.ToString
-        _mscodeSTD(20).Data = _l5a_datasystem.SYSCODE_STD.SYS_TOKU
-        _mscodeSTD(12).Data = _l5a_datasystem.SYSCODE_STD.DUMMY_UT35J.ToString
-        _mscodeSTD(21).Data = _l5a_datasystem.SYSCODE_STD.SYS_RET.ToString
-        _mscodeSTD(11).Data = _l5a_datasystem.SYSCODE_STD.SYS_REMOTE_AI.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_CP).Data = _l5a_datasystem.SYSCODE_STD.SYS_CP.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_TOKU).Data = _l5a_datasystem.SYSCODE_STD.SYS_TOKU
+        _mscodeSTD(mscodeIndexSTD.DUMMY_UT35J).Data = _l5a_datasystem.SYSCODE_STD.DUMMY_UT35J.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_RET).Data = _l5a_datasystem.SYSCODE_STD.SYS_RET.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_REMOTE_AI).Data = _l5a_datasystem.SYSCODE_STD.SYS_REMOTE_AI.ToString
         'E>>> 20130808 分合算設定追加
-        _mscodeSTD(22).Data = _l5a_datasystem.SYSCODE_STD.SYS_AL.ToString
-        _mscodeSTD(23).Data = _l5a_datasystem.SYSCODE_STD.SYS_PT.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_AL).Data = _l5a_datasystem.SYSCODE_STD.SYS_AL.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_PT).Data = _l5a_datasystem.SYSCODE_STD.SYS_PT.ToString
         'E<<<
         '>>>20131217 基板モデルコード追加
-        _mscodeSTD(18).Data = _l5a_datasystem.SYSCODE_STD.SYS_MDL.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_MDL).Data = _l5a_datasystem.SYSCODE_STD.SYS_MDL.ToString
         '<<<
-        _mscodeSTD(19).Data = _l5a_datasystem.SYSCODE_STD.SYS_RSP.ToString
+        _mscodeSTD(mscodeIndexSTD.SYS_RSP).Data = _l5a_datasystem.SYSCODE_STD.SYS_RSP.ToString
 
 
         ' モデルコード(詳細)テーブルにインポート
-        _mscodeDTL(1).Data = _l5a_datasystem.SYSCODE_DTL.SYS_MODEL.ToString
-        _mscodeDTL(2).Data = _l5a_datasystem.SYSCODE_DTL.SYS_TYPE1.ToString
-        _mscodeDTL(3).Data = _l5a_datasystem.SYSCODE_DTL.SYS_TYPE2.ToString
-        _mscodeDTL(4).Data = _l5a_datasystem.SYSCODE_DTL.SYS_TYPE3.ToString
-        _mscodeDTL(5).Data = _l5a_datasystem.SYSCODE_DTL.SYS_GUIDE.ToString
-        _mscodeDTL(6).Data = _l5a_datasystem.SYSCODE_DTL.SYS_FIXED.ToString
-        _mscodeDTL(7).Data = _l5a_datasystem.SYSCODE_DTL.SYS_OUTPUT1.ToString
-        _mscodeDTL(8).Data = _l5a_datasystem.SYSCODE_DTL.SYS_OUTPUT2.ToString
-        _mscodeDTL(9).Data = _l5a_datasystem.SYSCODE_DTL.SYS_PWR.ToString
-        _mscodeDTL(10).Data = _l5a_datasystem.SYSCODE_DTL.SYS_TREAT.ToString
-        _mscodeDTL(11).Data = _l5a_datasystem.SYSCODE_DTL.SYS_HBA.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_MODEL).Data = _l5a_datasystem.SYSCODE_DTL.SYS_MODEL.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_TYPE1).Data = _l5a_datasystem.SYSCODE_DTL.SYS_TYPE1.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_TYPE2).Data = _l5a_datasystem.SYSCODE_DTL.SYS_TYPE2.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_TYPE3).Data = _l5a_datasystem.SYSCODE_DTL.SYS_TYPE3.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_GUIDE).Data = _l5a_datasystem.SYSCODE_DTL.SYS_GUIDE.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_FIXED).Data = _l5a_datasystem.SYSCODE_DTL.SYS_FIXED.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_OUTPUT1).Data = _l5a_datasystem.SYSCODE_DTL.SYS_OUTPUT1.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_OUTPUT2).Data = _l5a_datasystem.SYSCODE_DTL.SYS_OUTPUT2.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_PWR).Data = _l5a_datasystem.SYSCODE_DTL.SYS_PWR.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_TREAT).Data = _l5a_datasystem.SYSCODE_DTL.SYS_TREAT.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_HBA).Data = _l5a_datasystem.SYSCODE_DTL.SYS_HBA.ToString
 
-        _mscodeDTL(12).Data = _l5a_datasystem.SYSCODE_DTL.SYS_RET.ToString
-        _mscodeDTL(13).Data = _l5a_datasystem.SYSCODE_DTL.SYS_PROG.ToString
-        _mscodeDTL(14).Data = _l5a_datasystem.SYSCODE_DTL.SYS_E1.ToString
-        _mscodeDTL(15).Data = _l5a_datasystem.SYSCODE_DTL.SYS_E2.ToString
-        _mscodeDTL(16).Data = _l5a_datasystem.SYSCODE_DTL.SYS_E3.ToString
-        _mscodeDTL(17).Data = _l5a_datasystem.SYSCODE_DTL.SYS_E4.ToString
-        _mscodeDTL(18).Data = _l5a_datasystem.SYSCODE_DTL.SYS_TOKU
+        _mscodeDTL(mscodeIndexDTL.SYS_RET).Data = _l5a_datasystem.SYSCODE_DTL.SYS_RET.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_PROG).Data = _l5a_datasystem.SYSCODE_DTL.SYS_PROG.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_E1).Data = _l5a_datasystem.SYSCODE_DTL.SYS_E1.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_E2).Data = _l5a_datasystem.SYSCODE_DTL.SYS_E2.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_E3).Data = _l5a_datasystem.SYSCODE_DTL.SYS_E3.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_E4).Data = _l5a_datasystem.SYSCODE_DTL.SYS_E4.ToString
+        _mscodeDTL(mscodeIndexDTL.SYS_TOKU).Data = _l5a_datasystem.SYSCODE_DTL.SYS_TOKU
 
         '  バージョン情報
-        _sysParam(0).Data = _l5a_datasystem.MCU_VER
-        _sysParam(1).Data = _l5a_datasystem.DCU_VER
-        _sysParam(2).Data = _l5a_datasystem.ECU_VER_E1
-        _sysParam(3).Data = _l5a_datasystem.ECU_VER_E2
-        _sysParam(4).Data = _l5a_datasystem.ECU_VER_E3
-        _sysParam(5).Data = _l5a_datasystem.ECU_VER_E4
+        _sysParam(paramIndex.MCU_VER).Data = _l5a_datasystem.MCU_VER
+        _sysParam(paramIndex.DCU_VER).Data = _l5a_datasystem.DCU_VER
+        _sysParam(paramIndex.ECU_VER_E1).Data = _l5a_datasystem.ECU_VER_E1
+        _sysParam(paramIndex.ECU_VER_E2).Data = _l5a_datasystem.ECU_VER_E2
+        _sysParam(paramIndex.ECU_VER_E3).Data = _l5a_datasystem.ECU_VER_E3
+        _sysParam(paramIndex.ECU_VER_E4).Data = _l5a_datasystem.ECU_VER_E4
         'NPTPAR_VER
-        _sysParam(6).Data = _host.GetLatestPARA_VER()
+        _sysParam(paramIndex.PARA_VER).Data = _host.GetLatestPARA_VER()
 
         'SYS_HVER
-        _sysParam(10).Data = _l5a_datasystem.SYS_HVER
+        _sysParam(paramIndex.SYS_HVER).Data = _l5a_datasystem.SYS_HVER
 
     End Sub
 #End Region
@@ -207,19 +207,19 @@ Partial Public Class SystemdataForm
         ' With system data loaded, only the current parameter version is offered, so the choice
         ' cannot change. Otherwise the host's full list is offered.
         If (_l5aStatus.HasSystemdata) Then
-            Me.NeptuneComboBoxPARA_VER.Items.Add(_sysParam(6).Data)
+            Me.NeptuneComboBoxPARA_VER.Items.Add(_sysParam(paramIndex.PARA_VER).Data)
         Else
             Me.NeptuneComboBoxPARA_VER.Items.AddRange(_host.NPTPAR_LIST())
         End If
-        Me.NeptuneComboBoxPARA_VER.Text = _sysParam(6).Data
+        Me.NeptuneComboBoxPARA_VER.Text = _sysParam(paramIndex.PARA_VER).Data
 
         ' The drop-down is sized to the number of choices, so the whole list shows at once.
-        Me.NeptuneComboBoxCTLMD.MaxDropDownItems = _sysParam(7).SelectionItemCount
-        AddComboBoxItems(Me.NeptuneComboBoxCTLMD, _sysParam(7))
-        AddComboBoxItems(Me.NeptuneComboBoxSMP, _sysParam(8))
+        Me.NeptuneComboBoxCTLMD.MaxDropDownItems = _sysParam(paramIndex.CTLMD).SelectionItemCount
+        AddComboBoxItems(Me.NeptuneComboBoxCTLMD, _sysParam(paramIndex.CTLMD))
+        AddComboBoxItems(Me.NeptuneComboBoxSMP, _sysParam(paramIndex.SMP))
         UT75A_SMP_Special()
 
-        AddComboBoxItems(Me.NeptuneComboBoxLADDER_SELECT, _sysParam(9))
+        AddComboBoxItems(Me.NeptuneComboBoxLADDER_SELECT, _sysParam(paramIndex.LADDER_SELECT))
 
         '機種に応じてコントロールのEnabledを変える
         Dim dllType As L5A_MNG.IL5A_Host.DLLType = convertSeriesToDLLType(Me.cboSeries.Text)
@@ -227,28 +227,28 @@ Partial Public Class SystemdataForm
         setEnableItemBySeries(dllType)
 
 
-        Me.LabelPARA_VER.Text = GetLabelData(_sysParam(6))
-        Me.LabelCTLMD.Text = GetLabelData(_sysParam(7))
-        Me.LabelSMP.Text = GetLabelData(_sysParam(8))
-        Me.LabelLADDER_USE.Text = _sysParam(9).Name
+        Me.LabelPARA_VER.Text = GetLabelData(_sysParam(paramIndex.PARA_VER))
+        Me.LabelCTLMD.Text = GetLabelData(_sysParam(paramIndex.CTLMD))
+        Me.LabelSMP.Text = GetLabelData(_sysParam(paramIndex.SMP))
+        Me.LabelLADDER_USE.Text = _sysParam(paramIndex.LADDER_SELECT).Name
 
-        Me.LabelHVER.Text = GetLabelData(_sysParam(10))
+        Me.LabelHVER.Text = GetLabelData(_sysParam(paramIndex.SYS_HVER))
 
-        Me.LabelMCU_VER.Text = GetLabelData(_sysParam(0))
-        Me.LabelDCU_VER.Text = GetLabelData(_sysParam(1))
-        Me.LabelECU_VER_E1.Text = GetLabelData(_sysParam(2))
-        Me.LabelECU_VER_E2.Text = GetLabelData(_sysParam(3))
-        Me.LabelECU_VER_E3.Text = GetLabelData(_sysParam(4))
-        Me.LabelECU_VER_E4.Text = GetLabelData(_sysParam(5))
+        Me.LabelMCU_VER.Text = GetLabelData(_sysParam(paramIndex.MCU_VER))
+        Me.LabelDCU_VER.Text = GetLabelData(_sysParam(paramIndex.DCU_VER))
+        Me.LabelECU_VER_E1.Text = GetLabelData(_sysParam(paramIndex.ECU_VER_E1))
+        Me.LabelECU_VER_E2.Text = GetLabelData(_sysParam(paramIndex.ECU_VER_E2))
+        Me.LabelECU_VER_E3.Text = GetLabelData(_sysParam(paramIndex.ECU_VER_E3))
+        Me.LabelECU_VER_E4.Text = GetLabelData(_sysParam(paramIndex.ECU_VER_E4))
 
-        Me.TextBoxHVER.Text = _sysParam(10).Data.TrimEnd()
+        Me.TextBoxHVER.Text = _sysParam(paramIndex.SYS_HVER).Data.TrimEnd()
 
-        Me.TxtMCU.Text = _sysParam(0).Data.TrimEnd()
-        Me.TxtDCU.Text = _sysParam(1).Data.TrimEnd()
-        Me.TxtECU1.Text = _sysParam(2).Data.TrimEnd()
-        Me.TxtECU2.Text = _sysParam(3).Data.TrimEnd()
-        Me.TxtECU3.Text = _sysParam(4).Data.TrimEnd()
-        Me.TxtECU4.Text = _sysParam(5).Data.TrimEnd()
+        Me.TxtMCU.Text = _sysParam(paramIndex.MCU_VER).Data.TrimEnd()
+        Me.TxtDCU.Text = _sysParam(paramIndex.DCU_VER).Data.TrimEnd()
+        Me.TxtECU1.Text = _sysParam(paramIndex.ECU_VER_E1).Data.TrimEnd()
+        Me.TxtECU2.Text = _sysParam(paramIndex.ECU_VER_E2).Data.TrimEnd()
+        Me.TxtECU3.Text = _sysParam(paramIndex.ECU_VER_E3).Data.TrimEnd()
+        Me.TxtECU4.Text = _sysParam(paramIndex.ECU_VER_E4).Data.TrimEnd()
     End Sub
 
     ''' <summary>
