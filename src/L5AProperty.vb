@@ -397,6 +397,19 @@ Public Class L5AProperty
             Me._enabledCustomParameter = value
         End Set
     End Property
+    Private _debugPassword As String
+    ''' <summary>
+    ''' MD5 hash of the debug mode password. Unset, no password opens the debug menu.
+    ''' </summary>
+    <XmlElement(Order:=27)>
+    Public Property DebugPassword() As String
+        Get
+            Return Me._debugPassword
+        End Get
+        Set
+            Me._debugPassword = value
+        End Set
+    End Property
 
 
 #End Region
@@ -603,6 +616,7 @@ Public Class L5AProperty
             EnabledMSCodeCheck = OutputL5AProperty.EnabledMSCodeCheck
 
             EnabledCustomParameter = OutputL5AProperty.EnabledCustomParameter
+            DebugPassword = OutputL5AProperty.DebugPassword
 
             ' A file written by any other program version is rewritten. Save then stamps the
             ' current version.

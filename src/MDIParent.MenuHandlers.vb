@@ -683,7 +683,7 @@ Partial Public Class MDIParent
             _debugKeyPressAltCtrlShiftEnabledTime = Now()
             Dim dialog As PasswordDialog = New PasswordDialog
             dialog.Host = Me
-            dialog.Password = L5A_MNG.IL5A_Host.MD5.getMd5Hash("Y")
+            dialog.Password = _l5aProperty.DebugPassword
             Dim result As DialogResult = dialog.ShowDialog(PasswordDialog.PasswordWindowType.ConfirmDebugMode)
             dialog.Dispose()
             If result = DialogResult.OK Then

@@ -4,8 +4,8 @@ Imports jp.co.welbetor.Is.LL50A.L5A_MNG
 
 ''' <summary>
 ''' The start path (plug-ins from addins, the settings file), the level pushed to the editors, the
-''' LLP-backed rules of the host (ZeroCorrespondence, SetCommunicationAddress) and the file window
-''' of a pattern model.
+''' LLP-backed rules of the host (ZeroCorrespondence, SetCommunicationAddress), the file window
+''' of a pattern model and the debug mode password.
 ''' </summary>
 Public Class StartTests
 
@@ -64,6 +64,28 @@ Public Class StartTests
             Assert.Equal(2, f.L5AProperty.LEVL_PARAMETER)
             Assert.Equal(2, Field(Of IL5A_PAR)(f, "pluginPAR").LEVL_PARA)
             Assert.Equal(2, Field(Of IL5A_STP)(f, "pluginSTP").LEVL_PARA)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DebugModeOpensOnlyWithThePasswordFromTheSettings()
+        Dim f As New MDIParent()
+        Try
+            Dim debugMenu As ToolStripMenuItem = DirectCast(GetType(MDIParent).GetProperty("DebugMenu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f, Nothing), ToolStripMenuItem)
+            Dim rightClickAfterKeys As Action =
+                Sub()
+                    GetType(MDIParent).GetField("_debugKeyPressAltCtrlShiftEnabledTime", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, Now.AddMinutes(1))
+                    GetType(MDIParent).GetMethod("MenuStrip_MouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {Nothing, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
+                End Sub
+            debugMenu.Visible = False
+            ' With no password in the settings, none opens the menu.
+            Dialogs.Answer(rightClickAfterKeys, "Y")
+            Assert.False(debugMenu.Available)
+            f.L5AProperty.DebugPassword = IL5A_Host.MD5.getMd5Hash("dbg1")
+            Dialogs.Answer(rightClickAfterKeys, "dbg1")
+            Assert.True(debugMenu.Available)
         Finally
             f.Dispose()
         End Try
